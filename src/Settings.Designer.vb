@@ -52,9 +52,9 @@ Namespace My
     Friend Module MySettingsProperty
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property Settings() As Global.Settings
+        Friend ReadOnly Property Settings() As Global.WeldaTra.Settings
             Get
-                Return Global.Settings.Default
+                Return Global.WeldaTra.Settings.Default
             End Get
         End Property
     End Module

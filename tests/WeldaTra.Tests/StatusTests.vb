@@ -1,0 +1,40 @@
+Imports WeldaTra
+
+Public Class StatusTests
+    <Fact>
+    Public Sub StatusRoundTripsThroughAdapter()
+        TestDatabase.Create()
+        Dim adapter As New xStatusDataAdapter()
+        Dim ds As New xStatusDataSet()
+        Dim row As xStatusDataSet.xStatusRow = ds.xStatus.NewxStatusRow()
+        row.StatusName = "Open"
+        ds.xStatus.AddxStatusRow(row)
+        adapter.Update(ds)
+        Dim id As Long = row.StatusID
+        Assert.True(id > 0)
+
+        Dim read As New xStatusDataSet()
+        Assert.True(New xStatusDataAdapter().FillByStatusID(read, id))
+        Assert.Equal("Open", read.xStatus(0).StatusName)
+
+        read.xStatus(0).StatusName = "Closed"
+        adapter.Update(read)
+        Dim all As New xStatusDataSet()
+        adapter.Fill(all)
+        Assert.Equal("Closed", all.xStatus(0).StatusName)
+
+        all.xStatus(0).Delete()
+        adapter.Update(all)
+        Assert.Equal(0, adapter.GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub MissingStatusNamesTheTable()
+        TestDatabase.Create()
+        Dim adapter As New xStatusDataAdapter()
+        adapter.GetFillParameters()(0).Value = 42
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() adapter.Fill(New xStatusDataSet()))
+        Assert.IsType(Of xStatusDataAdapter.xStatusNotFoundException)(ex)
+        Assert.Contains("Status", ex.Message)
+    End Sub
+End Class
