@@ -66,7 +66,7 @@ Public Class vwConfigurationsDataAdapter
 
 	Public Sub New()
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, _
-			"System.Data.SqlClient", Deklarit.Security.Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
+			"System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
 		Init_order_Xconfigurations()
 

@@ -57,7 +57,7 @@ Public Class vwConfigurationsDataReader
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, _
-		"System.Data.SqlClient", Deklarit.Security.Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
+		"System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
 
 		m_Disposed = False
@@ -99,7 +99,7 @@ Public Class vwConfigurationsDataReader
 		cmxConfigurationsSelect3.ErrorMask = cmxConfigurationsSelect3.ErrorMask or ErrorMask.NoRowsAffected
 		' IIf returns Object, hence the CType. The configured reader behavior applies only with no
 		' transaction; inside one, CommandBehavior.Default is used.
-		xConfigurationsSelect3 = cmxConfigurationsSelect3.ExecuteReader(CType(IIf(daCurrentTransaction Is Nothing, Deklarit.Security.Configuration.ReaderCommandBehavior, CommandBehavior.Default), CommandBehavior))
+		xConfigurationsSelect3 = cmxConfigurationsSelect3.ExecuteReader(CType(IIf(daCurrentTransaction Is Nothing, Configuration.ReaderCommandBehavior, CommandBehavior.Default), CommandBehavior))
 		Return xConfigurationsSelect3
 	End Function
 
