@@ -94,7 +94,7 @@ Public Class xContactsDataAdapter
 
         ' Acquire a DataStore instance
         ' This is one of the root objects you need.  
-        dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, Deklarit.Data.DeklaritTransaction.TransactionSlotName)
+        dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
     End Sub
 
@@ -1810,7 +1810,7 @@ Public Class xContactsDataAdapter
         ' later call, since nothing here clears it.
         If Transaction Is Nothing Then
             ' Acquire the transaction slot
-            Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(Deklarit.Data.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
 
