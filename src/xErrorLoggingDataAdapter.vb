@@ -250,18 +250,18 @@ Public Class xErrorLoggingDataAdapter
         Return schema
     End Function
 
-    Public Overridable Function Fill(ByVal dataSet As xErrorLoggingDataSet, ByVal dataRecord As IDataRecord) As Integer
+    Public Overridable Overloads Function Fill(ByVal dataSet As xErrorLoggingDataSet, ByVal dataRecord As IDataRecord) As Integer
         ' The record's LogId column must convert to Long. A missing entry throws
         ' xErrorLoggingNotFoundException.
         Fill = Fill(dataSet, CType(dataRecord.Item("LogId"), Long))
     End Function
 
-    Public Overridable Function Fill(ByVal dataSet As xErrorLoggingDataSet, ByVal dataRecord As DataRow) As Integer
+    Public Overridable Overloads Function Fill(ByVal dataSet As xErrorLoggingDataSet, ByVal dataRecord As DataRow) As Integer
         Fill = Fill(dataSet, CType(dataRecord.Item("LogId"), Long))
     End Function
 
 
-    Public Overridable Function Fill(ByVal dataSet As xErrorLoggingDataSet, ByVal logId As Long) As Integer Implements IxErrorLoggingDataAdapter.Fill
+    Public Overridable Overloads Function Fill(ByVal dataSet As xErrorLoggingDataSet, ByVal logId As Long) As Integer Implements IxErrorLoggingDataAdapter.Fill
 
         ' Unlike FillByLogId, which returns False, this overload turns a missing entry into
         ' xErrorLoggingNotFoundException.
@@ -272,7 +272,7 @@ Public Class xErrorLoggingDataAdapter
 
     End Function
 
-    Public Overridable Function Fill(ByVal dataSet As xErrorLoggingDataSet) As Integer Implements IxErrorLoggingDataAdapter.Fill
+    Public Overridable Overloads Function Fill(ByVal dataSet As xErrorLoggingDataSet) As Integer Implements IxErrorLoggingDataAdapter.Fill
         Dim _recordsReturned As Integer
         ' Once GetFillParameters has created the parameter, this overload loads only the entry
         ' whose LogId is the first parameter's value, which must parse as Long, instead of loading

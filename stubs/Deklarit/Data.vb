@@ -294,15 +294,15 @@ Namespace Deklarit.Data
             m_Command.Transaction = m_Owner.Transaction
         End Sub
 
-        ''' <summary>True when the error was one the mask hands to the caller.</summary>
-        Private Function Handled(ByVal ex As SqliteException) As Boolean
+        ''' <summary>True when the error was one the mask hands to the caller; a lock only on a fetch.</summary>
+        Private Function Handled(ByVal ex As SqliteException, ByVal fetch As Boolean) As Boolean
             Select Case ex.SqliteExtendedErrorCode
                 Case 787 ' SQLITE_CONSTRAINT_FOREIGNKEY
                     _ForeignKeyError = (ErrorMask And ErrorMask.ForeignKeyError) <> 0
                 Case 1555, 2067 ' SQLITE_CONSTRAINT_PRIMARYKEY, SQLITE_CONSTRAINT_UNIQUE
                     _DupKey = (ErrorMask And ErrorMask.DupKey) <> 0
             End Select
-            If ex.SqliteErrorCode = 5 OrElse ex.SqliteErrorCode = 6 Then _Locked = True ' BUSY, LOCKED
+            _Locked = fetch AndAlso (ex.SqliteErrorCode = 5 OrElse ex.SqliteErrorCode = 6) ' BUSY, LOCKED
             Return _ForeignKeyError OrElse _DupKey OrElse _Locked
         End Function
 
@@ -312,7 +312,7 @@ Namespace Deklarit.Data
             Dim reader As IDataReader
             Try
                 reader = m_Command.ExecuteReader()
-            Catch ex As SqliteException When Handled(ex)
+            Catch ex As SqliteException When Handled(ex, True)
                 HasMoreRows = False
                 Return New DataTable().CreateDataReader()
             End Try
@@ -324,7 +324,7 @@ Namespace Deklarit.Data
             Prepare()
             Try
                 Return m_Command.ExecuteNonQuery()
-            Catch ex As SqliteException When Handled(ex)
+            Catch ex As SqliteException When Handled(ex, False)
                 Return 0
             End Try
         End Function

@@ -16,8 +16,8 @@ Namespace Deklarit.Utils
             Return If(value, "").TrimEnd()
         End Function
 
-        Public Function PadRight(ByVal value As String, ByVal totalWidth As Integer, ByVal padding As Char) As String
-            Return If(value, "").PadRight(totalWidth, padding)
+        Public Function PadRight(ByVal value As String, ByVal totalWidth As Integer, ByVal padding As String) As String
+            Return If(value, "").PadRight(totalWidth, padding(0))
         End Function
     End Module
 
