@@ -12,7 +12,7 @@ Imports Deklarit.Data
 ''' </summary>
 Public Class qPaymentDataReader
     Implements IDisposable
-    Private daCurrentTransaction As Data.IDbTransaction
+    Private daCurrentTransaction As IDbTransaction
     Private scmdbuf As String
 
     Private m_Disposed As Boolean
@@ -22,7 +22,7 @@ Public Class qPaymentDataReader
     Private connDefault As ReadWriteConnection
 
     Private cmqPaymentSelect5 As Deklarit.Data.ReadWriteCommand
-    Private qPaymentSelect5 As Data.IDataReader
+    Private qPaymentSelect5 As IDataReader
 
     Sub New()
     End Sub

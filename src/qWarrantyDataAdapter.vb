@@ -7,7 +7,7 @@ Imports System.Data
 Imports Deklarit.Utils
 Imports Deklarit
 Imports System.Data.Common
-Imports DeklaritTransaction = Deklarit.Data.Transaction
+Imports DeklaritTransaction = WeldaTra.DeklaritTransaction
 Imports System.Globalization
 Imports System.Resources
 ''' <summary>
@@ -110,7 +110,7 @@ End Property
 ''' <param name="dataSet">A System.Data.DataSet to copy DataTable objects to. The DataTable objects contain the schema information of the source.</param>
 ''' <param name="schemaType">A System.Data.SchemaType that specifies the criteria for choosing the source tables from the specified System.Data.DataSet.</param>
 ''' <returns>An array of DataTable objects that contains references to information about each retrieved table in the data store.</returns>
-Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable()
+Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
     Dim dta(dataSet.Tables.Count) As DataTable
     dataSet.Tables.CopyTo(dta, dataSet.Tables.Count)
     Return dta
@@ -287,7 +287,7 @@ End Function
 ''' Provides the IDataParameter[] array to use when calling Fill().
 ''' </summary>
 ''' <returns>The IDataParameter[] parameters to use for the Fill() method on this DataAdapter</returns>
-Public Overridable Function GetFillParameters() As IDataParameter()
+Public Overridable Function GetFillParameters() As IDataParameter() Implements IDataAdapter.GetFillParameters
     ' Built once and cached; later calls return the same array, so a Value set by the caller is
     ' kept.
     If fillDataParameters Is Nothing Then
