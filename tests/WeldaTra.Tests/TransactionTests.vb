@@ -1,0 +1,39 @@
+Imports WeldaTra
+
+Public Class TransactionTests
+    Private Shared Sub AddStatus(ByVal name As String)
+        Dim ds As New xStatusDataSet()
+        ds.xStatus.AddxStatusRow(name)
+        Dim adapter As New xStatusDataAdapter()
+        adapter.Update(ds)
+    End Sub
+
+    Private Shared Function StatusNames() As List(Of String)
+        Dim names As New List(Of String)
+        Dim reader As New xStatusDataReader()
+        Dim rows As IDataReader = reader.Open()
+        While rows.Read()
+            names.Add(rows.GetString(1))
+        End While
+        reader.Close()
+        Return names
+    End Function
+
+    <Fact>
+    Public Sub ThreadTransactionSpansAdaptersAndReaders()
+        TestDatabase.Create()
+        Dim transaction As Deklarit.Data.IDeklaritTransaction = BusinessFrameworkContext.Instance.GetDeklaritTransaction()
+        AddStatus("First")
+        AddStatus("Second")
+        ' A reader on the thread joins the transaction and sees its uncommitted rows.
+        Assert.Equal({"First", "Second"}, StatusNames())
+        transaction.Rollback()
+        Assert.Empty(StatusNames())
+
+        transaction = BusinessFrameworkContext.Instance.GetDeklaritTransaction(IsolationLevel.Serializable)
+        AddStatus("First")
+        AddStatus("Second")
+        transaction.Commit()
+        Assert.Equal({"First", "Second"}, StatusNames())
+    End Sub
+End Class
