@@ -69,8 +69,8 @@ Public Interface IDataAdapterFactory
    Function GetvwQuoteReportDataAdapter() As IvwQuoteReportDataAdapter
    Function GetvwQuoteItemDataAdapter() As IvwQuoteItemDataAdapter
    ''' <summary>
-   ''' This returns a different contract from GetqvwGetQuoteIDDataAdapter, though both filter by
-   ''' strQuoteNo and blnIsActive. Their dataset types differ, so one cannot stand in for the
+   ''' This returns a different contract from GetqvwGetQuoteIDDataAdapter: it filters by a date
+   ''' range. Their dataset types differ, so one cannot stand in for the
    ''' other.
    ''' </summary>
    Function GetvwQuoteGetQuoteIDDataAdapter() As IvwQuoteGetQuoteIDDataAdapter
