@@ -35,6 +35,8 @@ Public Class StatusTests
         adapter.GetFillParameters()(0).Value = 42
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() adapter.Fill(New xStatusDataSet()))
         Assert.IsType(Of xStatusDataAdapter.xStatusNotFoundException)(ex)
+        ' The readable name from the Tables resource, not the table's own name.
         Assert.Contains("Status", ex.Message)
+        Assert.DoesNotContain("xStatus", ex.Message)
     End Sub
 End Class
