@@ -10,7 +10,6 @@ Namespace Deklarit.Data
 
     ''' <summary>Bits of a command's error mask: which database errors the caller handles itself.</summary>
     <Flags()> Public Enum ErrorMask
-        None = 0
         ' A select that finds no row is not an error.
         AllowDuplicateKey = 1 : AllowNoRecordFound = 1 : AS400FILE1 = 1 : BadConnection = 1 : DataNotFound = 1
         DbNullEmptyString = 1 : EofAllowed = 1 : ErrSeverity = 1 : ExceptionEnabled = 1 : ExecuteExceptions = 1
@@ -364,7 +363,7 @@ Namespace Deklarit.Data
         Private ReadOnly s_Hints As New Regex("\s*WITH\s*\(\s*(NOLOCK|UPDLOCK)\s*\)", RegexOptions.IgnoreCase)
         Private ReadOnly s_Identity As New Regex("\w+\s+IDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)\s+PRIMARY\s+KEY", RegexOptions.IgnoreCase)
         Private ReadOnly s_Concat As New Regex("(?<=('|@\w+)\s*)\+|\+(?=\s*['@])")
-        Private ReadOnly s_Top As New Regex("\bSELECT\s+TOP\s*\(?\s*(\d+)\s*\)?\s", RegexOptions.IgnoreCase)
+        Private ReadOnly s_Top As New Regex("\bSELECT\s+TOP\s+(\d+)\s", RegexOptions.IgnoreCase)
 
         Public Function Rewrite(ByVal sql As String) As String
             sql = s_Hints.Replace(sql, "")
