@@ -25,6 +25,6 @@ Public Class ConfigurationTests
         ' Without one, the value given to SetConnectionString; without that, the built-in string.
         Assert.Equal("Data Source=given.db", configuration.ConnectionString)
         provider.SetConnectionString("")
-        Assert.Contains("Initial Catalog=CyrofenQuotationSystem", configuration.ConnectionString)
+        Assert.StartsWith("Data Source=dbserver.example", configuration.ConnectionString)
     End Sub
 End Class
