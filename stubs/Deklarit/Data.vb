@@ -139,7 +139,8 @@ Namespace Deklarit.Data
         End Property
 
         Public Function GetReadWriteConnection(ByVal transaction As IDbTransaction) As ReadWriteConnection
-            If transaction IsNot Nothing Then
+            ' A transaction that has ended has no connection and is no transaction.
+            If transaction IsNot Nothing AndAlso transaction.Connection IsNot Nothing Then
                 Return New ReadWriteConnection(CType(transaction.Connection, SqliteConnection), CType(transaction, SqliteTransaction))
             End If
             ' One connection serves every call until Dispose, unless a reader closed it.
@@ -205,7 +206,7 @@ Namespace Deklarit.Data
         Public Function GetCommand(ByVal sql As String, ByVal flag As Boolean) As ReadWriteCommand
             Dim command As SqliteCommand = m_Connection.CreateCommand()
             command.CommandText = SqlRewriter.Rewrite(sql)
-            Return New ReadWriteCommand(Me, command)
+            Return New ReadWriteCommand(Me, command, SqlRewriter.AsksUpdLock(sql))
         End Function
 
         Public Sub BeginTransaction()
@@ -265,10 +266,12 @@ Namespace Deklarit.Data
         Inherits Command
 
         Private ReadOnly m_Owner As ReadWriteConnection
+        Private ReadOnly m_UpdLock As Boolean
 
-        Friend Sub New(ByVal owner As ReadWriteConnection, ByVal command As SqliteCommand)
+        Friend Sub New(ByVal owner As ReadWriteConnection, ByVal command As SqliteCommand, ByVal updLock As Boolean)
             MyBase.New(command)
             m_Owner = owner
+            m_UpdLock = updLock
         End Sub
 
         Public Property HasMoreRows() As Boolean
@@ -277,14 +280,20 @@ Namespace Deklarit.Data
         Public ReadOnly Property DupKey() As Boolean
 
         Public Sub SetParameterDateTimeObject(ByVal index As Integer, ByVal value As Object)
-            SetParameter(index, value)
+            SetParameter(index, EmptyDateAsNull(value))
             m_Command.Parameters(index).DbType = DbType.DateTime
         End Sub
 
         Public Sub SetParameterDateObject(ByVal index As Integer, ByVal value As Object)
-            SetParameter(index, value)
+            SetParameter(index, EmptyDateAsNull(value))
             m_Command.Parameters(index).DbType = DbType.Date
         End Sub
+
+        ''' <summary>The empty date a getter gives for NULL goes back as NULL.</summary>
+        Private Shared Function EmptyDateAsNull(ByVal value As Object) As Object
+            If TypeOf value Is Date AndAlso CDate(value) = Date.MinValue Then Return DBNull.Value
+            Return value
+        End Function
 
         Private Sub Prepare()
             _Locked = False
@@ -293,7 +302,10 @@ Namespace Deklarit.Data
             m_Command.Transaction = m_Owner.Transaction
         End Sub
 
-        ''' <summary>True when the error was one the mask hands to the caller; a lock only on a fetch.</summary>
+        ''' <summary>
+        ''' True when the error was one the mask hands to the caller; a lock only on a fetch whose SQL
+        ''' asked for UPDLOCK, as the adapters check Locked only after those.
+        ''' </summary>
         Private Function Handled(ByVal ex As SqliteException, ByVal fetch As Boolean) As Boolean
             Select Case ex.SqliteExtendedErrorCode
                 Case 787 ' SQLITE_CONSTRAINT_FOREIGNKEY
@@ -301,7 +313,7 @@ Namespace Deklarit.Data
                 Case 1555, 2067 ' SQLITE_CONSTRAINT_PRIMARYKEY, SQLITE_CONSTRAINT_UNIQUE
                     _DupKey = (ErrorMask And ErrorMask.DupKey) <> 0
             End Select
-            _Locked = fetch AndAlso (ex.SqliteErrorCode = 5 OrElse ex.SqliteErrorCode = 6) ' BUSY, LOCKED
+            _Locked = fetch AndAlso m_UpdLock AndAlso (ex.SqliteErrorCode = 5 OrElse ex.SqliteErrorCode = 6) ' BUSY, LOCKED
             Return _ForeignKeyError OrElse _DupKey OrElse _Locked
         End Function
 
@@ -330,7 +342,176 @@ Namespace Deklarit.Data
 
         Public Function ExecuteReader(ByVal behavior As CommandBehavior) As IDataReader
             Prepare()
-            Return m_Command.ExecuteReader(behavior)
+            Return New DeclaredTypeReader(m_Command.ExecuteReader(behavior))
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The reader ExecuteReader hands out: each value as the type its column was declared with, as
+    ''' SQL Server's provider gives it, where SQLite would give its storage type (Int64, String, Double).
+    ''' </summary>
+    Friend Class DeclaredTypeReader
+        Inherits DbDataReader
+
+        Private ReadOnly m_Reader As SqliteDataReader
+
+        Friend Sub New(ByVal reader As SqliteDataReader)
+            m_Reader = reader
+        End Sub
+
+        Public Overrides Function GetFieldType(ByVal ordinal As Integer) As Type
+            Select Case m_Reader.GetDataTypeName(ordinal).Split("("c)(0).Trim().ToUpperInvariant()
+                Case "BIT" : Return GetType(Boolean)
+                Case "INT" : Return GetType(Integer)
+                Case "SMALLINT" : Return GetType(Short)
+                Case "BIGINT" : Return GetType(Long)
+                Case "DECIMAL", "MONEY" : Return GetType(Decimal)
+                Case "DATETIME", "DATE" : Return GetType(Date)
+                Case "CHAR", "VARCHAR", "NCHAR", "NVARCHAR", "TEXT" : Return GetType(String)
+                Case "IMAGE", "BINARY", "VARBINARY" : Return GetType(Byte())
+            End Select
+            Return m_Reader.GetFieldType(ordinal)
+        End Function
+
+        Public Overrides Function GetValue(ByVal ordinal As Integer) As Object
+            If m_Reader.IsDBNull(ordinal) Then Return DBNull.Value
+            Select Case Type.GetTypeCode(GetFieldType(ordinal))
+                Case TypeCode.Boolean : Return m_Reader.GetBoolean(ordinal)
+                Case TypeCode.Int32 : Return m_Reader.GetInt32(ordinal)
+                Case TypeCode.Int16 : Return m_Reader.GetInt16(ordinal)
+                Case TypeCode.Int64 : Return m_Reader.GetInt64(ordinal)
+                Case TypeCode.Decimal : Return m_Reader.GetDecimal(ordinal)
+                Case TypeCode.DateTime : Return m_Reader.GetDateTime(ordinal)
+                Case TypeCode.String : Return m_Reader.GetString(ordinal)
+            End Select
+            Return m_Reader.GetValue(ordinal)
+        End Function
+
+        Public Overrides Function GetValues(ByVal values() As Object) As Integer
+            Dim count As Integer = Math.Min(values.Length, FieldCount)
+            For i As Integer = 0 To count - 1
+                values(i) = GetValue(i)
+            Next
+            Return count
+        End Function
+
+        Default Public Overrides ReadOnly Property Item(ByVal ordinal As Integer) As Object
+            Get
+                Return GetValue(ordinal)
+            End Get
+        End Property
+
+        Default Public Overrides ReadOnly Property Item(ByVal name As String) As Object
+            Get
+                Return GetValue(GetOrdinal(name))
+            End Get
+        End Property
+
+        Public Overrides Function GetSchemaTable() As DataTable
+            Dim schema As DataTable = m_Reader.GetSchemaTable()
+            For Each column As DataRow In schema.Rows
+                column("DataType") = GetFieldType(CInt(column("ColumnOrdinal")))
+            Next
+            Return schema
+        End Function
+
+        Public Overrides Sub Close()
+            m_Reader.Close()
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then m_Reader.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Public Overrides ReadOnly Property Depth() As Integer
+            Get
+                Return m_Reader.Depth
+            End Get
+        End Property
+        Public Overrides ReadOnly Property FieldCount() As Integer
+            Get
+                Return m_Reader.FieldCount
+            End Get
+        End Property
+        Public Overrides ReadOnly Property HasRows() As Boolean
+            Get
+                Return m_Reader.HasRows
+            End Get
+        End Property
+        Public Overrides ReadOnly Property IsClosed() As Boolean
+            Get
+                Return m_Reader.IsClosed
+            End Get
+        End Property
+        Public Overrides ReadOnly Property RecordsAffected() As Integer
+            Get
+                Return m_Reader.RecordsAffected
+            End Get
+        End Property
+
+        Public Overrides Function Read() As Boolean
+            Return m_Reader.Read()
+        End Function
+        Public Overrides Function NextResult() As Boolean
+            Return m_Reader.NextResult()
+        End Function
+        Public Overrides Function GetEnumerator() As IEnumerator
+            Return New DbEnumerator(Me)
+        End Function
+        Public Overrides Function IsDBNull(ByVal ordinal As Integer) As Boolean
+            Return m_Reader.IsDBNull(ordinal)
+        End Function
+        Public Overrides Function GetName(ByVal ordinal As Integer) As String
+            Return m_Reader.GetName(ordinal)
+        End Function
+        Public Overrides Function GetOrdinal(ByVal name As String) As Integer
+            Return m_Reader.GetOrdinal(name)
+        End Function
+        Public Overrides Function GetDataTypeName(ByVal ordinal As Integer) As String
+            Return m_Reader.GetDataTypeName(ordinal)
+        End Function
+        Public Overrides Function GetBoolean(ByVal ordinal As Integer) As Boolean
+            Return m_Reader.GetBoolean(ordinal)
+        End Function
+        Public Overrides Function GetByte(ByVal ordinal As Integer) As Byte
+            Return m_Reader.GetByte(ordinal)
+        End Function
+        Public Overrides Function GetBytes(ByVal ordinal As Integer, ByVal dataOffset As Long, ByVal buffer() As Byte, ByVal bufferOffset As Integer, ByVal length As Integer) As Long
+            Return m_Reader.GetBytes(ordinal, dataOffset, buffer, bufferOffset, length)
+        End Function
+        Public Overrides Function GetChar(ByVal ordinal As Integer) As Char
+            Return m_Reader.GetChar(ordinal)
+        End Function
+        Public Overrides Function GetChars(ByVal ordinal As Integer, ByVal dataOffset As Long, ByVal buffer() As Char, ByVal bufferOffset As Integer, ByVal length As Integer) As Long
+            Return m_Reader.GetChars(ordinal, dataOffset, buffer, bufferOffset, length)
+        End Function
+        Public Overrides Function GetDateTime(ByVal ordinal As Integer) As Date
+            Return m_Reader.GetDateTime(ordinal)
+        End Function
+        Public Overrides Function GetDecimal(ByVal ordinal As Integer) As Decimal
+            Return m_Reader.GetDecimal(ordinal)
+        End Function
+        Public Overrides Function GetDouble(ByVal ordinal As Integer) As Double
+            Return m_Reader.GetDouble(ordinal)
+        End Function
+        Public Overrides Function GetFloat(ByVal ordinal As Integer) As Single
+            Return m_Reader.GetFloat(ordinal)
+        End Function
+        Public Overrides Function GetGuid(ByVal ordinal As Integer) As Guid
+            Return m_Reader.GetGuid(ordinal)
+        End Function
+        Public Overrides Function GetInt16(ByVal ordinal As Integer) As Short
+            Return m_Reader.GetInt16(ordinal)
+        End Function
+        Public Overrides Function GetInt32(ByVal ordinal As Integer) As Integer
+            Return m_Reader.GetInt32(ordinal)
+        End Function
+        Public Overrides Function GetInt64(ByVal ordinal As Integer) As Long
+            Return m_Reader.GetInt64(ordinal)
+        End Function
+        Public Overrides Function GetString(ByVal ordinal As Integer) As String
+            Return m_Reader.GetString(ordinal)
         End Function
     End Class
 
@@ -364,11 +545,18 @@ Namespace Deklarit.Data
         Private ReadOnly s_Identity As New Regex("\w+\s+IDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)\s+PRIMARY\s+KEY", RegexOptions.IgnoreCase)
         Private ReadOnly s_Concat As New Regex("(?<=('|@\w+)\s*)\+|\+(?=\s*['@])")
         Private ReadOnly s_Top As New Regex("\bSELECT\s+TOP\s+(\d+)\s", RegexOptions.IgnoreCase)
+        ' SQL Server's default collation compares text without regard to letter case.
+        Private ReadOnly s_TextType As New Regex("(?<=\s)N?(VAR)?CHAR\s*\(\s*\d+\s*\)|(?<=\s)N?TEXT\b", RegexOptions.IgnoreCase)
+
+        Public Function AsksUpdLock(ByVal sql As String) As Boolean
+            Return Regex.IsMatch(sql, "WITH\s*\(\s*UPDLOCK\s*\)", RegexOptions.IgnoreCase)
+        End Function
 
         Public Function Rewrite(ByVal sql As String) As String
             sql = s_Hints.Replace(sql, "")
             sql = Regex.Replace(sql, "SCOPE_IDENTITY\s*\(\s*\)", "last_insert_rowid()", RegexOptions.IgnoreCase)
             sql = s_Identity.Replace(sql, "INTEGER PRIMARY KEY AUTOINCREMENT")
+            If Regex.IsMatch(sql, "\bCREATE\s+TABLE\b", RegexOptions.IgnoreCase) Then sql = s_TextType.Replace(sql, "$0 COLLATE NOCASE")
             sql = s_Concat.Replace(sql, "||")
             Dim top As Match = s_Top.Match(sql)
             While top.Success

@@ -1,3 +1,4 @@
+Imports Microsoft.Data.Sqlite
 Imports WeldaTra
 
 Public Class StatusTests
@@ -38,5 +39,25 @@ Public Class StatusTests
         ' The readable name from the Tables resource, not the table's own name.
         Assert.Contains("Status", ex.Message)
         Assert.DoesNotContain("xStatus", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub LockedDatabaseFailsPlainReads()
+        TestDatabase.Create()
+        Dim ds As New xStatusDataSet()
+        ds.xStatus.AddxStatusRow("Open")
+        Call New xStatusDataAdapter().Update(ds)
+        Dim provider As New DefaultConfigurationProvider()
+        provider.SetConnectionString(Configuration.ConnectionString & ";Default Timeout=1")
+        Configuration.ConfigurationProvider = provider
+        Using holder As New SqliteConnection(Configuration.ConnectionString)
+            holder.Open()
+            Dim lock As SqliteCommand = holder.CreateCommand()
+            lock.CommandText = "BEGIN EXCLUSIVE"
+            lock.ExecuteNonQuery()
+            ' A plain read raises the lock time-out instead of finding nothing.
+            Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() Call New xStatusDataAdapter().Fill(New xStatusDataSet()))
+            Assert.IsType(Of SqliteException)(If(ex.InnerException, ex))
+        End Using
     End Sub
 End Class

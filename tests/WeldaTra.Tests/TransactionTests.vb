@@ -36,4 +36,17 @@ Public Class TransactionTests
         transaction.Commit()
         Assert.Equal({"First", "Second"}, StatusNames())
     End Sub
+
+    <Fact>
+    Public Sub AdapterOutlivesTheTransactionItJoined()
+        TestDatabase.Create()
+        Dim transaction As Deklarit.Data.IDeklaritTransaction = BusinessFrameworkContext.Instance.GetDeklaritTransaction()
+        Dim adapter As New xStatusDataAdapter()
+        Dim ds As New xStatusDataSet()
+        ds.xStatus.AddxStatusRow("First")
+        adapter.Update(ds)
+        transaction.Rollback()
+        ' The ended transaction is no transaction: the adapter works on a connection of its own.
+        Assert.Equal(0, adapter.GetRecordCount())
+    End Sub
 End Class

@@ -64,6 +64,35 @@ Public Class UsersTests
     End Sub
 
     <Fact>
+    Public Sub EmptyLogDateStaysEmptyWhenSavedAgain()
+        TestDatabase.Create()
+        Dim adapter As New xErrorLoggingDataAdapter()
+        Dim ds As New xErrorLoggingDataSet()
+        Dim row As xErrorLoggingDataSet.xErrorLoggingRow = ds.xErrorLogging.NewxErrorLoggingRow()
+        row.LogDescription = "No date"
+        ds.xErrorLogging.AddxErrorLoggingRow(row)
+        adapter.Update(ds)
+        Dim read As New xErrorLoggingDataSet()
+        adapter.Fill(read)
+        read.xErrorLogging(0).LogUser = "ann"
+        adapter.Update(read)
+        row = read.xErrorLogging.NewxErrorLoggingRow()
+        row.LogDescription = "Dated"
+        row.LogDate = New DateTime(2026, 3, 4)
+        read.xErrorLogging.AddxErrorLoggingRow(row)
+        adapter.Update(read)
+
+        Dim reader As New xErrorLoggingDataReader()
+        Dim rows As IDataReader = reader.Open()
+        Assert.True(rows.Read())
+        Assert.Equal(DBNull.Value, rows("LogDate"))
+        ' A reader gives a DATETIME column as Date.
+        Assert.True(rows.Read())
+        Assert.Equal(Of Object)(New DateTime(2026, 3, 4), rows("LogDate"))
+        reader.Close()
+    End Sub
+
+    <Fact>
     Public Sub PrivilegesRoundTripThroughAdapter()
         TestDatabase.Create()
         Dim adminId As Long = AddPrivilege("Admin", 9)
@@ -128,15 +157,22 @@ Public Class UsersTests
 
         Dim logon As New sLogonDataAdapter()
         Dim found As New sLogonDataSet()
-        logon.Fill(found, "ann", "secret", True)
+        ' Names compare without regard to letter case, as in SQL Server's default collation.
+        logon.Fill(found, "ANN", "secret", True)
         Assert.Equal(9, found.xUsers(0).PrivilegeLevel)
         Assert.Equal("Admin", found.xUsers(0).PrivilegeDescription)
         Dim wrongPassword As New sLogonDataSet()
-        logon.Fill(wrongPassword, "ann", "SECRET", True)
+        logon.Fill(wrongPassword, "ann", "wrong", True)
         Assert.Equal(0, wrongPassword.xUsers.Count)
         Dim inactive As New sLogonDataSet()
         logon.Fill(inactive, "carl", "pw", True)
         Assert.Equal(0, inactive.xUsers.Count)
+        ' A reader gives a BIT column as Boolean, as SQL Server's provider does.
+        Dim usersReader As New vwUsersDataReader()
+        Dim users As IDataReader = usersReader.Open("ann", "", True)
+        Assert.True(users.Read())
+        Assert.Equal(Of Object)(True, users("UserIsActive"))
+        usersReader.Close()
 
         Dim all As New xUsersDataSet()
         adapter.Fill(all)
