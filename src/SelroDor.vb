@@ -269,7 +269,7 @@ Public Class sAttachmentDataAdapter
         Return Me.m_RecordCount
     End Function
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IsAttachmentDataAdapter.Fill, IDataAdapter.Fill
-        Me.sAttachmentSet = CType(dataSet, sAttachmentDataSet)
+        Me.sAttachmentSet = TryCast(dataSet, sAttachmentDataSet)
         If Not (Me.sAttachmentSet Is Nothing) Then
             Return Fill(Me.sAttachmentSet)
         End If
@@ -283,7 +283,7 @@ Public Class sAttachmentDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IsAttachmentDataAdapter.FillPage
-        Me.sAttachmentSet = CType(dataSet, sAttachmentDataSet)
+        Me.sAttachmentSet = TryCast(dataSet, sAttachmentDataSet)
         If Not (Me.sAttachmentSet Is Nothing) Then
             Return FillPage(Me.sAttachmentSet, startRow, maxRows)
         End If

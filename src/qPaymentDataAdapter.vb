@@ -215,7 +215,7 @@ Public Class qPaymentDataAdapter
     ''' will return the qPayment table.</remarks>
     ''' <example></example>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IqPaymentDataAdapter.Fill
-        qPaymentSet = dataSet
+        qPaymentSet = TryCast(dataSet, qPaymentDataSet)
         If (Not (qPaymentSet) Is Nothing) Then
             Return Fill(qPaymentSet)
         End If

@@ -801,9 +801,8 @@ Private sMode36 As StatementType
 
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IqQuoteDataAdapter.Fill
-		' Only a qQuoteDataSet is accepted. CType throws InvalidCastException for any other
-		' DataSet type.
-		qQuoteSet = CType(dataSet, qQuoteDataSet)
+		' Any other DataSet type is filled through a new qQuoteDataSet merged into it.
+		qQuoteSet = TryCast(dataSet, qQuoteDataSet)
 		If Not (qQuoteSet) Is Nothing Then
 			Return Fill(qQuoteSet)
 		Else

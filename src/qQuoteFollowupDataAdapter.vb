@@ -245,7 +245,7 @@ Public Class qQuoteFollowupDataAdapter
 	End Function
 	
 	Public Overridable Function Fill(dataSet As DataSet) As Int32 Implements IDataAdapter.Fill, IqQuoteFollowupDataAdapter.Fill
-		qQuoteFollowupSet = CType(dataSet, qQuoteFollowupDataSet)
+		qQuoteFollowupSet = TryCast(dataSet, qQuoteFollowupDataSet)
 		If qQuoteFollowupSet Is Nothing Then
 			qQuoteFollowupSet = New qQuoteFollowupDataSet()
 			Fill(qQuoteFollowupSet)

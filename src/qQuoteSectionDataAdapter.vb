@@ -206,8 +206,8 @@ Public Class qQuoteSectionDataAdapter
 
     Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IqQuoteSectionDataAdapter.Fill
 
-        ' The DataSet must be a qQuoteSectionDataSet. Any other DataSet type fails this cast.
-        Me.qQuoteSectionSet = CType(dataSet, qQuoteSectionDataSet)
+        ' Any other DataSet type is filled through a new qQuoteSectionDataSet merged into it.
+        Me.qQuoteSectionSet = TryCast(dataSet, qQuoteSectionDataSet)
         If Not Me.qQuoteSectionSet Is Nothing Then
             Return Fill(qQuoteSectionSet)
         Else

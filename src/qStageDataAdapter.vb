@@ -208,7 +208,7 @@ Public Overridable Overloads Function FillByStageID(ByVal dataSet As qStageDataS
 End Function
 
 Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IqStageDataAdapter.Fill
-    qStageSet = CType(dataSet, qStageDataSet)
+    qStageSet = TryCast(dataSet, qStageDataSet)
     If Not qStageSet Is Nothing Then
         Return Fill(qStageSet)
     Else

@@ -356,8 +356,8 @@ Public Class qTradingNamesDataAdapter
     ' Return:
     '********************************
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IqTradingNamesDataAdapter.Fill
-        ' Only a qTradingNamesDataSet passes this cast.
-        qTradingNamesSet = CType(dataSet, qTradingNamesDataSet)
+        ' Any other DataSet type is filled through a new qTradingNamesDataSet merged into it.
+        qTradingNamesSet = TryCast(dataSet, qTradingNamesDataSet)
         If Not (qTradingNamesSet Is Nothing) Then
             Return Fill(qTradingNamesSet)
         Else

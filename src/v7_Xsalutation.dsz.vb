@@ -306,11 +306,11 @@ End Class
     End Function
 
     ''' <summary>
-    ''' Option Strict Off lets the DataSet narrow implicitly to vwSaluteDataSet. Passing a
-    ''' DataSet of another type throws InvalidCastException here.
+    ''' A vwSaluteDataSet is filled directly. A DataSet of another type is filled through a new
+    ''' vwSaluteDataSet merged into it.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IvwSaluteDataAdapter.Fill
-        vwSaluteSet = dataSet
+        vwSaluteSet = TryCast(dataSet, vwSaluteDataSet)
         If Not vwSaluteSet Is Nothing Then
             Return Fill(vwSaluteSet)
         Else
@@ -322,7 +322,7 @@ End Class
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwSaluteDataAdapter.FillPage
-        vwSaluteSet = dataSet
+        vwSaluteSet = TryCast(dataSet, vwSaluteDataSet)
         If Not vwSaluteSet Is Nothing Then
             Return FillPage(vwSaluteSet, startRow, maxRows)
         Else

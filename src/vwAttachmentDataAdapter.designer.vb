@@ -222,7 +222,7 @@ Public Class vwAttachmentDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IvwAttachmentDataAdapter.Fill
-        vwAttachmentSet = CType(dataSet, vwAttachmentDataSet)
+        vwAttachmentSet = TryCast(dataSet, vwAttachmentDataSet)
         If vwAttachmentSet Is Nothing Then
             vwAttachmentSet = New vwAttachmentDataSet
             Fill(vwAttachmentSet)
@@ -234,7 +234,7 @@ Public Class vwAttachmentDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwAttachmentDataAdapter.FillPage
-        vwAttachmentSet = CType(dataSet, vwAttachmentDataSet)
+        vwAttachmentSet = TryCast(dataSet, vwAttachmentDataSet)
         If vwAttachmentSet Is Nothing Then
             vwAttachmentSet = New vwAttachmentDataSet
             FillPage(vwAttachmentSet, startRow, maxRows)

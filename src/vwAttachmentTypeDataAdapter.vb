@@ -235,7 +235,7 @@ Public Class vwAttachmentTypeDataAdapter
 	End Function
 
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IvwAttachmentTypeDataAdapter.Fill
-        vwAttachmentTypeSet = CType(dataSet, vwAttachmentTypeDataSet)
+        vwAttachmentTypeSet = TryCast(dataSet, vwAttachmentTypeDataSet)
         ' set the result Data Set, i.e. the caller Data Set
         If Not (vwAttachmentTypeSet Is Nothing) Then
             Return Me.Fill(vwAttachmentTypeSet)
@@ -248,7 +248,7 @@ Public Class vwAttachmentTypeDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwAttachmentTypeDataAdapter.FillPage
-        vwAttachmentTypeSet = CType(dataSet, vwAttachmentTypeDataSet)
+        vwAttachmentTypeSet = TryCast(dataSet, vwAttachmentTypeDataSet)
         ' set the result Data Set, i.e. the caller Data Set
         If Not (vwAttachmentTypeSet Is Nothing) Then
             Return Me.FillPage(vwAttachmentTypeSet, startRow, maxRows)

@@ -301,7 +301,7 @@ Public Class vwContactsDataAdapter
     End Function
     
     Public Overridable Function Fill(dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IvwContactsDataAdapter.Fill
-        Me.vwContactsSet = CType(dataSet, vwContactsDataSet)
+        Me.vwContactsSet = TryCast(dataSet, vwContactsDataSet)
         If Me.vwContactsSet IsNot Nothing Then
             Return Fill(Me.vwContactsSet)
         Else
@@ -313,7 +313,7 @@ Public Class vwContactsDataAdapter
     End Function
     
     Public Overridable Function FillPage(dataSet As DataSet, startRow As Integer, maxRows As Integer) As Integer Implements IvwContactsDataAdapter.FillPage
-        Me.vwContactsSet = CType(dataSet, vwContactsDataSet)
+        Me.vwContactsSet = TryCast(dataSet, vwContactsDataSet)
         If Me.vwContactsSet IsNot Nothing Then
             Return FillPage(Me.vwContactsSet, startRow, maxRows)
         Else

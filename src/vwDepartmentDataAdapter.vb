@@ -327,8 +327,8 @@ Public Class vwDepartmentDataAdapter
     ''' <remarks></remarks>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IvwDepartmentDataAdapter.Fill
 
-        ' dataSet should in fact be a vwDepartmentDataSet (typed check)
-        vwDepartmentSet = dataSet  ' performs a typecheck
+        ' Any other DataSet is filled through a new vwDepartmentDataSet merged into it
+        vwDepartmentSet = TryCast(dataSet, vwDepartmentDataSet)  ' performs a typecheck
         If Not vwDepartmentSet Is Nothing Then
             Return Me.Fill(vwDepartmentSet)
         End If
@@ -340,8 +340,8 @@ Public Class vwDepartmentDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwDepartmentDataAdapter.FillPage
-        ' dataSet should in fact be a vwDepartmentDataSet (typed check)
-        vwDepartmentSet = dataSet  ' performs a typecheck
+        ' Any other DataSet is filled through a new vwDepartmentDataSet merged into it
+        vwDepartmentSet = TryCast(dataSet, vwDepartmentDataSet)  ' performs a typecheck
         If Not vwDepartmentSet Is Nothing Then
             Return Me.FillPage(vwDepartmentSet, startRow, maxRows)
         End If

@@ -273,7 +273,7 @@ Public Class vwItemByItemCodeDataAdapter
 	End Function
 	Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IvwItemByItemCodeDataAdapter.Fill
 
-		vwItemByItemCodeSet = CType(dataSet, vwItemByItemCodeDataSet)
+		vwItemByItemCodeSet = TryCast(dataSet, vwItemByItemCodeDataSet)
 		If Not vwItemByItemCodeSet Is Nothing Then
 			' Me is a Typed-Fill Method. It be called directly for handling this typed dataset
 			Return Me.Fill(vwItemByItemCodeSet)
@@ -291,7 +291,7 @@ Public Class vwItemByItemCodeDataAdapter
 
 	Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwItemByItemCodeDataAdapter.FillPage
 
-		vwItemByItemCodeSet = CType(dataSet, vwItemByItemCodeDataSet)
+		vwItemByItemCodeSet = TryCast(dataSet, vwItemByItemCodeDataSet)
 		If Not vwItemByItemCodeSet Is Nothing Then
 			' Me is a Typed-Fill Method. It   be called directly for handling this typed dataset
 			Return Me.FillPage(vwItemByItemCodeSet, startRow, maxRows)

@@ -76,8 +76,8 @@ Public Class vwItemTypeDataAdapter
     Private vwItemTypeSet As vwItemTypeDataSet
 
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IvwItemTypeDataAdapter.Fill
-        ' A DataSet that is not a vwItemTypeDataSet makes this cast throw InvalidCastException.
-        Me.vwItemTypeSet = CType(dataSet, vwItemTypeDataSet)
+        ' A DataSet that is not a vwItemTypeDataSet is filled through a new one merged into it.
+        Me.vwItemTypeSet = TryCast(dataSet, vwItemTypeDataSet)
 
         If Not vwItemTypeSet Is Nothing Then
             Return Fill(vwItemTypeSet)
@@ -90,7 +90,7 @@ Public Class vwItemTypeDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwItemTypeDataAdapter.FillPage
-        Me.vwItemTypeSet = CType(dataSet, vwItemTypeDataSet)
+        Me.vwItemTypeSet = TryCast(dataSet, vwItemTypeDataSet)
 
         If Not vwItemTypeSet Is Nothing Then
             Return FillPage(vwItemTypeSet, startRow, maxRows)

@@ -177,7 +177,7 @@ Public Class vwLeadTimeDataAdapter
     ' specifies the SqlDataSet or DataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer _
     Implements System.Data.IDataAdapter.Fill, IvwLeadTimeDataAdapter.Fill
-        vwLeadTimeSet = CType(dataSet, vwLeadTimeDataSet)
+        vwLeadTimeSet = TryCast(dataSet, vwLeadTimeDataSet)
         If Not vwLeadTimeSet Is Nothing Then
             Return (Fill(vwLeadTimeSet))
         End If
@@ -190,7 +190,7 @@ Public Class vwLeadTimeDataAdapter
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, _
     ByVal maxRows As Integer) As Integer Implements IvwLeadTimeDataAdapter.FillPage
-        vwLeadTimeSet = CType(dataSet, vwLeadTimeDataSet)
+        vwLeadTimeSet = TryCast(dataSet, vwLeadTimeDataSet)
         If Not vwLeadTimeSet Is Nothing Then
             Return (FillPage(vwLeadTimeSet, startRow, maxRows))
         End If

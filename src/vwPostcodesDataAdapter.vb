@@ -357,7 +357,7 @@ Public Class vwPostcodesDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer _
      Implements System.Data.IDataAdapter.Fill, IvwPostcodesDataAdapter.Fill
-      vwPostcodesSet = dataSet
+      vwPostcodesSet = TryCast(dataSet, vwPostcodesDataSet)
       If (Not (vwPostcodesSet) Is Nothing) Then
         ' vwPostcodesSet is typed, so this resolves to the typed Fill overload, which reads the
         ' fragment from the stored fill parameters.
@@ -375,7 +375,7 @@ Public Class vwPostcodesDataAdapter
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer _
      Implements IvwPostcodesDataAdapter.FillPage
-      vwPostcodesSet = dataSet
+      vwPostcodesSet = TryCast(dataSet, vwPostcodesDataSet)
       If (Not (vwPostcodesSet) Is Nothing) Then
         Return FillPage(vwPostcodesSet, startRow, maxRows)
       End If

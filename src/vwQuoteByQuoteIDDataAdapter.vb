@@ -812,7 +812,7 @@ Public Class vwQuoteByQuoteIDDataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IvwQuoteByQuoteIDDataAdapter.Fill, IDataAdapter.Fill
 
         'Pass the filled dataset back to the client
-        Me.vwQuoteByQuoteIDSet = CType(dataSet, vwQuoteByQuoteIDDataSet)
+        Me.vwQuoteByQuoteIDSet = TryCast(dataSet, vwQuoteByQuoteIDDataSet)
         If Me.vwQuoteByQuoteIDSet IsNot Nothing Then
 
             Return (Fill(Me.vwQuoteByQuoteIDSet))
@@ -830,7 +830,7 @@ Public Class vwQuoteByQuoteIDDataAdapter
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwQuoteByQuoteIDDataAdapter.FillPage
 
-        Me.vwQuoteByQuoteIDSet = CType(dataSet, vwQuoteByQuoteIDDataSet)
+        Me.vwQuoteByQuoteIDSet = TryCast(dataSet, vwQuoteByQuoteIDDataSet)
         If Not (Me.vwQuoteByQuoteIDSet Is Nothing) Then
 
             Return (Me.FillPage(Me.vwQuoteByQuoteIDSet, startRow, maxRows))

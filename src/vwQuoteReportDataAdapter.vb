@@ -302,7 +302,7 @@ Public Class vwQuoteReportDataAdapter
     ' Definition of Fill method
 
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IvwQuoteReportDataAdapter.Fill
-        vwQuoteReportSet = CType(dataSet, vwQuoteReportDataSet)
+        vwQuoteReportSet = TryCast(dataSet, vwQuoteReportDataSet)
 
         If Not vwQuoteReportSet Is Nothing Then
             Return Fill(vwQuoteReportSet)
@@ -317,7 +317,7 @@ Public Class vwQuoteReportDataAdapter
     ' Definition of FillPage method
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwQuoteReportDataAdapter.FillPage
-        vwQuoteReportSet = CType(dataSet, vwQuoteReportDataSet)
+        vwQuoteReportSet = TryCast(dataSet, vwQuoteReportDataSet)
 
         If Not vwQuoteReportSet Is Nothing Then
             Return FillPage(vwQuoteReportSet, startRow, maxRows)

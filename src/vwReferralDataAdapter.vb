@@ -349,7 +349,7 @@ Public Class vwReferralDataAdapter
     Public Function Fill(ByVal dataSet As System.Data.DataSet) As Integer _
         Implements System.Data.IDataAdapter.Fill, IvwReferralDataAdapter.Fill
 
-        vwReferralSet = CType(dataSet, vwReferralDataSet)
+        vwReferralSet = TryCast(dataSet, vwReferralDataSet)
 
         If Not vwReferralSet Is Nothing Then
             Return Me.Fill(vwReferralSet)
@@ -365,7 +365,7 @@ Public Class vwReferralDataAdapter
     Public Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, _
         ByVal maxRows As Integer) As Integer _
         Implements IvwReferralDataAdapter.FillPage
-        vwReferralSet = CType(dataSet, vwReferralDataSet)
+        vwReferralSet = TryCast(dataSet, vwReferralDataSet)
 
         If Not vwReferralSet Is Nothing Then
             Return Me.FillPage(vwReferralSet, startRow, maxRows)

@@ -339,7 +339,7 @@ Public Class vwStageDataAdapter
 		'
 		' Add new records in the dataset.
 		'
-		Me.vwStageSet = CType(dataSet, vwStageDataSet)
+		Me.vwStageSet = TryCast(dataSet, vwStageDataSet)
 		If Not (Me.vwStageSet Is Nothing) Then
 			' A typed dataset is passed on to the typed overload, which reuses the stored
 			' search text.
@@ -359,7 +359,7 @@ Public Class vwStageDataAdapter
 		'
 		' Add new records in the dataset.
 		'
-		Me.vwStageSet = CType(dataSet, vwStageDataSet)
+		Me.vwStageSet = TryCast(dataSet, vwStageDataSet)
 		If Not (Me.vwStageSet Is Nothing) Then
 			Return FillPage(Me.vwStageSet, startRow, maxRows)
 		End If

@@ -196,11 +196,11 @@ Public Class vwStatusDataAdapter
     End Function
 
     ''' <summary>
-    ''' The dataset must be a vwStatusDataSet; any other DataSet type makes DirectCast throw
-    ''' InvalidCastException.
+    ''' A vwStatusDataSet is filled directly; any other DataSet type is filled through a new
+    ''' vwStatusDataSet merged into it.
     ''' </summary>
     Public Overridable Overloads Function Fill ( ByVal dataSet As DataSet ) As Integer Implements System.Data.IDataAdapter.Fill, IvwStatusDataAdapter.Fill
-        Me.vwStatusSet = DirectCast ( dataSet, vwStatusDataSet )
+        Me.vwStatusSet = TryCast ( dataSet, vwStatusDataSet )
         If Me.vwStatusSet IsNot Nothing Then
             Return Fill ( Me.vwStatusSet )
         Else
@@ -212,7 +212,7 @@ Public Class vwStatusDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage ( ByVal dataSet As DataSet, ByVal startRow As Int32, ByVal maxRows As Int32 ) As Integer Implements IvwStatusDataAdapter.FillPage
-        Me.vwStatusSet = DirectCast ( dataSet, vwStatusDataSet )
+        Me.vwStatusSet = TryCast ( dataSet, vwStatusDataSet )
         If Me.vwStatusSet IsNot Nothing Then
             Return FillPage ( Me.vwStatusSet, startRow, maxRows )
         Else

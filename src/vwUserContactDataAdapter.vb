@@ -203,9 +203,9 @@ Public Class vwUserContactDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IvwUserContactDataAdapter.Fill
-        ' CType throws InvalidCastException for a DataSet of any other type rather than
-        ' returning Nothing.
-        vwUserContactSet = CType(dataSet, vwUserContactDataSet)
+        ' TryCast returns Nothing for a DataSet of any other type, which is then filled through
+        ' a new vwUserContactDataSet merged into it.
+        vwUserContactSet = TryCast(dataSet, vwUserContactDataSet)
 
         If Not vwUserContactSet Is Nothing Then
             ' vwUserContactSet is typed as vwUserContactDataSet, so this call binds to the
@@ -223,7 +223,7 @@ Public Class vwUserContactDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwUserContactDataAdapter.FillPage
-        vwUserContactSet = CType(dataSet, vwUserContactDataSet)
+        vwUserContactSet = TryCast(dataSet, vwUserContactDataSet)
 
         If Not vwUserContactSet Is Nothing Then
             Return Me.FillPage(vwUserContactSet, startRow, maxRows)

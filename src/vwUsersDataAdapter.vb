@@ -326,8 +326,8 @@ Implements IDataAdapter, IvwUsersDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements IvwUsersDataAdapter.Fill, System.Data.IDataAdapter.Fill
-        ' dataSet must be a vwUsersDataSet, because the cast fails for any other DataSet type.
-        vwUsersSet = CType(dataSet, vwUsersDataSet)
+        ' Any other DataSet type is filled through a new vwUsersDataSet merged into it.
+        vwUsersSet = TryCast(dataSet, vwUsersDataSet)
         If Not vwUsersSet Is Nothing Then
             Return Fill(vwUsersSet)
         Else
@@ -339,7 +339,7 @@ Implements IDataAdapter, IvwUsersDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwUsersDataAdapter.FillPage
-        vwUsersSet = CType(dataSet, vwUsersDataSet)
+        vwUsersSet = TryCast(dataSet, vwUsersDataSet)
         If Not vwUsersSet Is Nothing Then
             Return FillPage(vwUsersSet, startRow, maxRows)
         Else

@@ -230,7 +230,7 @@ Public Class xAddressTypesDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements IxAddressTypesDataAdapter.Fill, IDataAdapter.Fill
 
-        xAddressTypesSet = DirectCast(dataSet, xAddressTypesDataSet)
+        xAddressTypesSet = TryCast(dataSet, xAddressTypesDataSet)
         If Not xAddressTypesSet Is Nothing Then
             Return Fill(xAddressTypesSet)
         Else

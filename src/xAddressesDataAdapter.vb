@@ -839,10 +839,10 @@ Public Class xAddressesDataAdapter
     End Function
 
     ''' <summary>
-    ''' A DataSet of any other type fails in CType with an InvalidCastException.
+    ''' A DataSet of any other type is filled through a new xAddressesDataSet merged into it.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Int32 Implements IxAddressesDataAdapter.Fill, System.Data.IDataAdapter.Fill
-        xAddressesSet = CType(dataSet, xAddressesDataSet)
+        xAddressesSet = TryCast(dataSet, xAddressesDataSet)
         If Not xAddressesSet Is Nothing Then
             Return Fill(xAddressesSet)
         Else

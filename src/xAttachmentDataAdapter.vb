@@ -261,11 +261,11 @@ Public Class xAttachmentDataAdapter
 
 
 	''' <summary>
-	''' A non-null argument is treated as an xAttachmentDataSet and filled directly. The Merge path
-	''' only runs when that conversion yields Nothing.
+	''' An xAttachmentDataSet is filled directly. Any other DataSet is filled through a new
+	''' xAttachmentDataSet merged into it.
 	''' </summary>
 	Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IxAttachmentDataAdapter.Fill
-		xAttachmentSet = dataSet
+		xAttachmentSet = TryCast(dataSet, xAttachmentDataSet)
 		If Not xAttachmentSet Is Nothing Then
 			Return Fill(xAttachmentSet)
 		End If

@@ -193,9 +193,9 @@ Public Class xAttachmentTypeDataAdapter
         Return True
     End Function
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IxAttachmentTypeDataAdapter.Fill
-        ' The assignment converts dataSet to the typed set, so the typed Fill overload is the one
-        ' called.
-        xAttachmentTypeSet = dataSet
+        ' xAttachmentTypeSet is typed, so the typed Fill overload is the one called; any other
+        ' DataSet gives Nothing and is filled through a new typed set merged into it.
+        xAttachmentTypeSet = TryCast(dataSet, xAttachmentTypeDataSet)
         If Not (xAttachmentTypeSet Is Nothing) Then
             Return Fill(xAttachmentTypeSet)
         Else

@@ -200,7 +200,7 @@ Public Class xCompanyTypesDataAdapter
   End Function
 
   Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IxCompanyTypesDataAdapter.Fill
-    xCompanyTypesSet = DirectCast(dataSet, xCompanyTypesDataSet)
+    xCompanyTypesSet = TryCast(dataSet, xCompanyTypesDataSet)
 
     If Not xCompanyTypesSet Is Nothing Then
       Return Fill(xCompanyTypesSet)

@@ -149,7 +149,7 @@ Public Class xConfigurationsDataAdapter
         Return True
     End Function
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements IDataAdapter.Fill, IxConfigurationsDataAdapter.Fill
-        Me.xConfigurationsSet = CType(dataSet, xConfigurationsDataSet)
+        Me.xConfigurationsSet = TryCast(dataSet, xConfigurationsDataSet)
         If Not Me.xConfigurationsSet Is Nothing Then
             Return Me.Fill(Me.xConfigurationsSet)
         End If

@@ -171,7 +171,7 @@ Public Class xCountriesDataAdapter
 
 
 	Public Overridable Overloads Function Fill(dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IxCountriesDataAdapter.Fill
-		xCountriesSet = dataSet
+		xCountriesSet = TryCast(dataSet, xCountriesDataSet)
 		If Not xCountriesSet Is Nothing Then
 			Return Fill(xCountriesSet)
 		End If

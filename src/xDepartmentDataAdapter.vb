@@ -306,7 +306,7 @@ Public Class xDepartmentDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As DataSet ) as Integer  Implements IDataAdapter.Fill, IxDepartmentDataAdapter.Fill
         
-        xDepartmentSet = CType(dataSet, xDepartmentDataSet)
+        xDepartmentSet = TryCast(dataSet, xDepartmentDataSet)
         If Not xDepartmentSet Is Nothing Then
             Return Fill(xDepartmentSet)
         Else

@@ -178,8 +178,8 @@ Public Class xLicenseServerDataAdapter
   End Function
 
   Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements IDataAdapter.Fill, IxLicenseServerDataAdapter.Fill
-    ' A DataSet of any other type makes CType throw InvalidCastException.
-    xLicenseServerSet = CType(dataSet,xLicenseServerDataSet)
+    ' A DataSet of any other type is filled through a new xLicenseServerDataSet merged into it.
+    xLicenseServerSet = TryCast(dataSet,xLicenseServerDataSet)
     If xLicenseServerSet Is Nothing Then
       xLicenseServerSet = New xLicenseServerDataSet
       Fill(xLicenseServerSet)

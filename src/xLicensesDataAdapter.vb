@@ -168,7 +168,7 @@ Public Class xLicensesDataAdapter
    End Function
 
    Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IxLicensesDataAdapter.Fill
-      xLicensesSet = CType(dataSet, xLicensesDataSet)
+      xLicensesSet = TryCast(dataSet, xLicensesDataSet)
 
       If Not xLicensesSet Is Nothing Then
          Return Fill(xLicensesSet)

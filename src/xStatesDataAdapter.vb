@@ -182,7 +182,7 @@ Public Class xStatesDataAdapter
 
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IxStatesDataAdapter.Fill
 
-        xStatesSet = CType(dataSet, xStatesDataSet)
+        xStatesSet = TryCast(dataSet, xStatesDataSet)
 
         If (Not (xStatesSet) Is Nothing) Then
             Return Fill(xStatesSet)
