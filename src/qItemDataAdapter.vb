@@ -695,14 +695,14 @@ Public Class qItemDataAdapter
             Me.rowqItem.Item("ItemID") = dsDefault.Db.GetInt64(dataReader, 0)
             Me.rowqItem.Item("ItemCode") = dsDefault.Db.GetString(dataReader, 1)
             Me.rowqItem.Item("ItemDescription") = dsDefault.Db.GetString(dataReader, 2)
-            Me.rowqItem.Item("ItemPrice") = dsDefault.Db.GetDecimal(dataReader, 3)
+            Me.rowqItem.Item("ItemPrice") = GetNullableDecimal(dataReader, 3)
             Me.rowqItem.Item("ItemNote") = dsDefault.Db.GetString(dataReader, 4)
             Me.rowqItem.Item("ItemIsActive") = dsDefault.Db.GetBoolean(dataReader, 5)
             Me.rowqItem.Item("ItemIsTaxable") = dsDefault.Db.GetBoolean(dataReader, 6)
             Me.rowqItem.Item("CompanyID") = dsDefault.Db.GetInt64(dataReader, 7)
             Me.rowqItem.Item("WarrantyID") = dsDefault.Db.GetInt64(dataReader, 8)
             Me.rowqItem.Item("LeadTimeID") = dsDefault.Db.GetInt64(dataReader, 9)
-            Me.rowqItem.Item("ItemTypeID") = dsDefault.Db.GetInt64(dataReader, 10)
+            Me.rowqItem.Item("ItemTypeID") = GetNullableInt64(dataReader, 10)
             Me.sMode28 = Me.Gx_mode
             Me.Gx_mode = StatementType.Select
             Me.Gx_mode = Me.sMode28
@@ -711,6 +711,22 @@ Public Class qItemDataAdapter
         End If
         dataReader.Close()
     End Sub
+
+    ''' <summary>A nullable column as the row holds it: DBNull where the database holds NULL.</summary>
+    Private Function GetNullableDecimal(ByVal dataReader As IDataReader, ByVal i As Integer) As Object
+        Dim isNull As Boolean
+        Dim value As Decimal = dsDefault.Db.GetDecimal(dataReader, i, isNull)
+        If isNull Then Return DBNull.Value
+        Return value
+    End Function
+
+    ''' <summary>A nullable column as the row holds it: DBNull where the database holds NULL.</summary>
+    Private Function GetNullableInt64(ByVal dataReader As IDataReader, ByVal i As Integer) As Object
+        Dim isNull As Boolean
+        Dim value As Long = dsDefault.Db.GetInt64(dataReader, i, isNull)
+        If isNull Then Return DBNull.Value
+        Return value
+    End Function
 
     Private Sub CheckOptimisticConcurrencyQitem()
         If Me.Gx_mode <> StatementType.Insert Then
@@ -739,7 +755,7 @@ Public Class qItemDataAdapter
             If Not cmdLock.HasMoreRows OrElse _
               (Not (StringUtil.ObjectStringEquals(Me.m__ItemCodeOriginal, dsDefault.Db.GetString(dataReader, 1))) OrElse _
               Not (StringUtil.ObjectStringEquals(Me.m__ItemDescriptionOriginal, dsDefault.Db.GetString(dataReader, 2))) OrElse _
-              Not (Me.m__ItemPriceOriginal.Equals(dsDefault.Db.GetDecimal(dataReader, 3))) OrElse _
+              Not (Me.m__ItemPriceOriginal.Equals(GetNullableDecimal(dataReader, 3))) OrElse _
               Not (StringUtil.ObjectStringEquals(Me.m__ItemNoteOriginal, dsDefault.Db.GetString(dataReader, 4))) OrElse _
               Not (Me.m__ItemIsActiveOriginal.Equals(dsDefault.Db.GetBoolean(dataReader, 5)))) Then
                 Me._Condition = True
@@ -750,7 +766,7 @@ Public Class qItemDataAdapter
               Not (Me.m__CompanyIDOriginal.Equals(dsDefault.Db.GetInt64(dataReader, 7))) OrElse _
               Not (Me.m__WarrantyIDOriginal.Equals(dsDefault.Db.GetInt64(dataReader, 8))) OrElse _
               Not (Me.m__LeadTimeIDOriginal.Equals(dsDefault.Db.GetInt64(dataReader, 9))) OrElse _
-              Not (Me.m__ItemTypeIDOriginal.Equals(dsDefault.Db.GetInt64(dataReader, 10)))) Then
+              Not (Me.m__ItemTypeIDOriginal.Equals(GetNullableInt64(dataReader, 10)))) Then
                 Me._Condition = True
             End If
 
@@ -1103,14 +1119,14 @@ Public Class qItemDataAdapter
             Me.rowqItem.Item("ItemID") = dsDefault.Db.GetInt64(qItemSelect8, 0)
             Me.rowqItem.Item("ItemCode") = dsDefault.Db.GetString(qItemSelect8, 1)
             Me.rowqItem.Item("ItemDescription") = dsDefault.Db.GetString(qItemSelect8, 2)
-            Me.rowqItem.Item("ItemPrice") = dsDefault.Db.GetDecimal(qItemSelect8, 3)
+            Me.rowqItem.Item("ItemPrice") = GetNullableDecimal(qItemSelect8, 3)
             Me.rowqItem.Item("ItemNote") = dsDefault.Db.GetString(qItemSelect8, 4)
             Me.rowqItem.Item("ItemIsActive") = dsDefault.Db.GetBoolean(qItemSelect8, 5)
             Me.rowqItem.Item("ItemIsTaxable") = dsDefault.Db.GetBoolean(qItemSelect8, 6)
             Me.rowqItem.Item("CompanyID") = dsDefault.Db.GetInt64(qItemSelect8, 7)
             Me.rowqItem.Item("WarrantyID") = dsDefault.Db.GetInt64(qItemSelect8, 8)
             Me.rowqItem.Item("LeadTimeID") = dsDefault.Db.GetInt64(qItemSelect8, 9)
-            Me.rowqItem.Item("ItemTypeID") = dsDefault.Db.GetInt64(qItemSelect8, 10)
+            Me.rowqItem.Item("ItemTypeID") = GetNullableInt64(qItemSelect8, 10)
         End If
 
     End Sub

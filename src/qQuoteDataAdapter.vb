@@ -1249,8 +1249,8 @@ Private sMode36 As StatementType
             rowqQuote.Item("QuoteColourLetterHead") = dsDefault.Db.GetBoolean(qQuoteSelect24, 8)
             rowqQuote.Item("QuotePrintTermsConditions") = dsDefault.Db.GetBoolean(qQuoteSelect24, 9)
             rowqQuote.Item("QuoteIsVerbal") = dsDefault.Db.GetBoolean(qQuoteSelect24, 10)
-            rowqQuote.Item("QuoteGST") = dsDefault.Db.GetDecimal(qQuoteSelect24, 11)
-            rowqQuote.Item("QuoteFreight") = dsDefault.Db.GetDecimal(qQuoteSelect24, 12)
+            rowqQuote.Item("QuoteGST") = GetNullableDecimal(qQuoteSelect24, 11)
+            rowqQuote.Item("QuoteFreight") = GetNullableDecimal(qQuoteSelect24, 12)
             rowqQuote.Item("QuoteProfIndemnity") = dsDefault.Db.GetString(qQuoteSelect24, 13)
             rowqQuote.Item("QuoteCurrencyVariation") = dsDefault.Db.GetString(qQuoteSelect24, 14)
             rowqQuote.Item("QuoteLostTo") = dsDefault.Db.GetString(qQuoteSelect24, 15)
@@ -1278,6 +1278,14 @@ Private sMode36 As StatementType
 
     End Sub 'GetByPrimaryKey
 
+
+    ''' <summary>A nullable column as the row holds it: DBNull where the database holds NULL.</summary>
+    Private Function GetNullableDecimal(ByVal dataReader As IDataReader, ByVal i As Integer) As Object
+        Dim isNull As Boolean
+        Dim value As Decimal = dsDefault.Db.GetDecimal(dataReader, i, isNull)
+        If isNull Then Return DBNull.Value
+        Return value
+    End Function
 
     Private Sub CheckOptimisticConcurrencyQquote()
         Dim cmqQuoteSelect26 As ReadWriteCommand
@@ -1362,10 +1370,10 @@ CondEvalEndIfLblqQuote0:
 			End If
 			If (Not _Condition) Then
 				' Decimal.Equals compares by value, so a snapshot of 10.5 matches a stored 10.50.
-				If Not (m__QuoteGSTOriginal.Equals(dsDefault.Db.GetDecimal(qQuoteSelect26, 11)))   Then
+				If Not (m__QuoteGSTOriginal.Equals(GetNullableDecimal(qQuoteSelect26, 11)))   Then
 					GoTo CondEvalLblqQuote1
 				End If
-				If Not (m__QuoteFreightOriginal.Equals(dsDefault.Db.GetDecimal(qQuoteSelect26, 12)))   Then
+				If Not (m__QuoteFreightOriginal.Equals(GetNullableDecimal(qQuoteSelect26, 12)))   Then
 					GoTo CondEvalLblqQuote1
 				End If
 				If Not (StringUtil.ObjectStringEquals(m__QuoteProfIndemnityOriginal,  dsDefault.Db.GetString(qQuoteSelect26, 13)))   Then
@@ -2058,8 +2066,8 @@ CondEvalEndIfLblqQuote3:
 			rowqQuote.Item("QuoteColourLetterHead") = dsDefault.Db.GetBoolean(qQuoteSelect11, 8)
 			rowqQuote.Item("QuotePrintTermsConditions") = dsDefault.Db.GetBoolean(qQuoteSelect11, 9)
 			rowqQuote.Item("QuoteIsVerbal") = dsDefault.Db.GetBoolean(qQuoteSelect11, 10)
-			rowqQuote.Item("QuoteGST") = dsDefault.Db.GetDecimal(qQuoteSelect11, 11)
-			rowqQuote.Item("QuoteFreight") = dsDefault.Db.GetDecimal(qQuoteSelect11, 12)
+			rowqQuote.Item("QuoteGST") = GetNullableDecimal(qQuoteSelect11, 11)
+			rowqQuote.Item("QuoteFreight") = GetNullableDecimal(qQuoteSelect11, 12)
 			rowqQuote.Item("QuoteProfIndemnity") = dsDefault.Db.GetString(qQuoteSelect11, 13)
 			rowqQuote.Item("QuoteCurrencyVariation") = dsDefault.Db.GetString(qQuoteSelect11, 14)
 			rowqQuote.Item("QuoteLostTo") = dsDefault.Db.GetString(qQuoteSelect11, 15)

@@ -842,9 +842,9 @@ Implements IDataAdapter
       rowqQuoteItem.Item("QuoteItemPrice") = dsDefault.Db.GetDecimal(dtr39, 2)
       rowqQuoteItem.Item("QuoteItemQty") = dsDefault.Db.GetInt32(dtr39, 3)
       rowqQuoteItem.Item("ItemID") = dsDefault.Db.GetInt64(dtr39, 4)
-      rowqQuoteItem.Item("QuoteSectionID") = dsDefault.Db.GetInt64(dtr39, 5)
+      rowqQuoteItem.Item("QuoteSectionID") = GetNullableInt64(dtr39, 5)
       rowqQuoteItem.Item("QuoteID") = dsDefault.Db.GetInt64(dtr39, 6)
-      rowqQuoteItem.Item("qLeadLeadTimeID") = dsDefault.Db.GetInt64(dtr39, 7)
+      rowqQuoteItem.Item("qLeadLeadTimeID") = GetNullableInt64(dtr39, 7)
       ' The mode is saved and switched to Select while the lookup runs, then restored for the
       ' caller.
       sMode39 = Gx_mode
@@ -856,6 +856,14 @@ Implements IDataAdapter
     End If
     dtr39.Close()
   End Sub
+
+  ''' <summary>A nullable column as the row holds it: DBNull where the database holds NULL.</summary>
+  Private Function GetNullableInt64(ByVal dataReader As IDataReader, ByVal i As Integer) As Object
+    Dim isNull As Boolean
+    Dim value As Long = dsDefault.Db.GetInt64(dataReader, i, isNull)
+    If isNull Then Return DBNull.Value
+    Return value
+  End Function
 
   ''' <summary>
   ''' Optimistic concurrency check, run only when Gx_mode is not Insert. It re-reads the stored
@@ -889,12 +897,12 @@ Implements IDataAdapter
          Not m__QuoteItemPriceOriginal.Equals(dsDefault.Db.GetDecimal(dr39, 2)) OrElse _
          Not m__QuoteItemQtyOriginal.Equals(dsDefault.Db.GetInt32(dr39, 3)) OrElse _
          Not m__ItemIDOriginal.Equals(dsDefault.Db.GetInt64(dr39, 4)) OrElse _
-         Not m__QuoteSectionIDOriginal.Equals(dsDefault.Db.GetInt64(dr39, 5)) Then
+         Not m__QuoteSectionIDOriginal.Equals(GetNullableInt64(dr39, 5)) Then
         _Condition = True
       End If
       If _Condition OrElse _
          Not m__QuoteIDOriginal.Equals(dsDefault.Db.GetInt64(dr39, 6)) OrElse _
-         Not m__qLeadLeadTimeIDOriginal.Equals(dsDefault.Db.GetInt64(dr39, 7)) Then
+         Not m__qLeadLeadTimeIDOriginal.Equals(GetNullableInt64(dr39, 7)) Then
         dr39.Close()
         Throw New qQuoteItemDataChangedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("waschg"), resourceManagerTables.GetString("qQuoteItem")))
       End If
@@ -1258,9 +1266,9 @@ Implements IDataAdapter
       rowqQuoteItem.Item("QuoteItemQty") = dsDefault.Db.GetInt32(qQuoteItemSelect8, 3)
       rowqQuoteItem.Item("qLeadLeadTimeDescription") = dsDefault.Db.GetString(qQuoteItemSelect8, 4)
       rowqQuoteItem.Item("ItemID") = dsDefault.Db.GetInt64(qQuoteItemSelect8, 5)
-      rowqQuoteItem.Item("QuoteSectionID") = dsDefault.Db.GetInt64(qQuoteItemSelect8, 6)
+      rowqQuoteItem.Item("QuoteSectionID") = GetNullableInt64(qQuoteItemSelect8, 6)
       rowqQuoteItem.Item("QuoteID") = dsDefault.Db.GetInt64(qQuoteItemSelect8, 7)
-      rowqQuoteItem.Item("qLeadLeadTimeID") = dsDefault.Db.GetInt64(qQuoteItemSelect8, 8)
+      rowqQuoteItem.Item("qLeadLeadTimeID") = GetNullableInt64(qQuoteItemSelect8, 8)
       rowqQuoteItem.Item("qLeadLeadTimeDescription") = dsDefault.Db.GetString(qQuoteItemSelect8, 4)
     End If
   End Sub

@@ -416,7 +416,7 @@ Public Class qQuoteSectionDataAdapter
 
             rowqQuoteSection("QuoteSectionCode") = Me.dsDefault.Db.GetString(qQuoteSectionSelect2, 1)
             rowqQuoteSection("QuoteSectionDesc") = Me.dsDefault.Db.GetString(qQuoteSectionSelect2, 2)
-            rowqQuoteSection("QuoteSectionSubTotal") = Me.dsDefault.Db.GetDecimal(qQuoteSectionSelect2, 3)
+            rowqQuoteSection("QuoteSectionSubTotal") = GetNullableDecimal(qQuoteSectionSelect2, 3)
 
             ' Gx_mode is restored right away, so this pair leaves the mode unchanged.
             Me.sMode52 = Me.Gx_mode
@@ -430,6 +430,14 @@ Public Class qQuoteSectionDataAdapter
         qQuoteSectionSelect2.Close()
 
     End Sub
+
+    ''' <summary>A nullable column as the row holds it: DBNull where the database holds NULL.</summary>
+    Private Function GetNullableDecimal(ByVal dataReader As IDataReader, ByVal i As Integer) As Object
+        Dim isNull As Boolean
+        Dim value As Decimal = Me.dsDefault.Db.GetDecimal(dataReader, i, isNull)
+        If isNull Then Return DBNull.Value
+        Return value
+    End Function
 
     Private Sub CheckOptimisticConcurrencyQquotesection()
 
@@ -463,7 +471,7 @@ Public Class qQuoteSectionDataAdapter
             ' and the values now stored, raises DataChangedException. Together with the UPDLOCK
             ' read this makes the check and the following write act as one step inside the
             ' transaction.
-            If (Not cmqQuoteSectionSelect3.HasMoreRows) OrElse Not (StringUtil.ObjectStringEquals(Me.m__QuoteSectionCodeOriginal, Me.dsDefault.Db.GetString(qQuoteSectionSelect3, 1)) AndAlso StringUtil.ObjectStringEquals(Me.m__QuoteSectionDescOriginal, Me.dsDefault.Db.GetString(qQuoteSectionSelect3, 2)) AndAlso Me.m__QuoteSectionSubTotalOriginal.Equals(Me.dsDefault.Db.GetDecimal(qQuoteSectionSelect3, 3))) Then
+            If (Not cmqQuoteSectionSelect3.HasMoreRows) OrElse Not (StringUtil.ObjectStringEquals(Me.m__QuoteSectionCodeOriginal, Me.dsDefault.Db.GetString(qQuoteSectionSelect3, 1)) AndAlso StringUtil.ObjectStringEquals(Me.m__QuoteSectionDescOriginal, Me.dsDefault.Db.GetString(qQuoteSectionSelect3, 2)) AndAlso Me.m__QuoteSectionSubTotalOriginal.Equals(GetNullableDecimal(qQuoteSectionSelect3, 3))) Then
                 qQuoteSectionSelect3.Close()
                 Throw New qQuoteSectionDataChangedException(String.Format(CultureInfo.InvariantCulture, ResourceManager.GetString("waschg"), ResourceManagerTables.GetString("qQuoteSection")))
             End If
@@ -701,7 +709,7 @@ Public Class qQuoteSectionDataAdapter
 
             rowqQuoteSection("QuoteSectionCode") = Me.dsDefault.Db.GetString(qQuoteSectionSelect4, 1)
             rowqQuoteSection("QuoteSectionDesc") = Me.dsDefault.Db.GetString(qQuoteSectionSelect4, 2)
-            rowqQuoteSection("QuoteSectionSubTotal") = Me.dsDefault.Db.GetDecimal(qQuoteSectionSelect4, 3)
+            rowqQuoteSection("QuoteSectionSubTotal") = GetNullableDecimal(qQuoteSectionSelect4, 3)
 
         End If
 

@@ -85,7 +85,7 @@ Public Class QuoteItemsTests
         Dim page As New qQuoteSectionDataSet()
         adapter.FillPage(page, 1, 1)
         Assert.Equal("B", page.qQuoteSection(0).QuoteSectionCode)
-        Assert.Equal(0D, page.qQuoteSection(0).QuoteSectionSubTotal)
+        Assert.True(page.qQuoteSection(0).IsNull("QuoteSectionSubTotal"))
         Assert.Equal(2, adapter.GetRecordCount())
         Using reader As New qQuoteSectionDataReader()
             Assert.Equal({"A"}, Column(reader.OpenByQuoteSectionID(id), "QuoteSectionCode"))
@@ -157,9 +157,8 @@ Public Class QuoteItemsTests
         Dim row As qQuoteItemDataSet.qQuoteItemRow = one.qQuoteItem(0)
         Assert.Equal("Loose bolt", row.QuoteItemDescription)
         Assert.Equal(2.5D, row.QuoteItemPrice)
-        ' The adapter reads a NULL section or lead time back as 0, its "none" value.
-        Assert.Equal(0L, row.QuoteSectionID)
-        Assert.Equal(0L, row.qLeadLeadTimeID)
+        Assert.True(row.IsNull("QuoteSectionID"))
+        Assert.True(row.IsNull("qLeadLeadTimeID"))
         Dim bySection As New qQuoteItemDataSet()
         adapter.FillByQuoteSectionID(bySection, section)
         Assert.Equal(inSection, bySection.qQuoteItem(0).QuoteItemID)
@@ -175,7 +174,6 @@ Public Class QuoteItemsTests
             Assert.Equal({"Loose bolt", "Beam"}, Column(reader.OpenByQuoteID(1L), "QuoteItemDescription"))
         End Using
 
-        ' Updated through the item that has a section: written back, a 0 section breaks its foreign key.
         Dim beam As qQuoteItemDataSet.qQuoteItemRow = bySection.qQuoteItem(0)
         beam.QuoteItemQty = 5
         beam.qLeadLeadTimeID = 1L
@@ -188,6 +186,49 @@ Public Class QuoteItemsTests
         all.qQuoteItem(0).Delete()
         adapter.Update(all)
         Assert.Equal(1, adapter.GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub NullNumbersStayNullThroughFillEditAndUpdate()
+        TestDatabase.Create()
+        SeedQuoteAndItem()
+        TestDatabase.Execute("UPDATE [qQuote] SET [QuoteFreight] = NULL")
+        AddSection("B", "Install", DBNull.Value)
+        AddItem("Loose bolt", 2.5D, 4, DBNull.Value, DBNull.Value)
+        Dim quotes As New qQuoteDataSet()
+        Call New qQuoteDataAdapter().Fill(quotes)
+        Dim sections As New qQuoteSectionDataSet()
+        Call New qQuoteSectionDataAdapter().Fill(sections)
+        Dim items As New qItemDataSet()
+        Call New qItemDataAdapter().Fill(items)
+        Dim quoteItems As New qQuoteItemDataSet()
+        Call New qQuoteItemDataAdapter().Fill(quoteItems)
+        ' Saved twice from the same DataSets: the NULL read back matches the NULL stored.
+        For Each text As String In New String() {"first", "second"}
+            quotes.qQuote(0).QuoteMessage = text
+            Call New qQuoteDataAdapter().Update(quotes)
+            sections.qQuoteSection(0).QuoteSectionDesc = text
+            Call New qQuoteSectionDataAdapter().Update(sections)
+            items.qItem(0).ItemDescription = text
+            Call New qItemDataAdapter().Update(items)
+            quoteItems.qQuoteItem(0).QuoteItemDescription = text
+            Call New qQuoteItemDataAdapter().Update(quoteItems)
+        Next
+
+        quotes = New qQuoteDataSet()
+        Call New qQuoteDataAdapter().Fill(quotes)
+        Assert.Equal("second", quotes.qQuote(0).QuoteMessage)
+        Assert.True(quotes.qQuote(0).IsNull("QuoteGST") AndAlso quotes.qQuote(0).IsNull("QuoteFreight"))
+        sections = New qQuoteSectionDataSet()
+        Call New qQuoteSectionDataAdapter().Fill(sections)
+        Assert.True(sections.qQuoteSection(0).IsNull("QuoteSectionSubTotal"))
+        items = New qItemDataSet()
+        Call New qItemDataAdapter().Fill(items)
+        Assert.True(items.qItem(0).IsNull("ItemPrice") AndAlso items.qItem(0).IsNull("ItemTypeID"))
+        quoteItems = New qQuoteItemDataSet()
+        Call New qQuoteItemDataAdapter().Fill(quoteItems)
+        Assert.Equal("second", quoteItems.qQuoteItem(0).QuoteItemDescription)
+        Assert.True(quoteItems.qQuoteItem(0).IsNull("QuoteSectionID") AndAlso quoteItems.qQuoteItem(0).IsNull("qLeadLeadTimeID"))
     End Sub
 
     <Fact>
