@@ -125,11 +125,13 @@ Namespace Deklarit.Data
         Private ReadOnly m_ConnectionString As String
         Private ReadOnly m_Opened As New List(Of ReadWriteConnection)
         Private ReadOnly m_Db As New DbReader
+        Private ReadOnly m_TransactionSlotName As String
 
         Public Sub New(ByVal handler As IDbmsHandler, ByVal providerName As String, ByVal connectionString As String, ByVal transactionSlotName As String)
             m_Handler = handler
             m_ProviderName = providerName
             m_ConnectionString = connectionString
+            m_TransactionSlotName = transactionSlotName
         End Sub
 
         Public ReadOnly Property Db() As DbReader
@@ -139,6 +141,10 @@ Namespace Deklarit.Data
         End Property
 
         Public Function GetReadWriteConnection(ByVal transaction As IDbTransaction) As ReadWriteConnection
+            ' Given none, the call joins the transaction held in the thread's slot.
+            If transaction Is Nothing AndAlso m_TransactionSlotName IsNot Nothing Then
+                transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(m_TransactionSlotName)), IDbTransaction)
+            End If
             ' A transaction that has ended has no connection and is no transaction.
             If transaction IsNot Nothing AndAlso transaction.Connection IsNot Nothing Then
                 Return New ReadWriteConnection(CType(transaction.Connection, SqliteConnection), CType(transaction, SqliteTransaction))

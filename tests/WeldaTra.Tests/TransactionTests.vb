@@ -49,4 +49,21 @@ Public Class TransactionTests
         ' The ended transaction is no transaction: the adapter works on a connection of its own.
         Assert.Equal(0, adapter.GetRecordCount())
     End Sub
+
+    <Fact>
+    Public Sub FreshViewAdapterCountsWhatItsFillSeesInTheTransaction()
+        TestDatabase.Create()
+        Dim transaction As Deklarit.Data.IDeklaritTransaction = BusinessFrameworkContext.Instance.GetDeklaritTransaction()
+        AddStatus("Open")
+        Dim ds As New vwStatusDataSet()
+        Call New vwStatusDataAdapter().Fill(ds, "Open")
+        Assert.Equal(1, ds.xStatus.Count)
+        ' GetRecordCount runs no Initialize: its store joins the thread's transaction itself.
+        Assert.Equal(1, New vwStatusDataAdapter().GetRecordCount("Open"))
+        transaction.Rollback()
+        ds = New vwStatusDataSet()
+        Call New vwStatusDataAdapter().Fill(ds, "Open")
+        Assert.Equal(0, ds.xStatus.Count)
+        Assert.Equal(0, New vwStatusDataAdapter().GetRecordCount("Open"))
+    End Sub
 End Class
