@@ -108,7 +108,7 @@ Public Class qItemDataAdapter
 #Region " Mandatory Functions "
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
 
         dataSet.Tables.CopyTo(dataTables, 0)
 
@@ -550,10 +550,10 @@ Public Class qItemDataAdapter
                         End If
                     End If
                 Next
-                ' Row states are reset only after every row has been written. If anything
-                ' throws first, the rows keep their Added, Modified or Deleted state.
-                dataSet.AcceptChanges()
+                ' Row states are reset only after every row has been written and committed. If
+                ' anything throws first, the rows keep their Added, Modified or Deleted state.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -561,6 +561,7 @@ Public Class qItemDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -830,7 +831,13 @@ Public Class qItemDataAdapter
         ' foreign key error nor a duplicate key error was reported.
         If Not cmdInsert.ForeignKeyError AndAlso Not cmdInsert.DupKey Then
             Me.rowqItem.ItemID = CLng(autoIncReader.GetDecimal(0))
+        End If
+        If autoIncReader IsNot Nothing Then
             autoIncReader.Close()
+        End If
+
+        If cmdInsert.DupKey Then
+            Throw New ConstraintException()
         End If
 
         If cmdInsert.ForeignKeyError Then
