@@ -35,8 +35,9 @@ Private cmqItemDelete5 As Deklarit.Data.ReadWriteCommand
 
 ''' <summary>Creates and initializes the Datastore and prepares the reader for the table  qItem.</summary>
 Private Sub init_reader()
-    ' Each call builds a fresh DataStore, and the callers then replace connDefault and the command
-    ' fields, so one Dispose releases only the objects from the latest Open or Delete call.
+    ' Each call first releases the DataStore, connection and reader of any earlier Open or Delete
+    ' call, then builds a fresh DataStore for the callers to use.
+    If dsDefault IsNot Nothing Then Dispose()
     Initialize()
 
     
@@ -290,7 +291,7 @@ End Function
                 ' The nested Finally blocks make the connection close and the DataStore dispose
                 ' run even when closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -306,7 +307,7 @@ End Function
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
