@@ -34,6 +34,7 @@ Public Class qItemTypeDataReader
     End Sub
 
     Private Sub init_reader()
+        Dispose()
         Initialize()
 
         dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -109,7 +110,9 @@ Public Class qItemTypeDataReader
                 Try
                     ' Disposal order is reader, then connection, then DataStore. Each step sits in
                     ' a Finally so a failure in one still runs the next.
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then
+                        connDefault.Close()
+                    End If
                 Finally
                     Cleanup()
                 End Try
@@ -123,7 +126,9 @@ Public Class qItemTypeDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then
+            dsDefault.Dispose()
+        End If
     End Sub
 
     Private Sub Initialize()
