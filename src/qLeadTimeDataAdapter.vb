@@ -116,11 +116,11 @@ Public Class qLeadTimeDataAdapter
 
     Public Overridable Function FillByLeadTimeID(ByVal dataSet As qLeadTimeDataSet, ByVal leadTimeID As Long) As Boolean Implements IqLeadTimeDataAdapter.FillByLeadTimeID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        qLeadTimeSet = dataSet
-        rowqLeadTime = qLeadTimeSet.qLeadTime.NewqLeadTimeRow
-        rowqLeadTime.LeadTimeID = leadTimeID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+            qLeadTimeSet = dataSet
+            rowqLeadTime = qLeadTimeSet.qLeadTime.NewqLeadTimeRow
+            rowqLeadTime.LeadTimeID = leadTimeID
             LoadByLeadTimeID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -157,9 +157,9 @@ Public Class qLeadTimeDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As qLeadTimeDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqLeadTimeDataAdapter.FillPage
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        qLeadTimeSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+            qLeadTimeSet = dataSet
             LoadChildQleadtime(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -235,8 +235,8 @@ Public Class qLeadTimeDataAdapter
                 Next leadTime
                 ' Reached only after every changed row was written. An exception from any row
                 ' rolls back all of them and leaves the dataset's pending changes in place.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
 
             Catch ex As Exception
                 connDefault.Rollback()
@@ -245,6 +245,7 @@ Public Class qLeadTimeDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return Nothing
