@@ -41,6 +41,7 @@ Public Class qLeadTimeDataReader : Implements IDisposable
 
     End Sub
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
 
         dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString(), DeklaritTransaction.TransactionSlotName)
@@ -113,7 +114,7 @@ Public Class qLeadTimeDataReader : Implements IDisposable
                 ' The connection is closed and the store disposed even if closing the reader
                 ' throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
 
                 Finally
                     Cleanup()
@@ -129,7 +130,7 @@ Public Class qLeadTimeDataReader : Implements IDisposable
 
     Protected Sub Cleanup()
         ' terminate here all object used by this class
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
 
     End Sub
 
