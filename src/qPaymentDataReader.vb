@@ -102,9 +102,9 @@ Public Class qPaymentDataReader
                 ' Nested Finally blocks close the connection and dispose the data store even if
                 ' closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not (connDefault Is Nothing) Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If Not (dsDefault Is Nothing) Then Cleanup()
                 End Try
             End Try
         End If
