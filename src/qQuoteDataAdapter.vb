@@ -203,8 +203,8 @@ Private sMode36 As StatementType
 
 
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim dt(dataSet.Tables.Count()) As DataTable
-		dataSet.Tables.CopyTo(dt, dataSet.Tables.Count())
+		Dim dt(dataSet.Tables.Count() - 1) As DataTable
+		dataSet.Tables.CopyTo(dt, 0)
 		Return dt
 	End Function
 
@@ -876,8 +876,9 @@ Private sMode36 As StatementType
 
 
 	Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Update, IqQuoteDataAdapter.Update
+		Dim updateSet As qQuoteDataSet = CType(dataSet, qQuoteDataSet)
 		InitializeMembers()
-		Me.qQuoteSet = CType(dataSet, qQuoteDataSet)
+		Me.qQuoteSet = updateSet
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		If Not (Me.qQuoteSet Is Nothing) Then
 			Try
@@ -901,10 +902,10 @@ Private sMode36 As StatementType
 					End If
 		    	End If
 			Next
-		    ' AcceptChanges runs only after every row has been written. If a row fails, the
-		    ' DataSet keeps its Added, Modified and Deleted states.
-		    dataSet.AcceptChanges()
+		    ' AcceptChanges runs only after every row has been written and committed. If a row
+		    ' or the commit fails, the DataSet keeps its Added, Modified and Deleted states.
 			connDefault.Commit()
+		    dataSet.AcceptChanges()
   		  	Catch e As Exception
 	  			connDefault.Rollback()
 				  Throw e
@@ -914,6 +915,7 @@ Private sMode36 As StatementType
 		Else
 			' Reached only when dataSet is Nothing. A DataSet of another type fails earlier, in
 			' CType, with InvalidCastException.
+			Cleanup()
 			Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 		Return 0
@@ -1521,14 +1523,17 @@ CondEvalEndIfLblqQuote3:
             ' identity made in this scope, not one made by a trigger. Writing it into the DataSet
             ' row lets the caller see the new key after Update.
             rowqQuote.QuoteID = Convert.ToInt64(qQuoteSave29.GetDecimal(0))
-            qQuoteSave29.Close()
         End If
+        qQuoteSave29.Close()
         ' Missing stage, trading name, payment or referral rows are caught by the database, not by
         ' CheckExtendedTableQquote. CheckIntegrityErrorsQquote then finds out which one is
         ' missing. That method always throws, so the Updated event below is raised only when there
         ' was no foreign-key error.
         If cmqQuoteSave29.ForeignKeyError Then
             CheckIntegrityErrorsQquote()
+        End If
+        If cmqQuoteSave29.DupKey Then
+            Throw New ConstraintException(resourceManagerTables.GetString("qQuote"))
         End If
         OnqQuoteUpdated(New qQuoteEventArgs(rowqQuote, StatementType.Insert))
         EndLevelQquote()
