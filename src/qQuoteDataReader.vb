@@ -852,7 +852,7 @@ Public Class qQuoteDataReader
             Try
                 ' Runs whether or not the reader close succeeded. connDefault is set by every Open
                 ' and Delete method.
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -867,7 +867,7 @@ Public Class qQuoteDataReader
     ''' Disposes the DataStore created by the most recent init_reader call.
     ''' </summary>
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
 #End Region
