@@ -1744,7 +1744,7 @@ Imports System.Xml
             type.Attributes.Add(attribute1)
             Dim attribute2 As Schema.XmlSchemaAttribute = New Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "qQuoteDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
