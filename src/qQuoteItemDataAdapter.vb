@@ -186,8 +186,8 @@ Implements IDataAdapter
   ''' the qQuoteItemDataAdapter. This method is present for the use of providers.
   ''' </summary>
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim tables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+    Dim tables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(tables, 0)
     Return tables
   End Function
 
@@ -948,8 +948,8 @@ Implements IDataAdapter
       ' The new identity is written back into the row, so the caller sees the generated key
       ' after Update.
       rowqQuoteItem.QuoteItemID = System.Convert.ToInt64(dr39.GetDecimal(0))
-      dr39.Close()
     End If
+    dr39.Close()
     ' A foreign key failure is turned into an exception that names the missing parent table.
     ' Because that call always throws, the Updated event is not raised for a failed insert.
     If cmdBuffer.ForeignKeyError Then
