@@ -263,7 +263,7 @@ Public Class qQuoteItemDataReader
                 
                 ' Close the Connections
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     
                     ' Cleanup
@@ -282,7 +282,7 @@ Public Class qQuoteItemDataReader
     End Sub
     
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
     
     Private Sub Initialize()
