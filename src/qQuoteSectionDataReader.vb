@@ -30,6 +30,11 @@ Public Class qQuoteSectionDataReader
     End Sub
 
     Private Sub init_reader()
+        If (Not dsDefault Is Nothing) AndAlso Not m_Disposed Then
+            Dispose()
+        End If
+        connDefault = Nothing
+        qQuoteSectionSelect5 = Nothing
         Initialize()
 
         ' A new data store is built on every Open, bound to the same thread slot that Initialize
@@ -124,7 +129,9 @@ Public Class qQuoteSectionDataReader
             Finally
                 Try
                     ' connection: defaults
-                    connDefault.Close()
+                    If (Not connDefault Is Nothing) Then
+                        connDefault.Close()
+                    End If
 
                 Finally
                     Cleanup()
@@ -139,7 +146,9 @@ Public Class qQuoteSectionDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If (Not dsDefault Is Nothing) Then
+            dsDefault.Dispose()
+        End If
     End Sub
 
     Private Sub Initialize()
