@@ -360,6 +360,7 @@ Public Class qReferralDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New System.ArgumentException(m_resourceManager.GetString("nulldset"))
         End If
         Return 0
