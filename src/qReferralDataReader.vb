@@ -21,6 +21,7 @@ Public Class qReferralDataReader
 	Private m_Disposed, m_Closed As Boolean
 
 	Private Sub init_reader()
+        If Not IsNothing(dsDefault) Then Dispose()
 
         Initialize()
 
@@ -124,7 +125,7 @@ Public Class qReferralDataReader
              
         Finally
             Try
-                connDefault.Close()
+                If Not IsNothing(connDefault) Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -137,7 +138,7 @@ Public Class qReferralDataReader
 
 	Protected Sub Cleanup()
 
-		dsDefault.Dispose()
+		If Not IsNothing(dsDefault) Then dsDefault.Dispose()
 	End Sub
 
     Private Sub Initialize()
