@@ -379,7 +379,7 @@ Public Class qReferralDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "qReferralDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
