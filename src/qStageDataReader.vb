@@ -104,7 +104,7 @@ Public Class qStageDataReader : Implements IDisposable
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -119,7 +119,7 @@ Public Class qStageDataReader : Implements IDisposable
     Protected Sub Cleanup()
 
 
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
 
     End Sub
 
