@@ -136,8 +136,8 @@ Public Class qTradingNamesDataAdapter
     ' Return:
     '********************************
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim schema(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(schema, dataSet.Tables.Count)
+        Dim schema(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(schema, 0)
         Return schema
     End Function
 
@@ -692,12 +692,17 @@ Public Class qTradingNamesDataAdapter
         If Not cmqTradingNamesInsert5.ForeignKeyError AndAlso Not cmqTradingNamesInsert5.DupKey Then
             rowqTradingNames.TradingNameID = Convert.ToInt64(qTradingNamesInsert5.GetDecimal(0))
             qTradingNamesInsert5.Close()
+        Else
+            qTradingNamesInsert5.Close()
         End If
 
         ' A foreign key failure is checked against xCompanies. CheckIntegrityErrorsQtradingnames
         ' always throws, so the Updated event is not raised for this row.
         If cmqTradingNamesInsert5.ForeignKeyError Then
             CheckIntegrityErrorsQtradingnames()
+        End If
+        If cmqTradingNamesInsert5.DupKey Then
+            Throw New ConstraintException()
         End If
 
         OnqTradingNamesUpdated(New qTradingNamesEventArgs(rowqTradingNames, StatementType.Insert))
