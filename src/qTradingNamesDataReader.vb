@@ -24,6 +24,9 @@ Public Class qTradingNamesDataReader
     End Sub
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then
+            Dispose()
+        End If
         Initialize()
         dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -109,7 +112,9 @@ Public Class qTradingNamesDataReader
             Finally
 
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then
+                        connDefault.Close()
+                    End If
                 Finally
                     Cleanup()
                 End Try
@@ -126,7 +131,9 @@ Public Class qTradingNamesDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then
+            dsDefault.Dispose()
+        End If
     End Sub
 
     Private Sub Initialize()
