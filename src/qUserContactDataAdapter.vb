@@ -63,8 +63,8 @@ Public Class qUserContactDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim table(dataSet.Tables.Count) As System.Data.DataTable
-		dataSet.Tables.CopyTo(table, dataSet.Tables.Count)
+		Dim table(dataSet.Tables.Count - 1) As System.Data.DataTable
+		dataSet.Tables.CopyTo(table, 0)
 		Return table
 	End Function
 
@@ -118,13 +118,13 @@ Public Class qUserContactDataAdapter
 
 	Public Overridable Function FillByUserContactID(ByVal dataSet As qUserContactDataSet, ByVal userContactID As Long) As Boolean Implements IqUserContactDataAdapter.FillByUserContactID
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qUserContactSet = CType(dataSet, qUserContactDataSet)
 		' The detached row carries the key that the Scan method binds as its parameter. The
 		' same row object is then filled from the first result.
 		rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
 		rowqUserContact.UserContactID = userContactID
-		Try
 			LoadByUserContactID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -338,8 +338,8 @@ Public Class qUserContactDataAdapter
 			' Row states are accepted only after every row has succeeded. A failure earlier
 			' leaves Added, Modified and Deleted states in place, so the same data set can be
 			' sent again.
-			dataSet.AcceptChanges()
 			connDefault.Commit()
+			dataSet.AcceptChanges()
 		Catch e As Exception
 			connDefault.Rollback()
 			Throw e
@@ -500,8 +500,9 @@ Public Class qUserContactDataAdapter
 			' SCOPE_IDENTITY returns numeric, which the reader delivers as Decimal. It is
 			' converted to Int64 to match UserContactID.
 			rowqUserContact.UserContactID = Convert.ToInt64(insertCommandReader.GetDecimal(0))
-			insertCommandReader.Close()
 		End If
+		insertCommandReader.Close()
+		If insertCommand.DupKey Then Throw New System.Data.ConstraintException()
 		' The insert itself reports only that some foreign key failed. The integrity check
 		' finds out which parent row is missing.
 		If insertCommand.ForeignKeyError Then CheckIntegrityErrorsQusercontact()
