@@ -111,8 +111,8 @@ End Property
 ''' <param name="schemaType">A System.Data.SchemaType that specifies the criteria for choosing the source tables from the specified System.Data.DataSet.</param>
 ''' <returns>An array of DataTable objects that contains references to information about each retrieved table in the data store.</returns>
 Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim dta(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(dta, dataSet.Tables.Count)
+    Dim dta(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(dta, 0)
     Return dta
 End Function
   
@@ -308,8 +308,10 @@ End Function
 ''' <param name="dataSet">The System.Data.DataSet used to update the data store.</param>
 ''' <returns>The number of rows successfully updated from the System.Data.DataSet. </returns>
 Public Overridable Function Update(dataSet As DataSet) As Integer Implements IDataAdapter.Update, IqWarrantyDataAdapter.Update
+    ' The cast runs before the data store is made, so a set of another type leaves nothing open.
+    Dim typedSet As qWarrantyDataSet = dataSet
     InitializeMembers()
-    qWarrantySet = dataSet
+    qWarrantySet = typedSet
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     If Not qWarrantySet Is Nothing Then
         Try
@@ -332,10 +334,10 @@ Public Overridable Function Update(dataSet As DataSet) As Integer Implements IDa
                     End If
                 End If
             Next
-            ' Reached only when every row succeeded, so a failed Update leaves the DataSet's
-            ' pending changes in place for a retry.
-            dataSet.AcceptChanges()
+            ' Reached only when every row succeeded and the commit went through, so a failed
+            ' Update leaves the DataSet's pending changes in place for a retry.
             connDefault.Commit()
+            dataSet.AcceptChanges()
         Catch ex As Exception
             connDefault.Rollback()
             Throw ex
@@ -343,6 +345,7 @@ Public Overridable Function Update(dataSet As DataSet) As Integer Implements IDa
             Cleanup()
         End Try
     Else
+        Cleanup()
         Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0   ' Update
