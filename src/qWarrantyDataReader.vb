@@ -22,6 +22,9 @@ Public Class qWarrantyDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing AndAlso Not m_Disposed Then
+			Dispose()
+		End If
 		Initialize()
 		' Create instance of Connection and Command object
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -94,7 +97,9 @@ Public Class qWarrantyDataReader
 				End If
 			Finally
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then
+						connDefault.Close()
+					End If
 				Finally
 					Cleanup()
 				End Try
@@ -107,7 +112,9 @@ Public Class qWarrantyDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then
+			dsDefault.Dispose()
+		End If
 	End Sub
 
 	Private Sub Initialize()
