@@ -112,8 +112,8 @@ Public Class qvwGetQuoteIDDataAdapter
   End Property
 
   Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-	  Dim dataTables(dataSet.Tables.Count) As DataTable
-	  dataSet.Tables.CopyTo(dataTables,dataSet.Tables.Count)
+	  Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+	  dataSet.Tables.CopyTo(dataTables,0)
 	  Return dataTables
   End Function
 
@@ -150,9 +150,9 @@ Public Class qvwGetQuoteIDDataAdapter
 	Private Sub SetFillParameters(strQuoteNo As String, blnIsActive As Boolean)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters
-			fillDataParameters(0).Value = strQuoteNo
-			fillDataParameters(1).Value = blnIsActive
 		End If
+		fillDataParameters(0).Value = strQuoteNo
+		fillDataParameters(1).Value = blnIsActive
 	End Sub
 
 	Private rowqQuote As qvwGetQuoteIDDataSet.qQuoteRow
