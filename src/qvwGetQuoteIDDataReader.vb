@@ -111,12 +111,12 @@ Public Class qvwGetQuoteIDDataReader
     If not m_Disposed then
       m_Disposed = True
       Try
-			qQuoteSelect3.Close
+			If qQuoteSelect3 IsNot Nothing Then qQuoteSelect3.Close
       Finally
       Try
-			connDefault.Close
+			If connDefault IsNot Nothing Then connDefault.Close
       Finally
-			Cleanup
+			If dsDefault IsNot Nothing Then Cleanup
       End Try
 
       End Try
