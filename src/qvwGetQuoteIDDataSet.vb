@@ -418,7 +418,7 @@ Public Class qvwGetQuoteIDDataSet
 
                Dim attribute2 As New System.Xml.Schema.XmlSchemaAttribute
                attribute2.Name = "tableTypeName"
-               attribute2.FixedValue = "InvoiceDataTable"
+               attribute2.FixedValue = "qQuoteDataTable"
                type.Attributes.Add(attribute2)
 
                type.Particle = sequence
