@@ -157,8 +157,8 @@ Public Class sCompaniesDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim ta(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(ta, dataSet.Tables.Count)
+		Dim ta(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(ta, 0)
 		Return ta
 	End Function
 
@@ -196,15 +196,15 @@ Public Class sCompaniesDataAdapter
 	End Function
 
 	''' <summary>
-	''' Values are stored only when the parameter array is first created. Once the array exists,
-	''' later calls leave the stored values unchanged.
+	''' The parameter array is created on first use. Each call stores the given values, replacing
+	''' any stored before.
 	''' </summary>
 	Private Sub SetFillParameters(ByVal strCode As String , ByVal strName As String )
 		If fillDataParameters Is Nothing Then
 			Me.GetFillParameters
-			fillDataParameters(0).Value = strCode 
-			fillDataParameters(1).Value = strName 
 		End If
+		fillDataParameters(0).Value = strCode 
+		fillDataParameters(1).Value = strName 
 	End Sub
 
 	Public Overridable Function Fill(ByVal dataSet As sCompaniesDataSet _
@@ -355,9 +355,14 @@ Public Class sCompaniesDataAdapter
 		' A negative maxRows means no limit, and Fill passes -1. A first page uses TOP directly
 		' and needs no count.
 		If maxRows >= 0 Then 
+			' Pages need a fixed order, so without an Order they are taken in CompanyID order.
+			Dim pageOrderString As String = Me.orderString
+			If pageOrderString = "" Then
+				pageOrderString = " ORDER BY TM1.[CompanyID]"
+			End If
 		
 			If startRow = 0 Then 
-				scmdbuf = "SELECT TOP " & maxRows.ToString &"  TM1.[CompanyID], TM1.[CompanyName], TM1.[CompanyCode] FROM [xCompanies] TM1" & m_WhereString & "" & Me.orderString & ""
+				scmdbuf = "SELECT TOP " & maxRows.ToString &"  TM1.[CompanyID], TM1.[CompanyName], TM1.[CompanyCode] FROM [xCompanies] TM1" & m_WhereString & "" & pageOrderString & ""
 
 			Else 
 
@@ -384,13 +389,13 @@ Public Class sCompaniesDataAdapter
 				' This pages without row numbers. The innermost query takes the first startRow IDs
 				' in order, the middle one takes the next maxRows IDs outside them, and the outer
 				' one reads those rows in the same order. With startRow = 20 and maxRows = 10 this
-				' returns rows 21 to 30. Every level needs the same orderString, or pages overlap
-				' or skip rows.
+				' returns rows 21 to 30. Every level needs the same order, or pages overlap or skip
+				' rows.
 				scmdbuf = "SELECT TM1.[CompanyID], TM1.[CompanyName], TM1.[CompanyCode] FROM " _
 				 & "[xCompanies] TM1 WHERE TM1.[CompanyID] IN " _
 				 & "( SELECT TOP " & maxRows.ToString & " TM1.[CompanyID]  FROM [xCompanies] TM1" & m_WhereString & "" & sWhereSep _
 				 & "TM1.[CompanyID] NOT IN " _
-				 & "( SELECT TOP " & startRow.ToString & " TM1.[CompanyID]  FROM [xCompanies] TM1" & m_WhereString & "" & Me.orderString & ")" & Me.orderString & ")" & Me.orderString & ""
+				 & "( SELECT TOP " & startRow.ToString & " TM1.[CompanyID]  FROM [xCompanies] TM1" & m_WhereString & "" & pageOrderString & ")" & pageOrderString & ")" & pageOrderString & ""
 			End If
 		
 		Else 
