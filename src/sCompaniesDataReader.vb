@@ -144,12 +144,12 @@ Public Class sCompaniesDataReader : Implements IDisposable
 		If Not m_Disposed Then 
 			m_Disposed = True 
 			Try
-				xCompaniesSelect3.Close()
+				If xCompaniesSelect3 IsNot Nothing Then xCompaniesSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
-					Me.Cleanup()
+					If dsDefault IsNot Nothing Then Me.Cleanup()
 				End Try
 			End Try
 		End If
