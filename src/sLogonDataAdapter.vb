@@ -158,8 +158,8 @@ Public Class sLogonDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim a(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(a, dataSet.Tables.Count)
+		Dim a(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(a, 0)
 		Return a
 	End Function
 
@@ -191,12 +191,10 @@ Public Class sLogonDataAdapter
 	Private Sub SetFillParameters(ByVal strName As String, ByVal strPassword As String, ByVal blnIsActive As Boolean)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = strName
-			fillDataParameters(1).Value = strPassword
-			fillDataParameters(2).Value = blnIsActive
-		Else
-			Return
 		End If
+		fillDataParameters(0).Value = strName
+		fillDataParameters(1).Value = strPassword
+		fillDataParameters(2).Value = blnIsActive
 	End Sub
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As sLogonDataSet, ByVal strName As String, ByVal strPassword As String, ByVal blnIsActive As Boolean) As Integer Implements IsLogonDataAdapter.Fill
