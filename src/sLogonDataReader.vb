@@ -86,6 +86,11 @@ Public Class sLogonDataReader
     End Property
 
     Public Function Open(ByVal strName As String, ByVal strPassword As String, ByVal blnIsActive As Boolean) As IDataReader
+        If dsDefault IsNot Nothing Then
+            Dispose()
+            xUsersSelect3 = Nothing
+            connDefault = Nothing
+        End If
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
@@ -116,10 +121,10 @@ Public Class sLogonDataReader
         If m_Disposed = False Then
             m_Disposed = True
             Try
-                xUsersSelect3.Close()
+                If xUsersSelect3 IsNot Nothing Then xUsersSelect3.Close()
             Finally
                 Try
-                    Me.connDefault.Close()
+                    If Me.connDefault IsNot Nothing Then Me.connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -176,7 +181,7 @@ Public Class sLogonDataReader
     End Function
 
     Protected Sub Cleanup()
-        Me.dsDefault.Dispose()
+        If Me.dsDefault IsNot Nothing Then Me.dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
