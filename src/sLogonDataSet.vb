@@ -445,7 +445,7 @@ Public Class sLogonDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xUsersDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
