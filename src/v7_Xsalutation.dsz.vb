@@ -180,8 +180,8 @@ End Class
 
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -204,21 +204,20 @@ End Class
     End Function
 
     ''' <summary>
-    ''' The value is stored only on the call that creates the parameter array. Later calls leave
-    ''' the first stored value in place.
+    ''' The parameter array is created on the first call, and every call stores the latest
+    ''' value.
     ''' </summary>
     Private Sub SetFillParameters(ByVal strSalute As String)
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            fillDataParameters(0).Value = strSalute
         End If
+        fillDataParameters(0).Value = strSalute
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwSaluteDataSet, ByVal strSalute As String) As Integer Implements IvwSaluteDataAdapter.Fill
         Initialize()
         ' Initialize runs first so that a transaction found in the thread's named data slot is
         ' already set when the connection is requested.
-        connDefault =  dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwSaluteSet = dataSet
         SetFillParameters(strSalute)
         ' This assignment must come after Initialize, which resets AV8strSalu to "".
@@ -229,17 +228,18 @@ End Class
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.xSalutation.Rows.Count
         Try
+            connDefault =  dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        Return 0
+        Return dataSet.xSalutation.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwSaluteDataSet, ByVal strSalute As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwSaluteDataAdapter.FillPage
         Initialize()
-        connDefault =  dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwSaluteSet = dataSet
         SetFillParameters(strSalute)
         AV8strSalu = strSalute
@@ -248,6 +248,7 @@ End Class
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+            connDefault =  dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -266,16 +267,16 @@ End Class
 
 
     ''' <summary>
-    ''' The count uses only the name condition; Filter is not applied. Initialize is not run
+    ''' The count uses the Filter and the name condition, as the fill does. Initialize is not run
     ''' here, so the transaction is whatever daCurrentTransaction already holds.
     ''' </summary>
     Private Function GetInternalRecordCount(ByVal strSalute As String) As Integer
         connDefault =  dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
             Dim Sqlwhere As String
-            Sqlwhere = " WHERE [SalutationName] like '%' + @strSalute + '%'"
+            Sqlwhere = " WHERE " & filterString & "  TM1.[SalutationName] like '%' + @strSalute + '%'"
 
-        scmdbuf = "SELECT COUNT(*) FROM [xSalutation]" + sqlwhere + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [xSalutation] TM1" + sqlwhere + "  "
 
 
             cmxSalutationSelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -315,8 +316,9 @@ End Class
             Return Fill(vwSaluteSet)
         Else
             vwSaluteSet = New vwSaluteDataSet
-            Fill(vwSaluteSet)
+            Dim rowsLoaded As Integer = Fill(vwSaluteSet)
             dataSet.Merge(vwSaluteSet)
+            Return rowsLoaded
         End If
         Return 0
     End Function
@@ -339,7 +341,7 @@ End Class
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As vwSaluteDataSet) As Integer Implements IvwSaluteDataAdapter.Fill
         If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, fillDataParameters(0).Value.ToString())
+            Return Fill(dataSet, fillDataParameters(0).Value.ToString())
         Else
             Throw New ArgumentException()
         End If
@@ -483,7 +485,7 @@ end if
         m_SalutationID = 0
         m__SalutationNameIsNull = False
         m_SalutationName = ""
-        If ((Transaction Is Nothing)) Then
+        If ((Transaction Is Nothing OrElse Transaction.Connection Is Nothing)) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 
         End If
@@ -509,6 +511,9 @@ Public Class vwSaluteDataReader
     End Sub
 
     Private Sub init_reader()
+        Dispose()
+        xSalutationSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -630,11 +635,11 @@ m_WhereString & _
             m_Disposed = True
             Try
 
-                xSalutationSelect3.Close()
+                If xSalutationSelect3 IsNot Nothing Then xSalutationSelect3.Close()
 
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -694,7 +699,7 @@ m_WhereString & _
     End Function
 
     Protected Sub Cleanup()
-           dsDefault.Dispose()
+           If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -704,8 +709,8 @@ m_WhereString & _
         m_WhereString = ""
         lV8strSalu = ""
         ' A transaction found in the thread's named data slot is used only when none was set
-        ' explicitly.
-        If ((Transaction Is Nothing)) Then
+        ' explicitly or the one held has ended.
+        If ((Transaction Is Nothing OrElse Transaction.Connection Is Nothing)) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 
         End If
