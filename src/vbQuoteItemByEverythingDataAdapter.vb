@@ -153,9 +153,9 @@ Public Class vbQuoteItemByEverythingDataAdapter
             Return Fill(vbQuoteItemByEverythingSet)
         Else
             vbQuoteItemByEverythingSet = New vbQuoteItemByEverythingDataSet
-            Fill(vbQuoteItemByEverythingSet)
+            Dim rowsLoaded As Integer = Fill(vbQuoteItemByEverythingSet)
             dataSet.Merge(vbQuoteItemByEverythingSet)
-            Return 0
+            Return rowsLoaded
         End If
     End Function
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvbQuoteItemByEverythingDataAdapter.FillPage
@@ -171,7 +171,6 @@ Public Class vbQuoteItemByEverythingDataAdapter
     End Function
     Public Overridable Function Fill(ByVal dataSet As WeldaTra.vbQuoteItemByEverythingDataSet) As Integer Implements IvbQuoteItemByEverythingDataAdapter.Fill
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vbQuoteItemByEverythingSet = dataSet
 
 
@@ -180,16 +179,17 @@ Public Class vbQuoteItemByEverythingDataAdapter
 
         orderString = GetOrderString(Me.Order, True)
         reverseOrderString = GetOrderString(Me.Order, False)
+        Dim rowsBefore As Integer = dataSet.qQuoteItem.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        Return 0
+        Return dataSet.qQuoteItem.Rows.Count - rowsBefore
     End Function
     Public Overridable Function FillPage(ByVal dataSet As WeldaTra.vbQuoteItemByEverythingDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvbQuoteItemByEverythingDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vbQuoteItemByEverythingSet = dataSet
 
 
@@ -199,6 +199,7 @@ Public Class vbQuoteItemByEverythingDataAdapter
         orderString = GetOrderString(Me.Order, True)
         reverseOrderString = GetOrderString(Me.Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -215,14 +216,14 @@ Public Class vbQuoteItemByEverythingDataAdapter
     Private Function GetInternalRecordCount() As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-        Dim filterWhere As String = ""
+        Dim filterWhere As String = "" & filterString
 
 
         scmdbuf = "SELECT COUNT(*) " & _
-                "FROM ((([qQuoteItem] T1" & _
+                "FROM ((([qQuoteItem] TM1" & _
                 " INNER JOIN [qItem] T2" & _
                   " ON T2.[ItemID]" & _
-                   " = T1.[ItemID])" & _
+                   " = TM1.[ItemID])" & _
                  " INNER JOIN [qWarranty] T3" & _
                   " ON T3.[WarrantyID]" & _
                    " = T2.[WarrantyID])" & _
@@ -246,6 +247,10 @@ Public Class vbQuoteItemByEverythingDataAdapter
         m_WhereString = "" & filterString & "  "
 
         If maxRows >= 0 Then
+            Dim pageOrderString As String = orderString
+            If pageOrderString = "" Then
+                pageOrderString = " ORDER BY TM1.[QuoteItemID]"
+            End If
 
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & _
@@ -263,7 +268,7 @@ Public Class vbQuoteItemByEverythingDataAdapter
                           " = T2.[LeadTimeID])" & _
                     m_WhereString & _
                     "" & _
-                    orderString & _
+                    pageOrderString & _
                      ""
             Else
                 ' paged fill
@@ -318,11 +323,11 @@ Public Class vbQuoteItemByEverythingDataAdapter
                         " = T2.[LeadTimeID])" & _
                       m_WhereString & "" & _
                         "" & _
-                          orderString & _
+                          pageOrderString & _
                         ")" & _
-                        orderString & _
+                        pageOrderString & _
                         ")" & _
-                        orderString & _
+                        pageOrderString & _
                          ""
             End If
         Else
@@ -472,7 +477,7 @@ Public Class vbQuoteItemByEverythingDataAdapter
 
 		m_QuoteItemTotalPrice = 0
 
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
 		End If
 
