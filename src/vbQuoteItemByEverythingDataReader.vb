@@ -67,6 +67,9 @@ Public Class vbQuoteItemByEverythingDataReader
     End Sub
 
     Private Sub init_reader()
+        Me.Dispose()
+        qQuoteItemSelect3 = Nothing
+        connDefault = Nothing
         Me.Initialize()
         ' Initialization of Order Ascending or Descending String
         orderString = GetOrderString(Order, True)
@@ -110,10 +113,10 @@ Public Class vbQuoteItemByEverythingDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                qQuoteItemSelect3.Close()
+                If qQuoteItemSelect3 IsNot Nothing Then qQuoteItemSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -202,7 +205,7 @@ Public Class vbQuoteItemByEverythingDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -212,7 +215,7 @@ Public Class vbQuoteItemByEverythingDataReader
         scmdbuf = ""
 
         m_WhereString = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
