@@ -167,8 +167,8 @@ Public Class vwAddressDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As System.Data.DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As System.Data.DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -191,15 +191,13 @@ Public Class vwAddressDataAdapter
     Private Sub SetFillParameters(Byval intCompanyID as Int32)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = intCompanyID
-
         End If
+        fillDataParameters(0).Value = intCompanyID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwAddressDataSet, ByVal intCompanyID as Int32) As Integer Implements IvwAddressDataAdapter.Fill
         ' Populate the Data Set with the values corresponding to table Xaddress
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwAddressSet = dataSet
         SetFillParameters(intCompanyID)
@@ -207,19 +205,20 @@ Public Class vwAddressDataAdapter
         Me.orderString = vwAddressDataAdapter.GetOrderString(Me.Order, True)
         Me.reverseOrderString = vwAddressDataAdapter.GetOrderString(Me.Order, False)
 
+        Dim rowsBefore As Integer = dataSet.xAddresses.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-    Return 0
+    Return dataSet.xAddresses.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwAddressDataSet, ByVal intCompanyID as Int32, ByVal startRow as Int32, ByVal maxRows as Int32) As Integer Implements IvwAddressDataAdapter.FillPage
         ' Populate the Data Set with the values corresponding to table Xaddress
 
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwAddressSet = dataSet
         SetFillParameters(intCompanyID)
         AV8intComp = intCompanyID
@@ -227,6 +226,7 @@ Public Class vwAddressDataAdapter
         Me.reverseOrderString = vwAddressDataAdapter.GetOrderString(Me.Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -246,8 +246,8 @@ Public Class vwAddressDataAdapter
 
     Private Function GetInternalRecordCount(ByVal intCompanyID as Int32) as Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        Dim WHERE as string = " WHERE T1.[CompanyID] = @intCompanyID"
-        scmdbuf = "SELECT COUNT(*) FROM ((((([xAddresses] T1 INNER JOIN [xSuburbs] T2 ON T2.[SuburbID] = T1.[SuburbID]) INNER JOIN [xStates] T3 ON T3.[StateID] = T1.[StateID]) INNER JOIN [xPostcodes] T4 ON T4.[PostcodeID] = T1.[PostcodeID]) INNER JOIN [xCountries] T5 ON T5.[CountryID] = T1.[CountryID]) INNER JOIN [xAddressTypes] T6 ON T6.[AddressTypeID] = T1.[AddressTypeID])" & WHERE &  "  " 
+        Dim WHERE as string = " WHERE " & Me.filterString & "  TM1.[CompanyID] = @intCompanyID"
+        scmdbuf = "SELECT COUNT(*) FROM ((((([xAddresses] TM1 INNER JOIN [xSuburbs] T2 ON T2.[SuburbID] = TM1.[SuburbID]) INNER JOIN [xStates] T3 ON T3.[StateID] = TM1.[StateID]) INNER JOIN [xPostcodes] T4 ON T4.[PostcodeID] = TM1.[PostcodeID]) INNER JOIN [xCountries] T5 ON T5.[CountryID] = TM1.[CountryID]) INNER JOIN [xAddressTypes] T6 ON T6.[AddressTypeID] = TM1.[AddressTypeID])" & WHERE &  "  " 
 
 	    cmxAddressesSelect1 = connDefault.GetCommand(scmdbuf, false)
 	    If cmxAddressesSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -286,8 +286,9 @@ Public Class vwAddressDataAdapter
             Return Fill(vwAddressSet)
         Else
             vwAddressSet = new vwAddressDataSet()
-            Fill(vwAddressSet)
+            Dim rowsLoaded As Integer = Fill(vwAddressSet)
             dataSet.Merge(vwAddressSet)
+            Return rowsLoaded
         End If
     Return 0
     End Function
@@ -307,7 +308,7 @@ Public Class vwAddressDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As vwAddressDataSet) As Integer Implements IvwAddressDataAdapter.Fill
         If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, Int32.Parse(fillDataParameters(0).Value.ToString))
+            Return Fill(dataSet, Int32.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New System.ArgumentException
         End If
@@ -517,7 +518,7 @@ Public Class vwAddressDataAdapter
         m_CountryID = 0
         m__CompanyIDIsNull = false
         m_CompanyID = 0
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
