@@ -127,8 +127,8 @@ Public Class vwAddressTypesDataAdapter
     End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim tables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 
@@ -160,15 +160,15 @@ Public Class vwAddressTypesDataAdapter
     End Function
 
     ''' <summary>
-    ''' The search text is stored only when the parameter array does not exist yet. Once it exists,
-    ''' later values are not recorded here. The stored value is what the overloads without a search
+    ''' The parameter array is created when it does not exist yet, and the search text is stored on
+    ''' every call. The stored value is what the overloads without a search
     ''' text reuse.
     ''' </summary>
     Private Sub SetFillParameters(ByVal strAddressType As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strAddressType
         End If
+        fillDataParameters(0).Value = strAddressType
     End Sub
 
     ' Fill DataTable with Query's Result Set
@@ -176,33 +176,34 @@ Public Class vwAddressTypesDataAdapter
         ' Initialize runs before the connection is taken because it may load the thread's
         ' transaction into daCurrentTransaction.
         Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction) 
         Me.vwAddressTypesSet = dataSet
         SetFillParameters(strAddressType)
         AV8strAddr = strAddressType
         ' Order strings are rebuilt because Order may have been replaced since construction.
         orderString = GetOrderString(Me.Order, True)
         reverseOrderString = GetOrderString(Me.Order, False)
+        Dim rowsBefore As Integer = dataSet.xAddressTypes.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' A negative maxRows means no row limit.
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        ' Returns 0, not the number of rows loaded.
-        Return 0
+        ' Returns the number of rows loaded.
+        Return dataSet.xAddressTypes.Rows.Count - rowsBefore
     End Function
 
     ' Fill DataTable with Query's Result Set
     Public Overridable Function FillPage(ByVal dataSet As vwAddressTypesDataSet, ByVal strAddressType As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwAddressTypesDataAdapter.FillPage
         Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction) 
         Me.vwAddressTypesSet = dataSet
         SetFillParameters(strAddressType)
         AV8strAddr = strAddressType
         orderString = GetOrderString(Me.Order, True)
         reverseOrderString = GetOrderString(Me.Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' startRow is zero-based and maxRows is the page size.
             executePrivate(startRow, maxRows)
         Finally
@@ -215,7 +216,7 @@ Public Class vwAddressTypesDataAdapter
     Public Overridable Function GetRecordCount(ByVal strAddressType As String) As Integer Implements IvwAddressTypesDataAdapter.GetRecordCount
         Try
             SetFillParameters(strAddressType)
-            ' The count runs as a SELECT COUNT(*) over the same name match.
+            ' The count runs as a SELECT COUNT(*) over the same Filter and name match as Fill.
             GetRecordCount = GetInternalRecordCount(strAddressType)
         Finally
             Cleanup()
@@ -226,9 +227,10 @@ Public Class vwAddressTypesDataAdapter
     Private Function GetInternalRecordCount(ByVal strAddressType As String) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim strWhere As String
-        strWhere = " WHERE [AddressTypeName] like '%' + @strAddressType + '%'"
+        strWhere = " WHERE " & filterString & " " _
+                & " TM1.[AddressTypeName] like '%' + @strAddressType + '%'"
 
-        scmdbuf = "SELECT COUNT(*) FROM [xAddressTypes]" _
+        scmdbuf = "SELECT COUNT(*) FROM [xAddressTypes] TM1" _
                 & strWhere _
                 & "  " 
         ' The parameter is added only when the command has none, so a command that already carries
@@ -270,9 +272,9 @@ Public Class vwAddressTypesDataAdapter
             Return Fill(Me.vwAddressTypesSet)
         Else
             Me.vwAddressTypesSet = New vwAddressTypesDataSet
-            Fill(Me.vwAddressTypesSet)
+            Dim rowsLoaded As Integer = Fill(Me.vwAddressTypesSet)
             dataSet.Merge(Me.vwAddressTypesSet)
-            Return 0
+            Return rowsLoaded
         End If
     End Function
 
@@ -294,7 +296,7 @@ Public Class vwAddressTypesDataAdapter
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As vwAddressTypesDataSet) As Integer Implements IvwAddressTypesDataAdapter.Fill
 		If (Not fillDataParameters Is Nothing) Then
-			Fill(dataSet, fillDataParameters(0).Value.ToString())
+			Return Fill(dataSet, fillDataParameters(0).Value.ToString())
 		Else
 			Throw New ArgumentException
 		End If
@@ -477,8 +479,8 @@ Public Class vwAddressTypesDataAdapter
     End Function
 
     ''' <summary>
-    ''' Resets per-call state. A transaction is taken from the thread slot only when none is set, so
-    ''' an explicitly assigned Transaction takes precedence and a loaded one stays for later calls.
+    ''' Resets per-call state. A transaction is taken from the thread slot when none is set or the one
+    ''' held has ended, so an explicitly assigned Transaction takes precedence while it is active.
     ''' </summary>
     Private Sub Initialize()
         resourceManager = Deklarit.Utils.ResourceManager.Instance
@@ -493,7 +495,7 @@ Public Class vwAddressTypesDataAdapter
         m_AddressTypeID = 0
         m__AddressTypeNameIsNull =  False
         m_AddressTypeName = ""
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
 
