@@ -51,6 +51,9 @@ Public Class vwAddressTypesDataReader
     ''' between opens take effect.
     ''' </summary>
     Private Sub init_reader()
+        Dispose()
+        xAddressTypesSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         orderString = GetOrderString(Me.Order, True)
         reverseOrderString = GetOrderString(Me.Order, False)
@@ -120,10 +123,10 @@ Public Class vwAddressTypesDataReader
             Try
                 ' The nested Finally blocks still close the connection and dispose the DataStore
                 ' if closing the reader throws.
-                xAddressTypesSelect3.Close()
+                If xAddressTypesSelect3 IsNot Nothing Then xAddressTypesSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -224,7 +227,7 @@ Public Class vwAddressTypesDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -233,8 +236,9 @@ Public Class vwAddressTypesDataReader
         scmdbuf = ""
         m_WhereString = ""
         lV8strAddr = ""
-        ' A Transaction that is already set is kept. Otherwise the one in the thread slot is used.
-        If Me.Transaction Is Nothing Then
+        ' A Transaction that is already set is kept while it is active. Otherwise the one in the
+        ' thread slot is used.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
     End Sub
