@@ -88,6 +88,7 @@ Public Class vwAddressTypesDataSet
         ' its own tables.
         Dim cln As vwAddressTypesDataSet = CType(MyBase.Clone, vwAddressTypesDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
@@ -400,7 +401,7 @@ Public Class vwAddressTypesDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xAddressTypesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
