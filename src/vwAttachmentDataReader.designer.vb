@@ -31,6 +31,9 @@ Public Class vwAttachmentDataReader
     End Sub
 
     Private Sub init_reader()
+        Dispose()
+        xAttachmentSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -74,12 +77,12 @@ Public Class vwAttachmentDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                xAttachmentSelect3.Close()
+                If xAttachmentSelect3 IsNot Nothing Then xAttachmentSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If dsDefault IsNot Nothing Then Cleanup()
                 End Try
             End Try
         End If
@@ -155,7 +158,7 @@ Public Class vwAttachmentDataReader
         scmdbuf = ""
         m_WhereString = ""
 
-        If (Me.Transaction Is Nothing) Then Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+        If (Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing) Then Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
     End Sub
 
     Public Class OrderAttribute
