@@ -46,6 +46,9 @@ Public Class vwAttachmentTypeDataReader
 
 
     Private Sub init_reader()
+        If Not m_Disposed AndAlso Not Me.dsDefault Is Nothing Then Me.Dispose()
+        Me.xAttachmentTypeSelect3 = Nothing
+        Me.connDefault = Nothing
         Initialize()
         orderString = VwAttachmentTypeDataReader.GetOrderString(Order, True)
         reverseOrderString = VwAttachmentTypeDataReader.GetOrderString(Order, False)
@@ -97,10 +100,10 @@ Public Class vwAttachmentTypeDataReader
 		If Not m_Disposed Then
 			m_Disposed = True
             Try
-                Me.xAttachmentTypeSelect3.Close()
+                If Not Me.xAttachmentTypeSelect3 Is Nothing Then Me.xAttachmentTypeSelect3.Close()
             Finally
                 Try
-                    Me.connDefault.Close()
+                    If Not Me.connDefault Is Nothing Then Me.connDefault.Close()
                 Finally
                     Me.Cleanup()
                 End Try
@@ -170,7 +173,7 @@ Public Class vwAttachmentTypeDataReader
 	Protected Sub Cleanup()
 
 		' Cleanup code
-		Me.dsDefault.Dispose()
+		If Not Me.dsDefault Is Nothing Then Me.dsDefault.Dispose()
 
 	End Sub
 
@@ -182,7 +185,7 @@ Public Class vwAttachmentTypeDataReader
 		m_WhereString = ""
 		lV8strAtta = ""
 
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(System.Threading.Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
