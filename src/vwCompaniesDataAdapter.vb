@@ -214,8 +214,8 @@ Public Class vwCompaniesDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim returnTables(dataSet.Tables.Count) As System.Data.DataTable
-        dataSet.Tables.CopyTo(returnTables, dataSet.Tables.Count)
+        Dim returnTables(dataSet.Tables.Count - 1) As System.Data.DataTable
+        dataSet.Tables.CopyTo(returnTables, 0)
         Return returnTables
     End Function
 
@@ -258,18 +258,17 @@ Public Class vwCompaniesDataAdapter
     Private Sub SetFillParameters(ByVal strCode As System.String, ByVal strName As System.String, ByVal strCompanyType As System.String, ByVal blnIsActive As System.Boolean, ByVal blnShow As System.Boolean)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strCode
-            fillDataParameters(1).Value = strName
-            fillDataParameters(2).Value = strCompanyType
-            fillDataParameters(3).Value = blnIsActive
-            fillDataParameters(4).Value = blnShow
         End If
+        fillDataParameters(0).Value = strCode
+        fillDataParameters(1).Value = strName
+        fillDataParameters(2).Value = strCompanyType
+        fillDataParameters(3).Value = blnIsActive
+        fillDataParameters(4).Value = blnShow
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwCompaniesDataSet, ByVal strCode As System.String, ByVal strName As System.String, ByVal strCompanyType As System.String, ByVal blnIsActive As System.Boolean, ByVal blnShow As System.Boolean) As Integer Implements IvwCompaniesDataAdapter.Fill
         ' Initialize clears the argument fields, so they must be assigned after it runs.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwCompaniesSet = dataSet
         SetFillParameters(strCode, strName, strCompanyType, blnIsActive, blnShow)
         AV8strCode = strCode
@@ -282,18 +281,19 @@ Public Class vwCompaniesDataAdapter
         ' construction takes effect.
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.xCompanies.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        ' This always returns 0, not the number of rows filled.
-        Return 0
+        ' This returns the number of rows filled.
+        Return dataSet.xCompanies.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwCompaniesDataSet, ByVal strCode As System.String, ByVal strName As System.String, ByVal strCompanyType As System.String, ByVal blnIsActive As System.Boolean, ByVal blnShow As System.Boolean, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwCompaniesDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwCompaniesSet = dataSet
         SetFillParameters(strCode, strName, strCompanyType, blnIsActive, blnShow)
         AV8strCode = strCode
@@ -305,6 +305,7 @@ Public Class vwCompaniesDataAdapter
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -324,11 +325,10 @@ Public Class vwCompaniesDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Dim whereCondition As String
-        ' This count uses only the five arguments and does not apply the Filter text. When a
-        ' Filter is set, the count can therefore differ from the rows Fill returns.
-        whereCondition = " WHERE (T2.[CompanyTypeName] like @strCompanyType) AND (T1.[CompanyCode] like '%' + @strCode + '%') AND (T1.[CompanyName] like '%' + @strName + '%') AND (T1.[CompanyIsActive] = @blnIsActive) AND (T2.[CompanyTypeShow] = @blnShow)"
+        ' This count applies the Filter text and the five arguments the same way Fill does.
+        whereCondition = " WHERE " & filterString & "  (T2.[CompanyTypeName] like @strCompanyType) AND (TM1.[CompanyCode] like '%' + @strCode + '%') AND (TM1.[CompanyName] like '%' + @strName + '%') AND (TM1.[CompanyIsActive] = @blnIsActive) AND (T2.[CompanyTypeShow] = @blnShow)"
 
-        scmdbuf = "SELECT COUNT(*) FROM ([xCompanies] T1 INNER JOIN [xCompanyTypes] T2 ON T2.[CompanyTypeID] = T1.[CompanyTypeID])" & whereCondition & "  "
+        scmdbuf = "SELECT COUNT(*) FROM ([xCompanies] TM1 INNER JOIN [xCompanyTypes] T2 ON T2.[CompanyTypeID] = TM1.[CompanyTypeID])" & whereCondition & "  "
 
 
         cmxCompaniesSelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -375,9 +375,9 @@ Public Class vwCompaniesDataAdapter
             Return Fill(vwCompaniesSet)
         End If
         vwCompaniesSet = New vwCompaniesDataSet
-        Fill(vwCompaniesSet)
+        Dim rowsLoaded As Integer = Fill(vwCompaniesSet)
         dataSet.Merge(vwCompaniesSet)
-        Return 0
+        Return rowsLoaded
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwCompaniesDataAdapter.FillPage
@@ -397,7 +397,7 @@ Public Class vwCompaniesDataAdapter
         If Not fillDataParameters Is Nothing Then
             ' The Boolean values were stored as Booleans, so ToString yields "True" or "False",
             ' which Boolean.Parse accepts.
-            Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString(), Boolean.Parse(fillDataParameters(3).Value.ToString()), Boolean.Parse(fillDataParameters(4).Value.ToString()))
+            Return Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString(), Boolean.Parse(fillDataParameters(3).Value.ToString()), Boolean.Parse(fillDataParameters(4).Value.ToString()))
         Else
             Throw New ArgumentException
         End If
@@ -573,9 +573,10 @@ Public Class vwCompaniesDataAdapter
         m_CompanyTypeID = 0
         m__CompanyTypeShowIsNull = False
         m_CompanyTypeShow = False
-        ' When no transaction has been set explicitly, the one in the thread's named data slot is
-        ' used. This is the same slot name given to the DataStore in the constructor.
-        If Transaction Is Nothing Then
+        ' When no transaction has been set explicitly, or the one held has ended, the one in the
+        ' thread's named data slot is used. This is the same slot name given to the DataStore in the
+        ' constructor.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
