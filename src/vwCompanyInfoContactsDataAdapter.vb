@@ -164,32 +164,32 @@ Public Class vwCompanyInfoContactsDataAdapter
    Private Sub SetFillParameters(intCompanyID As Integer, blnActive As Boolean)
       If fillDataParameters Is Nothing Then
          GetFillParameters()
-         fillDataParameters(0).Value = intCompanyID
-         fillDataParameters(1).Value = blnActive
-         Return
       End If
+      fillDataParameters(0).Value = intCompanyID
+      fillDataParameters(1).Value = blnActive
+      Return
    End Sub
 
    Public Overridable Function Fill(ByVal dataSet As vwCompanyInfoContactsDataSet, ByVal intCompanyID As Integer, ByVal blnActive As Boolean) As Integer Implements IvwCompanyInfoContactsDataAdapter.Fill
       Initialize()
-      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       vwCompanyInfoContactsSet = dataSet
       SetFillParameters(intCompanyID, blnActive)
       AV8intComp = intCompanyID
       AV9blnActi = blnActive
       orderString = GetOrderString(Order, True)
       reverseOrderString = GetOrderString(Order, False)
+      Dim rowsBefore As Integer = dataSet.xContacts.Rows.Count
       Try
+         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
          executePrivate(0, -1)
       Finally
          Cleanup()
       End Try
-      Return 0
+      Return dataSet.xContacts.Rows.Count - rowsBefore
    End Function
 
    Public Overridable Function FillPage(ByVal dataSet As vwCompanyInfoContactsDataSet, ByVal intCompanyID As Integer, ByVal blnActive As Boolean, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwCompanyInfoContactsDataAdapter.FillPage
       Initialize()
-      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       vwCompanyInfoContactsSet = dataSet
       SetFillParameters(intCompanyID, blnActive)
       AV8intComp = intCompanyID
@@ -197,6 +197,7 @@ Public Class vwCompanyInfoContactsDataAdapter
       orderString = GetOrderString(Order, True)
       reverseOrderString = GetOrderString(Order, False)
       Try
+         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
          executePrivate(startRow, maxRows)
       Finally
          Cleanup()
@@ -215,8 +216,8 @@ Public Class vwCompanyInfoContactsDataAdapter
 
    Private Function GetInternalRecordCount(ByVal intCompanyID As Integer, ByVal blnActive As Boolean) As Integer
        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-       Dim GetRecordCountstrSel As String = " WHERE (T1.[CompanyID] = @intCompanyID) AND (T1.[ContactIsActive] = @blnActive)"
-       scmdbuf = "SELECT COUNT(*) FROM ([xContacts] T1 INNER JOIN [xSalutation] T2 ON T2.[SalutationID] = T1.[SalutationID])" + GetRecordCountstrSel + "  "
+       Dim GetRecordCountstrSel As String = " WHERE " & filterString & "  (TM1.[CompanyID] = @intCompanyID) AND (TM1.[ContactIsActive] = @blnActive)"
+       scmdbuf = "SELECT COUNT(*) FROM ([xContacts] TM1 INNER JOIN [xSalutation] T2 ON T2.[SalutationID] = TM1.[SalutationID])" & GetRecordCountstrSel & "  "
        cmxContactsSelect1 = connDefault.GetCommand(scmdbuf, False)
 
       If cmxContactsSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -246,9 +247,9 @@ Public Class vwCompanyInfoContactsDataAdapter
          Return Fill(vwCompanyInfoContactsSet)
       Else
          vwCompanyInfoContactsSet = New vwCompanyInfoContactsDataSet
-         Fill(vwCompanyInfoContactsSet)
+         Dim rowsLoaded As Integer = Fill(vwCompanyInfoContactsSet)
          dataSet.Merge(vwCompanyInfoContactsSet)
-         Return 0
+         Return rowsLoaded
       End If
    End Function
 
@@ -266,7 +267,7 @@ Public Class vwCompanyInfoContactsDataAdapter
 
    Public Overridable Function Fill(ByVal dataSet As vwCompanyInfoContactsDataSet) As Integer Implements IvwCompanyInfoContactsDataAdapter.Fill
       If Not fillDataParameters Is Nothing Then
-          Fill(dataSet, Int32.Parse(fillDataParameters(0).Value.ToString()), Boolean.Parse(fillDataParameters(1).Value.ToString()))
+          Return Fill(dataSet, Int32.Parse(fillDataParameters(0).Value.ToString()), Boolean.Parse(fillDataParameters(1).Value.ToString()))
       Else
           Throw New ArgumentException()
       End If
@@ -493,7 +494,7 @@ Public Class vwCompanyInfoContactsDataAdapter
        m__CompanyIDIsNull = False
        m_CompanyID = 0
 
-       If Me.Transaction Is Nothing Then
+       If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
            Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
        End If
 
