@@ -16,7 +16,7 @@ Public Class vwCompanyTypesDataAdapter
         If Not (fillDataParameters Is Nothing) Then
             ' Only the stored parameter values are used here. If GetFillParameters or a
             ' parameterised Fill has never run, the array is Nothing and this throws instead.
-            Fill(dataSet, fillDataParameters(0).Value.ToString(), Boolean.Parse(fillDataParameters(1).Value.ToString()))
+            Return Fill(dataSet, fillDataParameters(0).Value.ToString(), Boolean.Parse(fillDataParameters(1).Value.ToString()))
         Else
             Throw New ArgumentException()
         End If
@@ -39,21 +39,21 @@ Public Class vwCompanyTypesDataAdapter
     End Function
 
 	''' <summary>
-	''' CType throws InvalidCastException for any DataSet that is not a vwCompanyTypesDataSet. So
-	''' the Else branch is reached only when dataSet is Nothing.
+	''' TryCast gives Nothing for any DataSet that is not a vwCompanyTypesDataSet. Such a set is
+	''' filled through a new typed set, which is then merged into it.
 	''' </summary>
 	Public Overloads Overridable Function Fill( _
 	  ByVal dataSet As DataSet _
 	) As Integer Implements IDataAdapter.Fill,
 								 IvwCompanyTypesDataAdapter.Fill
-		vwCompanyTypesSet = CType(dataSet, vwCompanyTypesDataSet)
+		vwCompanyTypesSet = TryCast(dataSet, vwCompanyTypesDataSet)
 		If Not vwCompanyTypesSet Is Nothing Then
 			Return Fill(vwCompanyTypesSet)
 		Else
 			vwCompanyTypesSet = New vwCompanyTypesDataSet
-			Fill(vwCompanyTypesSet)
+			Dim rowsLoaded As Integer = Fill(vwCompanyTypesSet)
 			dataSet.Merge(vwCompanyTypesSet)
-			Return Nothing
+			Return rowsLoaded
 		End If
 	End Function
 
@@ -62,7 +62,7 @@ Public Class vwCompanyTypesDataAdapter
 	  ByVal startRow As Integer, _
 	  ByVal maxRows As Integer _
 	) As Integer Implements IvwCompanyTypesDataAdapter.FillPage
-		vwCompanyTypesSet = CType(dataSet, vwCompanyTypesDataSet)
+		vwCompanyTypesSet = TryCast(dataSet, vwCompanyTypesDataSet)
 		If Not vwCompanyTypesSet Is Nothing Then
 			Return FillPage(vwCompanyTypesSet, startRow, maxRows)
 		Else
@@ -98,11 +98,11 @@ Public Class vwCompanyTypesDataAdapter
     Private Sub SetFillParameters(ByVal strCompanyType As String, ByVal blnShow As Boolean)
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            fillDataParameters(0).Value = strCompanyType
-            fillDataParameters(1).Value = blnShow
         Else
-            'No need to set input parameters
+            'Parameters already created
         End If
+        fillDataParameters(0).Value = strCompanyType
+        fillDataParameters(1).Value = blnShow
     End Sub
 
 	''' <summary>
@@ -290,10 +290,6 @@ Public Class vwCompanyTypesDataAdapter
 		' slot is picked up first.
 		Initialize()
 		'
-		' Open connection.
-		'
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		'
 		vwCompanyTypesSet = dataSet
 		SetFillParameters(strCompanyType, blnShow)
 		AV8strComp = strCompanyType
@@ -302,13 +298,16 @@ Public Class vwCompanyTypesDataAdapter
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
 		'
+		Dim rowsBefore As Integer = dataSet.xCompanyTypes.Rows.Count
 		Try
+			' Open connection.
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			' startRow 0 and maxRows -1 ask for every matching row.
 			executePrivate(0, -1)
 		Finally
 			Cleanup()
 		End Try
-		Return Nothing
+		Return dataSet.xCompanyTypes.Rows.Count - rowsBefore
 	End Function
 
 	Public Overloads Overridable Function FillPage( _
@@ -319,10 +318,6 @@ Public Class vwCompanyTypesDataAdapter
 				ByVal maxRows As Integer) As Integer Implements IvwCompanyTypesDataAdapter.FillPage
 		Initialize()
 		'
-		' Open connection.
-		'
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		'
 		vwCompanyTypesSet = dataSet
 		SetFillParameters(strCompanyType, blnShow)
 		AV8strComp = strCompanyType
@@ -332,6 +327,8 @@ Public Class vwCompanyTypesDataAdapter
 		reverseOrderString = GetOrderString(Order, False)
 		'
 		Try
+			' Open connection.
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(startRow, maxRows)
 		Finally
 			Cleanup()
@@ -356,8 +353,8 @@ Public Class vwCompanyTypesDataAdapter
 		' 
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		' 
-		Dim strWhereClause As String = " WHERE ([CompanyTypeName] like '%' + @strCompanyType + '%') AND ([CompanyTypeShow] = @blnShow)"
-		scmdbuf = "SELECT COUNT(*) FROM [xCompanyTypes]" & strWhereClause & "  "
+		Dim strWhereClause As String = " WHERE " & filterString & "  (TM1.[CompanyTypeName] like '%' + @strCompanyType + '%') AND (TM1.[CompanyTypeShow] = @blnShow)"
+		scmdbuf = "SELECT COUNT(*) FROM [xCompanyTypes] TM1" & strWhereClause & "  "
 
 		' 
 		'Using ReadWriteCommand
@@ -395,12 +392,16 @@ Public Class vwCompanyTypesDataAdapter
 		' 
 		If maxRows >= 0 Then
 			' Using Page Size
+			Dim pageOrderString As String = orderString
+			If pageOrderString = "" Then
+				pageOrderString = " ORDER BY TM1.[CompanyTypeID]"
+			End If
 			If startRow = 0 Then
 				' First page
 				scmdbuf = "SELECT TOP " + maxRows.ToString() + "  TM1.[CompanyTypeID], TM1.[CompanyTypeName], TM1.[CompanyTypeShow]" _
 				 & " FROM [xCompanyTypes] TM1" _
 				 & m_WhereString & "" _
-					 & orderString & ""
+					 & pageOrderString & ""
 			Else
 				' Following pages
 				Dim sWhereSepTmp As String = m_WhereString
@@ -434,11 +435,11 @@ Public Class vwCompanyTypesDataAdapter
 							  + " SELECT TOP " + startRow.ToString() + " TM1.[CompanyTypeID] " _
 								  + " FROM [xCompanyTypes] TM1" _
 								  + m_WhereString & "" _
-								  + orderString _
+								  + pageOrderString _
 								+ ")" _
-							  + orderString _
+							  + pageOrderString _
 						  + ")" _
-						  + orderString _
+						  + pageOrderString _
 						  + ""
 			End If
 		Else
@@ -530,9 +531,9 @@ Public Class vwCompanyTypesDataAdapter
         m_CompanyTypeName = ""
         m__CompanyTypeShowIsNull = False
         m_CompanyTypeShow = False
-        ' A transaction set explicitly is kept. Otherwise the transaction stored in the thread's
-        ' named slot is used, or Nothing if the slot is empty.
-        If Transaction Is Nothing Then
+        ' A transaction set explicitly is kept while it is active. Otherwise the transaction stored
+        ' in the thread's named slot is used, or Nothing if the slot is empty.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Dim slot As LocalDataStoreSlot = Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)
             Transaction = CType(Thread.GetData(slot), IDbTransaction)
         End If
