@@ -20,6 +20,9 @@ Public Class vwCompanyTypesDataReader
 	End Sub
 
     Private Sub init_reader()
+        Dispose()
+        xCompanyTypesSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         'Reader initialization
         orderString = GetOrderString(Me.Order, True)
@@ -90,10 +93,10 @@ Public Class vwCompanyTypesDataReader
             ' The nested Finally blocks make sure the connection is closed and the store disposed
             ' even when closing the reader throws.
             Try
-                xCompanyTypesSelect3.Close()
+                If xCompanyTypesSelect3 IsNot Nothing Then xCompanyTypesSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -203,7 +206,7 @@ Public Class vwCompanyTypesDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -213,7 +216,7 @@ Public Class vwCompanyTypesDataReader
         m_WhereString = ""
         lV8strComp = ""
         '
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Dim slot As LocalDataStoreSlot = Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)
             Transaction = CType(Thread.GetData(slot), IDbTransaction)
         End If
