@@ -221,11 +221,10 @@ Public Class vwConfigurationsDataAdapter
 	Private Sub SetFillParameters(ByVal strKey as String, ByVal strValue as String, ByVal strPC as String)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = strKey
-			fillDataParameters(1).Value = strValue
-			fillDataParameters(2).Value = strPC
-		Else
 		End if
+		fillDataParameters(0).Value = strKey
+		fillDataParameters(1).Value = strValue
+		fillDataParameters(2).Value = strPC
 	End Sub
 
 	Function Fill(ByVal dataSet As vwConfigurationsDataSet, ByVal strKey as String, ByVal strValue as String, ByVal strPC as String) As Integer Implements IvwConfigurationsDataAdapter.Fill
@@ -233,7 +232,6 @@ Public Class vwConfigurationsDataAdapter
 		' therefore run before the connection is taken and before the filter values below are
 		' stored.
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		vwConfigurationsSet = dataSet
 
 		SetFillParameters(strKey, strValue, strPC)
@@ -244,21 +242,22 @@ Public Class vwConfigurationsDataAdapter
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
 
-		' Cleanup disposes the data store even when the query fails.
+		Dim rowsBefore As Integer = dataSet.xConfigurations.Rows.Count
+		' Cleanup disposes the data store even when the connection or the query fails.
 		try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(0, -1)
 		Finally
 			Cleanup()
 		End Try
-		' Returns 0, not the number of rows read.
-		Return 0
+		' Returns the number of rows read.
+		Return dataSet.xConfigurations.Rows.Count - rowsBefore
 	End Function
 
 	Function FillPage(ByVal dataSet As vwConfigurationsDataSet, ByVal strKey as String, ByVal strValue as String, ByVal strPC as String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwConfigurationsDataAdapter.FillPage
 		' Same steps as Fill. startRow is zero based, and a negative maxRows reads every row from
 		' the start.
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		vwConfigurationsSet = dataSet
 
 		SetFillParameters(strKey, strValue, strPC)
@@ -270,6 +269,7 @@ Public Class vwConfigurationsDataAdapter
 		reverseOrderString = GetOrderString(Order, False)
 
 		try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(startRow, maxRows)
 		Finally
 			Cleanup()
@@ -292,8 +292,8 @@ Public Class vwConfigurationsDataAdapter
 
 		' Each field is matched by substring. NULL never satisfies LIKE, so rows with a NULL in
 		' any of the three columns are not counted.
-		m_WhereString = " WHERE (" + "[ConfigurationKey]" + " like '%' + @strKey + '%') AND (" + "[ConfigurationValue]" + " like '%' + @strValue + '%') AND (" + "[ConfigurationPC]" + " like '%' + @strPC + '%')"
-		scmdbuf = "SELECT COUNT(*)" + " FROM [" + "xConfigurations" + "]" + m_WhereString + "  "
+		m_WhereString = " WHERE " + filterString + " (" + "TM1.[ConfigurationKey]" + " like '%' + @strKey + '%') AND (" + "TM1.[ConfigurationValue]" + " like '%' + @strValue + '%') AND (" + "TM1.[ConfigurationPC]" + " like '%' + @strPC + '%')"
+		scmdbuf = "SELECT COUNT(*)" + " FROM [" + "xConfigurations" + "]" + " TM1" + m_WhereString + "  "
 		cmxConfigurationsSelect1 = connDefault.GetCommand(scmdbuf, False)
 		' Parameters are added only to a command that has none. A command that already has them
 		' only gets new values below.
@@ -334,9 +334,9 @@ Public Class vwConfigurationsDataAdapter
 			Return Fill(vwConfigurationsSet)
 		Else
 			vwConfigurationsSet = New vwConfigurationsDataSet()
-			Fill(vwConfigurationsSet)
+			Dim rowsLoaded As Integer = Fill(vwConfigurationsSet)
 			dataSet.Merge(vwConfigurationsSet)
-			Return 0
+			Return rowsLoaded
 		End If
 	End Function
 
@@ -358,7 +358,7 @@ Public Class vwConfigurationsDataAdapter
 	''' </summary>
 	Function Fill(ByVal dataSet As vwConfigurationsDataSet) As Integer Implements IvwConfigurationsDataAdapter.Fill
 		If fillDataParameters IsNot Nothing Then
-			Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString())
+			Return Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString())
 		Else
 			Throw New System.ArgumentException()
 		End If
@@ -504,9 +504,9 @@ Public Class vwConfigurationsDataAdapter
 		m__ConfigurationPCIsNull = false
 		m_ConfigurationPC = ""
 
-		' With no explicit transaction, the one stored in this thread's named data slot is used.
-		' Once set, it is kept for later calls.
-		If Transaction Is Nothing Then
+		' With no explicit transaction, or once the one held has ended, the one stored in this
+		' thread's named data slot is used.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
 	End Sub
