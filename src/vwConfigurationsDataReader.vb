@@ -74,6 +74,7 @@ Public Class vwConfigurationsDataReader
 	End Property
 
 	Public Function Open(ByVal strKey as String, ByVal strValue as String, ByVal strPC as String) as System.Data.IDataReader
+		Dispose()
 		init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -110,10 +111,10 @@ Public Class vwConfigurationsDataReader
 		If Not (m_Disposed) Then
 			m_Disposed = True
 			Try
-				xConfigurationsSelect3.Close()
+				If xConfigurationsSelect3 IsNot Nothing Then xConfigurationsSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -200,7 +201,7 @@ Public Class vwConfigurationsDataReader
 	End Function
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -211,8 +212,9 @@ Public Class vwConfigurationsDataReader
 		lV8strKey = ""
 		lV9strValu = ""
 		lV10strPC = ""
-		' With no explicit transaction, the one in this thread's named data slot is used.
-		If Transaction Is Nothing Then
+		' With no explicit transaction, or once the one held has ended, the one in this thread's
+		' named data slot is used.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
 	End Sub
