@@ -71,6 +71,7 @@ Partial Public Class vwContactsDataReader
     ''' </summary>
     Public Function Open(ByVal strCode As String, ByVal strFirstName As String, ByVal strLastName As String, ByVal intCompanyID As Integer) As IDataReader
 
+        If Not m_Disposed AndAlso dsDefault IsNot Nothing Then Dispose()
         init_reader()
 
 
@@ -131,10 +132,10 @@ Partial Public Class vwContactsDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                xContactsSelect3.Close()
+                If xContactsSelect3 IsNot Nothing Then xContactsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -211,7 +212,7 @@ Partial Public Class vwContactsDataReader
     ' Should be called by the Dispose method
     '
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
 
@@ -223,9 +224,9 @@ Partial Public Class vwContactsDataReader
         lV9strFirs = ""
         lV10strLas = ""
 
-        ' An explicitly set Transaction wins. Otherwise the one in the thread's named slot is
-        ' taken, and it stays set for later Opens.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction wins while it is active. Otherwise the one in the thread's
+        ' named slot is taken.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
