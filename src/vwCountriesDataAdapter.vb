@@ -134,8 +134,8 @@ Public ReadOnly Property TableMappings() As ITableMappingCollection Implements I
    End Property
 
 Public Overridable Function [FillSchema](ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-	Dim tables As DataTable() = New DataTable(dataSet.Tables.Count){}
-	dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+	Dim tables As DataTable() = New DataTable(dataSet.Tables.Count - 1){}
+	dataSet.Tables.CopyTo(tables, 0)
        Return tables
 End Function
 
@@ -167,15 +167,15 @@ End Function
    End Function
 
 ''' <summary>
-''' Values are stored only when the parameter array is first created. Later calls keep the
-''' values from that first call.
+''' The parameter array is created on the first call. Every call stores the given values in
+''' it.
 ''' </summary>
 Private Sub SetFillParameters (ByVal strCode as String, ByVal strName as String)
      If fillDataParameters Is Nothing Then
        Dim parameters As IDataParameter() = GetFillParameters()
+     End If
 	fillDataParameters(0).Value = strCode
 	fillDataParameters(1).Value = strName
-     End If
 End Sub
 
   Public Overridable  Function [Fill](ByVal dataSet As vwCountriesDataSet, ByVal strCode As String, ByVal strName As String) As Integer Implements IvwCountriesDataAdapter.Fill
