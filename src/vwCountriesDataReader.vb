@@ -43,6 +43,9 @@ End Sub
 ''' again after Dispose.
 ''' </summary>
 Private Sub init_reader
+If Not m_Disposed AndAlso dsDefault IsNot Nothing Then Dispose()
+xCountriesSelect3 = Nothing
+connDefault = Nothing
 Initialize
 orderString = GetOrderString(Order, true)
 reverseOrderString = GetOrderString(Order, false)
@@ -99,12 +102,12 @@ Public Sub Dispose() Implements IDisposable.Dispose
 ' Set before the work begins, so repeated Close or Dispose calls do nothing.
 m_Disposed = True
 Try
-xCountriesSelect3.Close
+If xCountriesSelect3 IsNot Nothing Then xCountriesSelect3.Close
 Finally
 ' The nested Finally blocks still close the connection and dispose the store if
 ' closing the reader throws.
 Try
-	connDefault.Close()
+	If connDefault IsNot Nothing Then connDefault.Close()
 Finally
 	Cleanup
 End Try
@@ -198,7 +201,7 @@ Public OrderAttributeString As String
 End Class
 
 Protected Sub Cleanup()
-dsDefault.Dispose()
+If dsDefault IsNot Nothing Then dsDefault.Dispose()
 End Sub
 
 Private Sub Initialize 
