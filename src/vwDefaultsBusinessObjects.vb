@@ -186,8 +186,8 @@ Public Class vwDefaultsDataAdapter
                                     ByVal schemaType As System.Data.SchemaType) _
                                     As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
         
-        Dim tables(dataSet.Tables.Count) As System.Data.DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As System.Data.DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -212,8 +212,8 @@ Public Class vwDefaultsDataAdapter
     Private Sub SetFillParameters(ByVal strKey As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strKey
         End If        
+        fillDataParameters(0).Value = strKey
     End Sub  
   
     Overridable Function Fill(ByVal dataSet As vwDefaultsDataSet, _
@@ -399,8 +399,10 @@ Public Class vwDefaultsDataAdapter
 
                 ' The innermost SELECT takes the first startRow IDs. The middle SELECT takes the
                 ' next maxRows IDs outside that set, and the outer SELECT reorders them. All three
-                ' use the same orderString, so every level ranks rows in the same sequence. This
-                ' relies on DefaultID identifying a row.
+                ' use the same order, so every level ranks rows in the same sequence; with Order
+                ' empty that order is DefaultID. This relies on DefaultID identifying a row.
+                Dim pageOrder As String = orderString
+                If pageOrder = "" Then pageOrder = " ORDER BY TM1.[DefaultID]"
                 Me.scmdbuf = "SELECT TM1.[DefaultKey], TM1.[DefaultValue], TM1.[DefaultID] " & _
                                 "FROM [xDefaults] TM1" & _
                                 " WHERE TM1.[DefaultID] IN (" & _
@@ -411,9 +413,9 @@ Public Class vwDefaultsDataAdapter
                                                             " SELECT TOP " & startRow.ToString & " TM1.[DefaultID] " & _
                                                             " FROM [xDefaults] TM1" & _
                                                                 m_WhereString & "" & _
-                                                                orderString & ")" & _
-                                                    orderString & ")" & _
-                                orderString & ""
+                                                                pageOrder & ")" & _
+                                                    pageOrder & ")" & _
+                                pageOrder & ""
             End If
         Else            ' RowCount not used : get all rows
             Me.scmdbuf = "SELECT TM1.[DefaultKey], TM1.[DefaultValue], TM1.[DefaultID] " & _
