@@ -43,6 +43,11 @@ Public Class vwDepartmentDataReader
     Dim m_Disposed, m_Closed As Boolean
 
     Private Sub init_reader()
+        ' Release anything still held from an earlier Open that was not closed
+        If m_Disposed = False Then Dispose()
+        xDepartmentSelect3 = Nothing
+        connDefault = Nothing
+
         ' Allow reader to be opened after reader has been closed
         Initialize()
 
@@ -109,10 +114,10 @@ Public Class vwDepartmentDataReader
             Try
                 ' Nested Finally blocks release the connection and store even when closing the
                 ' reader throws.
-                xDepartmentSelect3.Close()
+                If xDepartmentSelect3 IsNot Nothing Then xDepartmentSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -224,7 +229,7 @@ Public Class vwDepartmentDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
