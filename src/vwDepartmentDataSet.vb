@@ -89,6 +89,7 @@ Public Class vwDepartmentDataSet
     Public Overrides Function Clone() As DataSet
         Dim cln As vwDepartmentDataSet = CType(MyBase.Clone,vwDepartmentDataSet)
         cln.InitVars
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
@@ -417,7 +418,7 @@ Public Class vwDepartmentDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xDepartmentDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
