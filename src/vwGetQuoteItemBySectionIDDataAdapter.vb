@@ -199,9 +199,8 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
   End Property
 
   Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    ' A VB array bound is the upper index, so the array has Count + 1 slots and the last one
-    ' stays Nothing.
-    Dim datatables(dataSet.Tables.Count) As DataTable
+    ' A VB array bound is the upper index, so Count - 1 gives exactly Count slots.
+    Dim datatables(dataSet.Tables.Count - 1) As DataTable
 
     dataSet.Tables.CopyTo(datatables, 0)
 
