@@ -123,10 +123,10 @@ Public Class vwGetQuoteItemBySectionIDDataReader
             ' Each step sits in a Finally, so the connection and data store are still released if
             ' an earlier close throws.
             Try
-                qQuoteItemSelect3.Close()
+                If qQuoteItemSelect3 IsNot Nothing Then qQuoteItemSelect3.Close()
             Finally
                 Try
-                     connDefault.Close()
+                     If connDefault IsNot Nothing Then connDefault.Close()
                  Finally
                      Cleanup()
                  End Try
@@ -193,7 +193,7 @@ Public Class vwGetQuoteItemBySectionIDDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
