@@ -180,9 +180,8 @@ Public Class vwGetSectionByQuoteIDDataAdapter
     Private Sub SetFillParameters(ByVal lngQuoteID As Long)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngQuoteID
-            Return
         End If
+        fillDataParameters(0).Value = lngQuoteID
     End Sub
     Public Overridable Overloads Function Fill(ByVal dataSet As vwGetSectionByQuoteIDDataSet, ByVal lngQuoteID As Long) As Integer Implements IvwGetSectionByQuoteIDDataAdapter.Fill
         ' Initialize resets AV8lngQuot to 0, so it must run before the quote ID is stored.
