@@ -61,6 +61,11 @@ Public Class vwItemByItemCodeDataReader
 	''' stays open until Close or Dispose.
 	''' </summary>
 	Public Function Open(ByVal strItemCode As String) As IDataReader
+		If Not m_Disposed AndAlso dsDefault IsNot Nothing Then
+			Dispose()
+			connDefault = Nothing
+			qItemSelect3 = Nothing
+		End If
 		init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -88,10 +93,10 @@ Public Class vwItemByItemCodeDataReader
 		If Not Me.m_Disposed Then
 			m_Disposed = True
 			Try
-				qItemSelect3.Close()
+				If qItemSelect3 IsNot Nothing Then qItemSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -185,7 +190,7 @@ Public Class vwItemByItemCodeDataReader
 
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 
 	End Sub
 
