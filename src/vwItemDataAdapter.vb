@@ -160,8 +160,8 @@ Public Class vwItemDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return (dataTables)
     End Function
 
@@ -198,10 +198,10 @@ Public Class vwItemDataAdapter
 	Private Sub SetFillParameters(ByVal strItemCode As String, ByVal strItemDescription As String, ByVal strSupplier As String)
 		If Me.fillDataParameters Is Nothing Then
 			Me.GetFillParameters()
-			Me.fillDataParameters(0).Value = strItemCode
-			Me.fillDataParameters(1).Value = strItemDescription
-			Me.fillDataParameters(2).Value = strSupplier
 		End If
+		Me.fillDataParameters(0).Value = strItemCode
+		Me.fillDataParameters(1).Value = strItemDescription
+		Me.fillDataParameters(2).Value = strSupplier
     End Sub
 
 
@@ -219,12 +219,13 @@ Public Class vwItemDataAdapter
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.qItem.Rows.Count
         Try
             Me.executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        Return (0)
+        Return (dataSet.qItem.Rows.Count - rowsBefore)
     End Function
 
 
@@ -317,8 +318,9 @@ Public Class vwItemDataAdapter
                 Return (Fill(vwItemSet))
             Else
                 vwItemSet = New vwItemDataSet()
-                Fill(vwItemSet)
+                Dim rowsAdded As Integer = Fill(vwItemSet)
                 dataSet.Merge(vwItemSet)
+                Return (rowsAdded)
             End If
             Return (0)
     End Function
@@ -339,7 +341,7 @@ Public Class vwItemDataAdapter
         ' Reuses the values held in fillDataParameters. Each Value must already be set, because
         ' ToString on Nothing throws.
         If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString())
+            Return (Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString()))
         Else
             Throw New ArgumentException()
         End If
