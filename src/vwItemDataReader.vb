@@ -95,10 +95,10 @@ Public Class vwItemDataReader : Implements IDisposable
 		If Not m_Disposed Then
 			m_Disposed = True
 			Try
-				qItemSelect3.Close()
+				If qItemSelect3 IsNot Nothing Then qItemSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -199,7 +199,7 @@ End Sub
 	End Function
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
