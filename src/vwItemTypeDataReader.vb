@@ -89,6 +89,8 @@ Public Class vwItemTypeDataReader
     ''' Close this object when finished.
     ''' </summary>
     Public Function Open() As System.Data.IDataReader
+        ' Release anything left open by an earlier Open on this instance.
+        Dispose()
         ' Initialize working variables
         init_reader()
 
@@ -164,10 +166,10 @@ Public Class vwItemTypeDataReader
             Try
                 ' The nested Finally blocks close the connection and dispose the store even when
                 ' closing the reader throws.
-                Me.qItemTypeSelect3.Close()
+                If Not Me.qItemTypeSelect3 Is Nothing Then Me.qItemTypeSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -236,7 +238,7 @@ Public Class vwItemTypeDataReader
     ' **********************************************
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
