@@ -110,13 +110,13 @@ Public Class vwLeadTimeDataReader
             m_Disposed = True
 
             Try
-                Me.qLeadTimeSelect3.Close()
+                If Me.qLeadTimeSelect3 IsNot Nothing Then Me.qLeadTimeSelect3.Close()
 
             Finally
                 Try
-                    Me.connDefault.Close()
+                    If Me.connDefault IsNot Nothing Then Me.connDefault.Close()
                 Finally
-                    Me.Cleanup()
+                    If Me.dsDefault IsNot Nothing Then Me.Cleanup()
                 End Try
             End Try
         End If
