@@ -87,6 +87,7 @@ Public Class vwLeadTimeDataSet
     Public Overrides Function Clone() As DataSet
         Dim cln As vwLeadTimeDataSet = CType(MyBase.Clone, vwLeadTimeDataSet)
         cln.InitVars
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
@@ -406,7 +407,7 @@ Public Class vwLeadTimeDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "qLeadTimeDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
