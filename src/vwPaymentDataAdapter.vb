@@ -166,14 +166,13 @@ Public Sub New()
     End Function
 
     ''' <summary>
-    ''' The value is stored only when the parameter array does not exist yet. Later calls leave the
-    ''' first stored description in place.
+    ''' Creates the parameter array if needed and stores the description in it on every call.
     ''' </summary>
     Private Sub SetFillParameters(ByVal strPaymentDescription As String)
         If Me.fillDataParameters Is Nothing Then
             Me.GetFillParameters()
-                Me.fillDataParameters(0).Value = strPaymentDescription
         End If
+        Me.fillDataParameters(0).Value = strPaymentDescription
     End Sub
 
     ''' <summary>
@@ -300,7 +299,7 @@ End Function
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As vwPaymentDataSet) As Integer Implements IvwPaymentDataAdapter.Fill
 
-		If Not Me.fillDataParameters Is Nothing Then
+		If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
 			Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString())  
 		Else
 			Throw New ArgumentException    
@@ -311,7 +310,7 @@ End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As vwPaymentDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwPaymentDataAdapter.FillPage
 
-		If Not Me.fillDataParameters Is Nothing Then
+		If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
         	FillPage(dataSet, Me.fillDataParameters(0).Value.ToString(), startRow, maxRows)
 		Else
 			Throw New ArgumentException    
