@@ -65,6 +65,7 @@ Public Sub New()
 
     Public Overloads Function Open( strPaymentDescription As String) As System.Data.IDataReader
 
+    If dsDefault IsNot Nothing AndAlso Not m_Disposed Then Dispose()
     init_reader()
     m_Closed=False
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -102,12 +103,12 @@ Public Sub New()
         If Not m_Disposed Then
             m_Disposed = True
             Try
-    qPaymentSelect3.Close()
+    If qPaymentSelect3 IsNot Nothing Then qPaymentSelect3.Close()
             Finally
                 Try
-                connDefault.Close()
+                If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If dsDefault IsNot Nothing Then Cleanup()
                 End Try
             End Try
         End If
