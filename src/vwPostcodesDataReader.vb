@@ -135,10 +135,10 @@ Public Class vwPostcodesDataReader
 			' The nested Finally blocks close the connection and dispose the data store even if
 			' closing the reader throws.
 			Try
-				xPostcodesSelect3.Close()
+				If xPostcodesSelect3 IsNot Nothing Then xPostcodesSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -258,7 +258,7 @@ Public Class vwPostcodesDataReader
 
     #Region "Generic Routines"
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 	#End Region
