@@ -84,6 +84,7 @@ Public Class vwPostcodesDataSet
     Public Overrides Function Clone() As DataSet
         Dim newVWPOSTCODESDataSet As vwPostcodesDataSet = CType(MyBase.Clone, vwPostcodesDataSet)
         newVWPOSTCODESDataSet.InitVars()
+        newVWPOSTCODESDataSet.SchemaSerializationMode = Me.SchemaSerializationMode
         Return newVWPOSTCODESDataSet
     End Function
 
@@ -405,7 +406,7 @@ Public Class vwPostcodesDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As New XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xPostcodesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
