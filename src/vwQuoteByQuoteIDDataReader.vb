@@ -161,6 +161,7 @@ Public Class vwQuoteByQuoteIDDataReader
     ''' </summary>
     Public Function Open(ByVal longQuoteID As Long) As IDataReader
 
+        If dsDefault IsNot Nothing AndAlso Not m_Disposed Then Dispose()
         init_reader()
 
         m_Closed = False
@@ -194,13 +195,13 @@ Public Class vwQuoteByQuoteIDDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                qQuoteSelect3.Close()
+                If qQuoteSelect3 IsNot Nothing Then qQuoteSelect3.Close()
             Finally
 
                 ' Nested Finally blocks close the connection and dispose the store even when
                 ' closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -275,7 +276,7 @@ Public Class vwQuoteByQuoteIDDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
 
