@@ -182,8 +182,8 @@ Public Class vwQuoteDataAdapter
 
        Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
            Dim cloneDataTable() As DataTable
-           ReDim cloneDataTable(dataSet.Tables.Count)
-           dataSet.Tables.CopyTo(cloneDataTable, dataSet.Tables.Count)
+           ReDim cloneDataTable(dataSet.Tables.Count - 1)
+           dataSet.Tables.CopyTo(cloneDataTable, 0)
            Return cloneDataTable
        End Function
 	
@@ -230,6 +230,7 @@ Public Class vwQuoteDataAdapter
 	Private Sub SetFillParameters(ByVal strQuoteNo As String, ByVal strCustomer As String, ByVal strCustomerFirstName As String, ByVal strCustomerLastName As String, ByVal strStage As String, ByVal dtFrom As DateTime, ByVal dtTo As DateTime)
 		If (fillDataParameters Is Nothing) Then
 			GetFillParameters()
+		End If
                fillDataParameters(0).Value = strQuoteNo
                fillDataParameters(1).Value = strCustomer
                fillDataParameters(2).Value = strCustomerFirstName
@@ -237,7 +238,6 @@ Public Class vwQuoteDataAdapter
                fillDataParameters(4).Value = strStage
                fillDataParameters(5).Value = dtFrom
                fillDataParameters(6).Value = dtTo
-		End If
        End Sub
 	' Fill
 	
