@@ -52,6 +52,18 @@ Implements IDisposable
     ''' the next Open. Each Open creates a fresh DataStore.
     ''' </summary>
     Private Sub init_reader()
+        If Not Me.m_Disposed AndAlso Me.dsDefault IsNot Nothing Then
+            Me.m_Disposed = True
+            Try
+                If Me.qQuoteSelect3 IsNot Nothing Then Me.qQuoteSelect3.Close()
+            Finally
+                Try
+                    If Me.connDefault IsNot Nothing Then Me.connDefault.Close()
+                Finally
+                    Me.Cleanup()
+                End Try
+            End Try
+        End If
         Me.Initialize()
         Me.orderString = Me.GetOrderString(Me.Order)
         Me.reverseOrderString = Me.GetOrderString(Me.Order, False)
