@@ -216,8 +216,8 @@ Public Class vwQuoteFollowupDataAdapter
     End Property
 
     Public Overridable Function FillSchema( dataSet As DataSet,  schemaType As SchemaType) as DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim firstTable(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(firstTable, dataSet.Tables.Count)
+        Dim firstTable(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(firstTable, 0)
         Return  firstTable
     End Function
 
@@ -256,7 +256,7 @@ Public Class vwQuoteFollowupDataAdapter
             GetFillParameters()
                     fillDataParameters(0).Value = intQuoteID
         Else
-            Return
+            fillDataParameters(0).Value = intQuoteID
         End If
 
 
