@@ -148,13 +148,13 @@ Public Class vwQuoteFollowupDataReader
     ''' close the connection and dispose the store if closing the reader throws.
     ''' </summary>
     Public Sub Dispose() Implements System.IDisposable.Dispose
-        If Not m_Disposed Then
+        If Not m_Disposed AndAlso dsDefault IsNot Nothing Then
             m_Disposed = True
             Try 
-                qQuoteFollowupSelect3.Close()
+                If qQuoteFollowupSelect3 IsNot Nothing Then qQuoteFollowupSelect3.Close()
             Finally 
                 Try 
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally 
                     Cleanup()
                 End Try 
