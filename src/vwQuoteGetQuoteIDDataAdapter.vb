@@ -204,7 +204,7 @@ Public Class vwQuoteGetQuoteIDDataAdapter
         Dim tables As DataTable()
 
         ' Create an array that Includes the current tables
-        ReDim tables(dataSet.Tables.Count)
+        ReDim tables(dataSet.Tables.Count - 1)
         dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
@@ -246,9 +246,9 @@ Public Class vwQuoteGetQuoteIDDataAdapter
     Private Sub SetFillParameters(dtFrom As Date, dtTo As Date)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = dtFrom
-            fillDataParameters(1).Value = dtTo
         End If
+        fillDataParameters(0).Value = dtFrom
+        fillDataParameters(1).Value = dtTo
     End Sub
 
 #End Region
