@@ -96,7 +96,10 @@ Public Class vwQuoteGetQuoteIDDataReader
     ''' </Summary>
     Public Function Open(dtFrom As Date, dtTo As Date) As IDataReader
         ' Every Open rebuilds the order strings and creates a fresh DataStore, so Order and Filter
-        ' changes made before the call take effect.
+        ' changes made before the call take effect. Resources from an earlier Open are released first.
+        If Not m_Disposed Then
+            Dispose()
+        End If
         init_reader()
 
         m_Closed = false
@@ -145,10 +148,14 @@ Public Class vwQuoteGetQuoteIDDataReader
         ' The nested Finally blocks close the connection and dispose the DataStore even when
         ' closing the reader throws.
         Try
-            qQuoteSelect3.Close()
+            If qQuoteSelect3 IsNot Nothing Then
+                qQuoteSelect3.Close()
+            End If
         Finally
             Try
-                connDefault.Close()
+                If connDefault IsNot Nothing Then
+                    connDefault.Close()
+                End If
             Finally
                 Cleanup()
             End Try
@@ -303,7 +310,9 @@ Public Class vwQuoteGetQuoteIDDataReader
 
     ' Instance cleanup
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then
+            dsDefault.Dispose()
+        End If
     End Sub
 
     ' Initialize
