@@ -167,8 +167,8 @@ Public Class vwQuoteItemDataAdapter
 
    Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
       ' Only a simulated implementation is given here.
-      Dim dataTables(dataSet.Tables.Count) As DataTable
-      dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+      Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+      dataSet.Tables.CopyTo(dataTables, 0)
       Return dataTables
    End Function
 
@@ -195,15 +195,14 @@ Public Class vwQuoteItemDataAdapter
    End Function
 
    ''' <summary>
-   ''' The quote id is stored only when this call creates the parameter array.
+   ''' The parameter array is created if needed, and the quote id is stored on each call.
    ''' </summary>
    private Sub SetFillParameters(byval intQuoteID As integer)
       If Me.fillDataParameters Is Nothing Then
          GetFillParameters()
-        
-         fillDataParameters(0).Value = intQuoteID
-
       End If
+        
+      fillDataParameters(0).Value = intQuoteID
    End Sub
 
    ' Fill DataSet methods.
@@ -353,7 +352,7 @@ Public Class vwQuoteItemDataAdapter
             ' ROW_NUMBER needs an ORDER BY, so Order must hold at least one attribute for any page
             ' that starts after row 0. Rows are numbered from 1, so startRow 20 with maxRows 10
             ' selects rows 21 through 30.
-            scmdbuf = ((" SELECT * FROM ( SELECT" + " " + " TM1.[QuoteItemID], " + "T2.[ItemCode], " + "TM1.[QuoteItemDescription], " + "TM1.[QuoteItemQty], " + "TM1.[QuoteItemPrice], " + "T3.[WarrantyDescription], " + "TM1.[ItemID], " + "TM1.[QuoteID], " + "TM1.[QuoteSectionID], " + "T2.[LeadTimeID], " + "T2.[WarrantyID], " + "ROW_NUMBER() OVER " + " ( " + orderString + " ) AS DK_PAGENUM " + " " + " FROM " + "(" + "(" + "[qQuoteItem] TM1" + " INNER JOIN " + "[qItem] T2" + " ON " +"T2.[ItemID]" + " = " + "TM1.[ItemID]" )+ ")" + " INNER JOIN " +"[qWarranty] T3" + " ON " + "T3.[WarrantyID]" + " = " + "T2.[WarrantyID]" + ")" + " " + m_WhereString + " )" + " " + "AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow  + 1).ToString + " AND " + (startRow + maxRows).ToString)
+            scmdbuf = ((" SELECT * FROM ( SELECT" + " " + " TM1.[QuoteItemID], " + "T2.[ItemCode], " + "TM1.[QuoteItemDescription], " + "TM1.[QuoteItemQty], " + "TM1.[QuoteItemPrice], " + "T3.[WarrantyDescription], " + "TM1.[ItemID], " + "TM1.[QuoteID], " + "TM1.[QuoteSectionID], " + "T2.[LeadTimeID], " + "T2.[WarrantyID], " + "ROW_NUMBER() OVER " + " ( " + orderString + " ) AS DK_PAGENUM " + " " + " FROM " + "(" + "(" + "[qQuoteItem] TM1" + " INNER JOIN " + "[qItem] T2" + " ON " +"T2.[ItemID]" + " = " + "TM1.[ItemID]" )+ ")" + " INNER JOIN " +"[qWarranty] T3" + " ON " + "T3.[WarrantyID]" + " = " + "T2.[WarrantyID]" + ")" + " " + m_WhereString + " )" + " " + "AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow  + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM")
 
          End If
       Else
