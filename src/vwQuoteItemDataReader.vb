@@ -73,6 +73,8 @@ Public Class vwQuoteItemDataReader
 
 	Public Function Open(ByVal intQuoteID As Integer) As IDataReader
 		
+		'Release the reader, connection and store of an earlier Open that was not closed
+		If Not dsDefault Is Nothing Then Dispose()
 		'Initialize the DataReader
 		init_reader()
 		'If successful, set the reader as Opened
@@ -116,10 +118,10 @@ Public Class vwQuoteItemDataReader
 		If Not m_Disposed Then
 			m_Disposed = True
 			Try
-				qQuoteItemSelect3.Close()
+				If Not qQuoteItemSelect3 Is Nothing Then qQuoteItemSelect3.Close()
 			Finally
 				Try
-					ConnDefault.Close()
+					If Not ConnDefault Is Nothing Then ConnDefault.Close()
 				Finally
 					'Call the cleanup method and indicate
 					'the clean up is occuring while closing the dao
@@ -257,7 +259,7 @@ Public Class vwQuoteItemDataReader
 
 	'cleanup data access object
 	Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
        
 	End Sub
 
