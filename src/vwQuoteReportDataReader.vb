@@ -57,6 +57,11 @@ Public Class vwQuoteReportDataReader
 	Public Function Open(ByVal intQuoteID As Int64) As IDataReader
 		' This builds a new DataStore on every Open and recomputes the sort from the current
 		' Order. Filter, Order and Transaction must therefore be set before this call.
+		If qQuoteItemSelect3 IsNot Nothing AndAlso Not qQuoteItemSelect3.IsClosed AndAlso Not m_Disposed Then
+			Throw New InvalidOperationException("The DataReader is already open.")
+		End If
+		' Releases what an earlier Open holds whose reader is closed or was never made.
+		Dispose()
 		init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -90,10 +95,10 @@ Public Class vwQuoteReportDataReader
 		If Not m_Disposed Then
 			m_Disposed = True
 			Try
-				qQuoteItemSelect3.Close()
+				If qQuoteItemSelect3 IsNot Nothing Then qQuoteItemSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -130,6 +135,9 @@ Public Class vwQuoteReportDataReader
 		Dim result As String = ""
 		Dim sub_result As String = ""
 
+		If ListOrder Is Nothing Then
+			Return result
+		End If
 		If ListOrder.Count > 0 Then
 			sub_result = " ORDER BY "
 		End If
@@ -215,7 +223,7 @@ Public Class vwQuoteReportDataReader
 		}
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
