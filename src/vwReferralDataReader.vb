@@ -84,6 +84,7 @@ Public Class vwReferralDataReader
         (ByVal strReferralDescription As String _
         ) As System.Data.IDataReader
 
+        Dispose()
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -121,10 +122,10 @@ Public Class vwReferralDataReader
             ' The flag is set first, so a repeated Close or Dispose does nothing.
             m_Disposed = True
             Try
-                qReferralSelect3.Close()
+                If qReferralSelect3 IsNot Nothing Then qReferralSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -210,7 +211,7 @@ Public Class vwReferralDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -219,9 +220,9 @@ Public Class vwReferralDataReader
         scmdbuf = ""
         m_WhereString = ""
         lV8strRefe = ""
-        ' With no explicit transaction, the one stored in the thread's named data slot is
-        ' used, so the reader joins that transaction.
-        If Transaction Is Nothing Then
+        ' With no explicit transaction, or one that has ended, the one stored in the thread's
+        ' named data slot is used, so the reader joins that transaction.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
