@@ -270,8 +270,8 @@ Public Class vwReportQuotePreviewDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema 
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(dataTables, 0)
 
         Return dataTables
     End Function
@@ -305,8 +305,8 @@ Public Class vwReportQuotePreviewDataAdapter
     Private Sub SetFillParameters(ByVal intQuoteID As Integer)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = intQuoteID
         End If
+        fillDataParameters(0).Value = intQuoteID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwReportQuotePreviewDataSet, ByVal intQuoteID As Integer) As Integer Implements IvwReportQuotePreviewDataAdapter.Fill
