@@ -13,6 +13,7 @@ Public Class vwReportQuotePreviewDataReader
     End Sub
 	
     Private Sub init_reader() 
+    	Dispose()
     	Initialize()
         ' These are recomputed on every Open, so a change to Order after construction takes
         ' effect.
@@ -93,11 +94,13 @@ Public Class vwReportQuotePreviewDataReader
         If Not  m_Disposed  Then
             m_Disposed = True
             Try
-                qQuoteItemSelect3.Close
+                If Not qQuoteItemSelect3 Is Nothing Then qQuoteItemSelect3.Close
             Finally
+                qQuoteItemSelect3 = Nothing
                 Try
-                    connDefault.close
+                    If Not connDefault Is Nothing Then connDefault.close
                 Finally
+                   connDefault = Nothing
                    Cleanup()
                 End Try
             End Try
@@ -185,7 +188,8 @@ Public Class vwReportQuotePreviewDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
+        dsDefault = Nothing
     End Sub
 
     Private Sub Initialize()
