@@ -168,8 +168,8 @@ Public Class vwSectionByCodeDataAdapter
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
         Dim resultTables As DataTable()
 
-        ReDim resultTables(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(resultTables, dataSet.Tables.Count)
+        ReDim resultTables(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(resultTables, 0)
         Return resultTables
     End Function
 
@@ -199,9 +199,8 @@ Public Class vwSectionByCodeDataAdapter
 
         If Me.fillDataParameters Is Nothing Then
             GetFillParameters()
-            Me.fillDataParameters(0).Value = strSectionCode
-            Return
         End If
+        Me.fillDataParameters(0).Value = strSectionCode
     End Sub
 
     ''' <summary>
