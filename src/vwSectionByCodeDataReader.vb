@@ -63,6 +63,8 @@ Public Class vwSectionByCodeDataReader
 #Region "Init_reader"
 
     Private Sub init_reader()
+        Dispose()
+
         ' Initialize runs before the DataStore is built, so a transaction from the thread slot is
         ' already in place when Open requests a connection.
         Initialize()
@@ -128,11 +130,13 @@ Public Class vwSectionByCodeDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                qQuoteSectionSelect3.Close()
+                If qQuoteSectionSelect3 IsNot Nothing Then qQuoteSectionSelect3.Close()
             Finally
+                qQuoteSectionSelect3 = Nothing
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
+                    connDefault = Nothing
                     Cleanup()
                 End Try
             End Try
@@ -232,7 +236,8 @@ Public Class vwSectionByCodeDataReader
 #Region "Cleanup"
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
+        dsDefault = Nothing
     End Sub
 
 #End Region
@@ -246,9 +251,9 @@ Public Class vwSectionByCodeDataReader
         Me.scmdbuf = ""
         Me.m_WhereString = ""
 
-        ' When no transaction was set, the one stored in the thread's named data slot is used; it
-        ' may still be Nothing.
-        If Me.Transaction Is Nothing Then
+        ' When no transaction was set, or the one held has finished, the one stored in the thread's
+        ' named data slot is used; it may still be Nothing.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
