@@ -137,12 +137,12 @@ Public Class vwStageDataReader
 		If Not m_Disposed Then
 			m_Disposed = True
 			Try
-				qStageSelect3.Close()
+				If qStageSelect3 IsNot Nothing Then qStageSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
-					Cleanup()
+					If dsDefault IsNot Nothing Then Cleanup()
 				End Try
 			End Try
 		End If
@@ -246,9 +246,9 @@ Public Class vwStageDataReader
 
 		lV8strStag = ""
 
-		' An explicitly set Transaction wins; otherwise the thread's named slot is read once
-		' and kept on this instance.
-		If Me.Transaction Is Nothing Then
+		' An explicitly set Transaction wins while it is active; otherwise the thread's named slot
+		' is read again.
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
