@@ -234,35 +234,34 @@ Public Class vwStatesDataAdapter
     Private Sub SetFillParameters(ByVal strName as String)
         If Me.fillDataParameters Is Nothing Then
             GetFillParameters
-            Me.fillDataParameters(0).Value = strName
-        Else
-            Return
         End If
+        Me.fillDataParameters(0).Value = strName
     End Sub
 #End Region
     
     ''' <summary>
     ''' Runs Initialize first so the ambient transaction is known before the connection is
-    ''' requested. maxRows -1 means no row limit. Always returns 0; the rows are in dataSet.xStates.
+    ''' requested. maxRows -1 means no row limit. Returns the number of rows added to dataSet.xStates.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As vwStatesDataSet, ByVal strName as String) As Integer Implements IvwStatesDataAdapter.Fill
         ' better do this at the beginning if it gets called more than once.
 		Initialize
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     
         vwStatesSet = dataSet
         SetFillParameters(strName)
         AV8strName=strName
         orderString = GetOrderString(Order,true)
         reverseOrderString = GetOrderString(Order,false)
+        Dim rowsBefore As Integer = dataSet.xStates.Rows.Count
         ' Cleanup is in Finally so the data store is disposed even when the query throws.
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
 
-        Return 0
+        Return dataSet.xStates.Rows.Count - rowsBefore
 
     End Function
     
@@ -273,7 +272,6 @@ Public Class vwStatesDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As vwStatesDataSet, ByVal strName as String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwStatesDataAdapter.FillPage
         ' better do this at the beginning if it gets called more than once.
 		Initialize
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     
         vwStatesSet = dataSet
         SetFillParameters(strName)
@@ -281,6 +279,7 @@ Public Class vwStatesDataAdapter
         orderString = GetOrderString(Order,true)
         reverseOrderString = GetOrderString(Order,false)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -291,8 +290,8 @@ Public Class vwStatesDataAdapter
     End Function
     
     ''' <summary>
-    ''' Does not call Initialize, so it uses Transaction as it stands. Filter and Order do not
-    ''' affect the count.
+    ''' Does not call Initialize, so it uses Transaction as it stands. Filter applies as in Fill;
+    ''' Order does not affect the count.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strName as String) As Integer Implements IvwStatesDataAdapter.GetRecordCount
         Try
@@ -307,9 +306,9 @@ Public Class vwStatesDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     
 
-        ' Only the name match is counted; Filter is not part of this WHERE.
-        Dim sWhere as String = " WHERE [StateName] like '%' + @strName + '%'"
-        scmdbuf = "SELECT COUNT(*) FROM [xStates]" & sWhere & "  "
+        ' Filter goes before the name match, as in executePrivate.
+        Dim sWhere as String = " WHERE " & filterString & "  TM1.[StateName] like '%' + @strName + '%'"
+        scmdbuf = "SELECT COUNT(*) FROM [xStates] TM1" & sWhere & "  "
         cmxStatesSelect1 = connDefault.GetCommand(scmdbuf, False)
 
         ' @strName is added only when the command has no parameters yet, so a command that already
@@ -351,10 +350,10 @@ Public Class vwStatesDataAdapter
         Else
         
             vwStatesSet = new vwStatesDataSet
-            Fill(vwStatesSet)
+            Dim rowsLoaded As Integer = Fill(vwStatesSet)
             ' dataAdapter always produces a single table/shape, even if filling the dataSet containing muliple tables.
             dataSet.Merge(vwStatesSet)
-            Return 0
+            Return rowsLoaded
         End If
         
 	End Function
@@ -377,12 +376,12 @@ Public Class vwStatesDataAdapter
     End Function
     
     ''' <summary>
-    ''' Reuses the name held in fillDataParameters. Throws ArgumentException when no parameters were
-    ''' ever created.
+    ''' Reuses the name held in fillDataParameters. Throws ArgumentException when no name was ever
+    ''' stored.
     ''' </summary>
     Public Overridable Function Fill( Byval dataSet as vwStatesDataSet) As Integer Implements IvwStatesDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, fillDataParameters(0).Value.ToString)
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            Return Fill(dataSet, fillDataParameters(0).Value.ToString)
         Else
 	        Throw New ArgumentException
         End If
@@ -390,7 +389,7 @@ Public Class vwStatesDataAdapter
     End Function
     
     Public Overridable Function FillPage(ByVal dataSet As vwStatesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwStatesDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString, startRow, maxRows)
         Else
 	        Throw New ArgumentException
@@ -524,8 +523,8 @@ Public Class vwStatesDataAdapter
     
     
     ''' <summary>
-    ''' The raw condition is kept for the getter. The derived filterString is used by the next Fill
-    ''' or FillPage, not by GetRecordCount.
+    ''' The raw condition is kept for the getter. The derived filterString is used by the next Fill,
+    ''' FillPage or GetRecordCount.
     ''' </summary>
     Public Property Filter() As String Implements IvwStatesDataAdapter.Filter
     Get
@@ -555,8 +554,8 @@ Public Class vwStatesDataAdapter
     End Function
     
     ''' <summary>
-    ''' Resets per-call state. The thread slot transaction is used only when no Transaction was set.
-    ''' Once picked up, it stays set for later calls on this instance.
+    ''' Resets per-call state. The thread slot transaction is used when no Transaction was set, or
+    ''' when the one held has ended.
     ''' </summary>
     Private Sub Initialize()
         
@@ -583,7 +582,7 @@ Public Class vwStatesDataAdapter
         m_StateName = ""
         
         
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
