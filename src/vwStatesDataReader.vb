@@ -139,6 +139,7 @@ Public Class vwStatesDataReader
     ''' already open.
     ''' </summary>
     Public Function Open(ByVal strName As String) As IDataReader
+        Dispose
         init_reader
 		m_Closed = false
       
@@ -182,10 +183,10 @@ Public Class vwStatesDataReader
         If Not m_Disposed Then
         	m_Disposed = True
             try
-				xStatesSelect3.Close
+				If Not xStatesSelect3 Is Nothing Then xStatesSelect3.Close
             Finally
                 try
-   					connDefault.Close
+   					If Not connDefault Is Nothing Then connDefault.Close
                 Finally
                     Cleanup
                 End try
@@ -272,11 +273,12 @@ Public Class vwStatesDataReader
 		' Cleanup must not do anything particular to an
 		' object that cannot be reinitialized by Initialize.
 
-		dsDefault.Dispose
+		If Not dsDefault Is Nothing Then dsDefault.Dispose
     End Sub
     
     ''' <summary>
-    ''' The thread slot transaction is used only when no Transaction was set beforehand.
+    ''' The thread slot transaction is used when no Transaction was set beforehand, or when the one
+    ''' held has ended.
     ''' </summary>
     Private Sub Initialize()
         m_Disposed = False
@@ -284,7 +286,7 @@ Public Class vwStatesDataReader
         scmdbuf = ""
         m_WhereString = ""
         lV8strName = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
