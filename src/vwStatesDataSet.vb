@@ -91,6 +91,7 @@ Public Class vwStatesDataSet
         ' objects. InitVars rebinds them to the clone's tables.
         Dim cln As vwStatesDataSet = CType(MyBase.Clone, vwStatesDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
@@ -434,7 +435,7 @@ Public Class vwStatesDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xStatesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
