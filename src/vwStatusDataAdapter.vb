@@ -71,8 +71,8 @@ Public Class vwStatusDataAdapter
     End Property
 
     Public Overridable Function FillSchema ( ByVal dataSet As DataSet, ByVal schemaType As SchemaType ) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim result ( dataSet.Tables.Count ) As DataTable
-        dataSet.Tables.CopyTo ( result, dataSet.Tables.Count )
+        Dim result ( dataSet.Tables.Count - 1 ) As DataTable
+        dataSet.Tables.CopyTo ( result, 0 )
         Return result
     End Function
 
@@ -105,7 +105,6 @@ Public Class vwStatusDataAdapter
 
     Public Overridable Overloads Function Fill ( ByVal dataSet As vwStatusDataSet, ByVal strStatus As String ) As Integer Implements IvwStatusDataAdapter.Fill
         Initialize ( )
-        connDefault = dsDefault.GetReadWriteConnection ( daCurrentTransaction )
 
         Me.vwStatusSet = dataSet
 
@@ -115,20 +114,20 @@ Public Class vwStatusDataAdapter
         ' Recomputed on every call, so changes made to Order after construction take effect here.
         orderString = GetOrderString ( Order, True )
         reverseOrderString = GetOrderString ( Order, False )
+        Dim rowsBefore As Integer = dataSet.xStatus.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection ( daCurrentTransaction )
             executePrivate ( 0, -1 )
         Finally
             Cleanup ( )
         End Try
 
-        ' Always returns 0, not the number of rows; callers read the rows from the dataset's
-        ' xStatus table.
-        Return 0
+        ' The number of rows added to the dataset's xStatus table.
+        Return dataSet.xStatus.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Overloads Function FillPage ( ByVal dataSet As vwStatusDataSet, ByVal strStatus As String, ByVal startRow As Int32, ByVal maxRows As Int32 ) As Integer Implements IvwStatusDataAdapter.FillPage
         Initialize ( )
-        connDefault = dsDefault.GetReadWriteConnection ( daCurrentTransaction )
 
         Me.vwStatusSet = dataSet
 
@@ -137,6 +136,7 @@ Public Class vwStatusDataAdapter
         orderString = GetOrderString ( Order, True )
         reverseOrderString = GetOrderString ( Order, False )
         Try
+            connDefault = dsDefault.GetReadWriteConnection ( daCurrentTransaction )
             executePrivate ( startRow, maxRows )
         Finally
             Cleanup ( )
@@ -161,11 +161,10 @@ Public Class vwStatusDataAdapter
         connDefault = dsDefault.GetReadWriteConnection ( daCurrentTransaction )
 
         Dim localWhere As String
-        localWhere = " WHERE [StatusName] like '%' + @strStatus + '%'"
+        localWhere = " WHERE " & filterString & "  TM1.[StatusName] like '%' + @strStatus + '%'"
 
-        ' The count ignores Filter and Order. It can differ from the rows Fill returns when a
-        ' Filter is set.
-        scmdbuf = "SELECT COUNT(*) FROM [xStatus]" & localWhere & "  "
+        ' Filter applies as in Fill; Order does not affect the count.
+        scmdbuf = "SELECT COUNT(*) FROM [xStatus] TM1" & localWhere & "  "
 
         cmxStatusSelect1 = connDefault.GetCommand ( scmdbuf, False )
 
@@ -205,9 +204,9 @@ Public Class vwStatusDataAdapter
             Return Fill ( Me.vwStatusSet )
         Else
             Me.vwStatusSet = New vwStatusDataSet
-            Fill ( Me.vwStatusSet )
+            Dim rowsLoaded As Integer = Fill ( Me.vwStatusSet )
             dataSet.Merge ( Me.vwStatusSet )
-            Return 0
+            Return rowsLoaded
         End If
     End Function
 
@@ -226,11 +225,11 @@ Public Class vwStatusDataAdapter
   
     ''' <summary>
     ''' Reuses the search text stored by the last Fill, FillPage or GetRecordCount. Throws
-    ''' ArgumentException if no parameters were ever set.
+    ''' ArgumentException if no search text was ever stored.
     ''' </summary>
     Public Overridable Overloads Function Fill ( ByVal dataSet As vwStatusDataSet ) As Integer Implements IvwStatusDataAdapter.Fill
-        If fillDataParameters IsNot Nothing Then
-            Fill ( dataSet, fillDataParameters ( 0 ).Value.ToString )
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters ( 0 ).Value IsNot Nothing Then
+            Return Fill ( dataSet, fillDataParameters ( 0 ).Value.ToString )
         Else
             Throw New ArgumentException
         End If
@@ -242,7 +241,7 @@ Public Class vwStatusDataAdapter
     ''' Same reuse of the stored search text as the Fill overload above.
     ''' </summary>
     Public Overridable Overloads Function FillPage ( ByVal dataSet As vwStatusDataSet, ByVal startRow As Int32, ByVal maxRows As Int32 ) As Integer Implements IvwStatusDataAdapter.FillPage
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters ( 0 ).Value IsNot Nothing Then
             FillPage ( dataSet, fillDataParameters ( 0 ).Value.ToString, startRow, maxRows )
         Else
             Throw New ArgumentException
@@ -436,9 +435,9 @@ Public Class vwStatusDataAdapter
         m_StatusID = 0
         m__StatusNameIsNull = False
         m_StatusName = ""
-        ' With no explicit Transaction, the transaction stored in the thread's named slot is
-        ' picked up, so fills on that thread run inside it.
-        If Transaction Is Nothing Then
+        ' With no explicit Transaction, or one that has ended, the transaction stored in the
+        ' thread's named slot is picked up, so fills on that thread run inside it.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = DirectCast ( System.Threading.Thread.GetData ( System.Threading.Thread.GetNamedDataSlot ( DeklaritTransaction.TransactionSlotName ) ), IDbTransaction )
         End If
     End Sub
@@ -491,6 +490,7 @@ Public Class vwStatusDataReader
 
     Public Function Open ( ByVal strStatus As String ) As IDataReader
 
+        Dispose ( )
         init_reader ( )
         m_Closed = False
 
@@ -528,10 +528,10 @@ Public Class vwStatusDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                xStatusSelect3.Close ( )
+                If xStatusSelect3 IsNot Nothing Then xStatusSelect3.Close ( )
             Finally
                 Try
-                    connDefault.Close ( )
+                    If connDefault IsNot Nothing Then connDefault.Close ( )
                 Finally
                     Cleanup ( )
                 End Try
@@ -616,7 +616,7 @@ Public Class vwStatusDataReader
     End Function
 
     Protected Sub Cleanup ( )
-        dsDefault.Dispose ( )
+        If dsDefault IsNot Nothing Then dsDefault.Dispose ( )
     End Sub
 
     Private Sub Initialize ( )
@@ -626,7 +626,7 @@ Public Class vwStatusDataReader
         m_WhereString = ""
         lV8strStat = ""
         ' Same thread-slot pickup as the adapter. Set Transaction before Open to override it.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = DirectCast ( System.Threading.Thread.GetData ( System.Threading.Thread.GetNamedDataSlot ( DeklaritTransaction.TransactionSlotName ) ), IDbTransaction )
         End If
     End Sub
