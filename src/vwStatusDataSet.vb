@@ -92,6 +92,7 @@ Public Class vwStatusDataSet
     Public Overrides Function Clone() As DataSet
         Dim cln As vwStatusDataSet = CType(MyBase.Clone, vwStatusDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
@@ -419,7 +420,7 @@ Public Class vwStatusDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xStatusDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
