@@ -164,6 +164,7 @@ Public Class vwSuburbsDataAdapter
             fillDataParameters(0).Value = strSuburb
             Exit Sub
         End If
+        fillDataParameters(0).Value = strSuburb
 
     End Sub
 #End Region
@@ -174,21 +175,22 @@ Public Class vwSuburbsDataAdapter
         ' from the thread slot. It also clears AV8strSubu, so the fragment is assigned after
         ' it.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwSuburbsSet = dataSet
         SetFillParameters(strSuburb)
         AV8strSubu = strSuburb
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.xSuburbs.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' Start row 0 with maxRows -1 means all matching rows, with no TOP and no limit in
             ' the read loop.
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        ' Returns 0, not the number of rows loaded.
-        Return 0
+        ' Returns the number of rows loaded.
+        Return dataSet.xSuburbs.Rows.Count - rowsBefore
     End Function
 
     ''' <summary>
@@ -197,13 +199,13 @@ Public Class vwSuburbsDataAdapter
     ''' </summary>
     Public Overridable Overloads Function FillPage(ByVal dataSet As vwSuburbsDataSet, ByVal strSuburb As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Int32 Implements IvwSuburbsDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwSuburbsSet = dataSet
         SetFillParameters(strSuburb)
         AV8strSubu = strSuburb
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -221,14 +223,13 @@ Public Class vwSuburbsDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts on [xSuburbs] using the name match only; the Filter property is not part of this
-    ''' query.
+    ''' Counts on [xSuburbs] using the name match and the Filter property, as the fills do.
     ''' </summary>
     Private Function GetInternalRecordCount(ByVal strSuburb As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim m_WhereString As String
-        m_WhereString = " WHERE [SuburbName] like '%' + @strSuburb + '%'"
-        scmdbuf = "SELECT COUNT(*) FROM [xSuburbs]" + m_WhereString + "  "
+        m_WhereString = " WHERE " + filterString + "  TM1.[SuburbName] like '%' + @strSuburb + '%'"
+        scmdbuf = "SELECT COUNT(*) FROM [xSuburbs] TM1" + m_WhereString + "  "
         cmxSuburbsSelect1 = connDefault.GetCommand(scmdbuf, False)
         If cmxSuburbsSelect1.IDbCommand.Parameters.Count = 0 Then
             cmxSuburbsSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strSuburb", DbType.AnsiString, 50))
@@ -263,10 +264,10 @@ Public Class vwSuburbsDataAdapter
             Return Fill(vwSuburbsSet)
         End If
         vwSuburbsSet = New vwSuburbsDataSet
-        Fill(vwSuburbsSet)
+        Dim rowsLoaded As Int32 = Fill(vwSuburbsSet)
         dataSet.Merge(vwSuburbsSet)
 
-        Return 0
+        Return rowsLoaded
 
     End Function
 
@@ -284,10 +285,10 @@ Public Class vwSuburbsDataAdapter
 
 
     Public Overridable Overloads Function Fill(ByVal dataSet As vwSuburbsDataSet) As Int32 Implements IvwSuburbsDataAdapter.Fill
-        ' Throws ArgumentException when GetFillParameters has never been called, since there
-        ' is no stored fragment to search for.
-        If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, fillDataParameters(0).Value.ToString)
+        ' Throws ArgumentException when no fragment was ever stored, since there is nothing to
+        ' search for.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            Return Fill(dataSet, fillDataParameters(0).Value.ToString)
         Else
             Throw New ArgumentException
         End If
@@ -295,7 +296,7 @@ Public Class vwSuburbsDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As vwSuburbsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Int32 Implements IvwSuburbsDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString, startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -471,9 +472,9 @@ Public Class vwSuburbsDataAdapter
         m_SuburbID = 0
         m__SuburbNameIsNull = False
         m_SuburbName = ""
-        ' An explicitly set Transaction wins. Otherwise the one stored in the named thread
-        ' slot is used, and it stays set for later calls on this instance.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction wins while it lasts. Otherwise the one stored in the
+        ' named thread slot is used.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = _
                 CType( _
                     System.Threading.Thread.GetData( _
