@@ -70,6 +70,7 @@ Public Class vwSuburbsDataReader
     ''' back in Order's sort.
     ''' </summary>
     Public Function Open(ByVal strSuburb As String) As System.Data.IDataReader
+        Dispose()
         init_reader()
 
         m_Closed = False
@@ -106,10 +107,10 @@ Public Class vwSuburbsDataReader
         If m_Disposed Then Exit Sub
         m_Disposed = True
         Try
-            xSuburbsSelect3.Close()
+            If xSuburbsSelect3 IsNot Nothing Then xSuburbsSelect3.Close()
         Finally
             Try
-                connDefault.Close()
+                If connDefault IsNot Nothing Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -217,7 +218,7 @@ Public Class vwSuburbsDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -228,8 +229,9 @@ Public Class vwSuburbsDataReader
         scmdbuf = ""
         m_WhereString = ""
         lV8strSubu = ""
-        ' An explicitly set Transaction takes precedence over the value in the thread slot.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction takes precedence over the value in the thread slot
+        ' until it has ended.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = _
                 CType( _
                     System.Threading.Thread.GetData( _
