@@ -131,8 +131,7 @@ Public Class vwSuccessPercentageDataAdapter
         Dim strOrderList As String = ""
         Dim delimOrder As String = ""
 
-        ' With an empty Order no ORDER BY is emitted, and SQL Server then picks which rows TOP
-        ' returns, so pages repeat reliably only when an order is set.
+        ' With an empty Order no ORDER BY is emitted; paging then orders by the key itself.
         If ListOrder.Count > 0 Then
             delimOrder = " ORDER BY "
         End If
@@ -192,7 +191,7 @@ Public Class vwSuccessPercentageDataAdapter
     ''' Returns the tables already in the dataset; no schema is read from the database.
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim resultTable(dataSet.Tables.Count) As DataTable
+        Dim resultTable(dataSet.Tables.Count - 1) As DataTable
         dataSet.Tables.CopyTo(resultTable, 0)
         Return resultTable
     End Function
@@ -220,7 +219,7 @@ Public Class vwSuccessPercentageDataAdapter
 
     ''' <summary>
     ''' A dataset of the typed class is filled directly. Any other dataset gets a fresh typed
-    ''' set that is filled and then merged into it. The result is always 0, not the row count.
+    ''' set that is filled and then merged into it. The result is the number of rows loaded.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IvwSuccessPercentageDataAdapter.Fill
         'Try to cast the filled dataset to my expected type.  If it fails, create my dataset and execute
@@ -231,10 +230,10 @@ Public Class vwSuccessPercentageDataAdapter
         End If
 
         vwSuccessPercentageSet = New vwSuccessPercentageDataSet()
-        Fill(vwSuccessPercentageSet)
+        Dim rowsLoaded As Integer = Fill(vwSuccessPercentageSet)
         dataSet.Merge(vwSuccessPercentageSet)
 
-        Return (0)
+        Return (rowsLoaded)
     End Function
 
     ''' <summary>
@@ -258,8 +257,6 @@ Public Class vwSuccessPercentageDataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As vwSuccessPercentageDataSet) As Integer Implements IvwSuccessPercentageDataAdapter.Fill
         Initialize()
 
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
         'Cast the dataset as my expected type
         vwSuccessPercentageSet = dataSet
 
@@ -269,20 +266,20 @@ Public Class vwSuccessPercentageDataAdapter
         ' Order is read again here, so changes made after construction apply to this fill.
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.qSuccessPercentage.Rows.Count
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
 
-        Return (0)
+        Return (dataSet.qSuccessPercentage.Rows.Count - rowsBefore)
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As vwSuccessPercentageDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwSuccessPercentageDataAdapter.FillPage
         Initialize()
-
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         'Cast the dataset as my expected type
         vwSuccessPercentageSet = CType(dataSet, vwSuccessPercentageDataSet)
@@ -294,6 +291,7 @@ Public Class vwSuccessPercentageDataAdapter
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -321,12 +319,12 @@ Public Class vwSuccessPercentageDataAdapter
     ' Private Get Methods '
     ''''''''''''''''''''''
     Private Function GetInternalRecordCount() As Integer
-        ' Counts every row of the view. The reader is closed here, and the store is left for
-        ' the caller's Cleanup.
+        ' Counts the rows of the view that pass Filter, as Fill does. The reader is closed here,
+        ' and the store is left for the caller's Cleanup.
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Dim strUseOwnerPrefix As String = ""
-        scmdbuf = "SELECT COUNT(*) FROM [qSuccessPercentage]" & strUseOwnerPrefix & "  "
+        scmdbuf = "SELECT COUNT(*) FROM [qSuccessPercentage] TM1" & strUseOwnerPrefix & filterString & "  "
 
         cmqSuccessPercentageSelect1 = connDefault.GetCommand(scmdbuf, False)
         cmqSuccessPercentageSelect1.ErrorMask = cmqSuccessPercentageSelect1.ErrorMask Or ErrorMask.DataNotFound
@@ -354,13 +352,18 @@ Public Class vwSuccessPercentageDataAdapter
         ' A negative maxRows, as Fill passes with -1, reads every matching row. Zero or more
         ' caps the result at that many rows.
         If maxRows >= 0 Then
+            ' Paging needs a fixed order, so an empty Order pages by SuccessPercentageID.
+            Dim pageOrderString As String = orderString
+            If pageOrderString = "" Then
+                pageOrderString = " ORDER BY TM1.[SuccessPercentageID]"
+            End If
             ' With startRow 0 a plain TOP is enough, and no count query is run.
             If startRow = 0 Then
                 ' Special Case : to get the first 'MaxRows'
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & _
                 "  TM1.[SuccessPercentageID], TM1.[SuccessPercentageValue] FROM " & _
                 "[qSuccessPercentage] TM1" & _
-                m_WhereString & "" & orderString & ""
+                m_WhereString & "" & pageOrderString & ""
             Else
                 ' m_WhereString is the filter plus two spaces. With no filter it trims to
                 ' empty, so the NOT IN clause must open its own WHERE; otherwise it is joined
@@ -394,8 +397,8 @@ Public Class vwSuccessPercentageDataAdapter
                 sWhereSep & "TM1.[SuccessPercentageID] NOT IN ( SELECT TOP " & startRow.ToString() & _
                 " TM1.[SuccessPercentageID] " & _
                 " FROM " & "[qSuccessPercentage] TM1" & _
-                m_WhereString & "" & orderString & ")" & _
-                orderString & ")" & orderString & ""
+                m_WhereString & "" & pageOrderString & ")" & _
+                pageOrderString & ")" & pageOrderString & ""
             End If
         Else
             scmdbuf = "SELECT TM1.[SuccessPercentageID], TM1.[SuccessPercentageValue] FROM [qSuccessPercentage] TM1" & _
@@ -509,9 +512,9 @@ Public Class vwSuccessPercentageDataAdapter
         m__SuccessPercentageValueIsNull = False
         m_SuccessPercentageValue = 0
         'default the transaction to one on the command stack
-        If Transaction Is Nothing Then
-            ' This runs only when no Transaction is set. The transaction found in the thread's
-            ' named slot then stays on this adapter for later calls.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' This runs when no Transaction is set, or when the one held has ended. The
+            ' transaction found in the thread's named slot is then used.
             Transaction = CType(Thread.GetData( _
             Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), _
             IDbTransaction)
