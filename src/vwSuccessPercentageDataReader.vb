@@ -84,6 +84,7 @@ Public Class vwSuccessPercentageDataReader
 
         ' Each Open builds a new store and re-reads Order, so Order changes made before Open
         ' take effect. It also clears m_Disposed, so a disposed object can be opened again.
+        If dsDefault IsNot Nothing Then Dispose()
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -122,12 +123,12 @@ Public Class vwSuccessPercentageDataReader
         ' The order is reader, then connection, then store. The nested Finally blocks let the
         ' later steps run even if an earlier close throws.
         Try
-            qSuccessPercentageSelect3.Close()
+            If qSuccessPercentageSelect3 IsNot Nothing Then qSuccessPercentageSelect3.Close()
         Finally
             Try
-                connDefault.Close()
+                If connDefault IsNot Nothing Then connDefault.Close()
             Finally
-                Cleanup()
+                If dsDefault IsNot Nothing Then Cleanup()
             End Try
         End Try
     End Sub
@@ -274,9 +275,9 @@ Public Class vwSuccessPercentageDataReader
         m_WhereString = ""
 
         'default the transaction to one on the command stack
-        If Transaction Is Nothing Then
-            ' This runs only when no Transaction is set. The transaction found in the thread's
-            ' named slot then stays on this reader for later opens.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' This runs when no Transaction is set, or when the one held has ended. The
+            ' transaction found in the thread's named slot is then used.
             Transaction = CType(Thread.GetData( _
             Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), _
             IDbTransaction)
