@@ -214,8 +214,8 @@ Public Class vwTradingNamesDataAdapter
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 		Dim fillSchemaDataTable() As System.Data.DataTable
 
-		ReDim fillSchemaDataTable(dataSet.Tables.Count)
-		dataSet.Tables.CopyTo(fillSchemaDataTable, dataSet.Tables.Count)
+		ReDim fillSchemaDataTable(dataSet.Tables.Count - 1)
+		dataSet.Tables.CopyTo(fillSchemaDataTable, 0)
 
 		Return fillSchemaDataTable
 	End Function
@@ -259,8 +259,8 @@ Public Class vwTradingNamesDataAdapter
 	Private Sub SetFillParameters(ByVal intCompanyID As Long)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = intCompanyID
 		End If
+		fillDataParameters(0).Value = intCompanyID
 	End Sub
 
 	''' <summary> 
@@ -268,7 +268,7 @@ Public Class vwTradingNamesDataAdapter
 	''' </summary> 
 	''' <param name="dataSet">DataSet to fill.</param>
 	''' <param name="intCompanyID">Identifiant du company</param>
-	''' <returns>0 if the fill is done.</returns>
+	''' <returns>the number of rows loaded.</returns>
 	''' <remarks></remarks>
 	Public Overridable Function Fill(ByVal dataSet As vwTradingNamesDataSet, _
 									 ByVal intCompanyID As Long) As Integer _
@@ -277,7 +277,6 @@ Public Class vwTradingNamesDataAdapter
 		' Initialize must run first. It picks up a transaction from the thread slot before the
 		' connection is taken, and it resets AV8intComp, which is only set afterwards.
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		vwTradingNamesSet = dataSet
 		SetFillParameters(intCompanyID)
 
@@ -287,15 +286,17 @@ Public Class vwTradingNamesDataAdapter
 		' Rebuilt on every fill so that changes made to Order after construction take effect.
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
+		Dim rowsBefore As Integer = dataSet.qTradingNames.Rows.Count
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			' Start at the first row and load with no row limit.
 			executePrivate(0, -1)
 		Finally
 			Cleanup()
 		End Try
-		' Always 0, whatever the number of rows loaded.
-		Return 0
+		' The number of rows loaded by this call.
+		Return dataSet.qTradingNames.Rows.Count - rowsBefore
 	End Function
 
 	''' <summary> 
@@ -314,7 +315,6 @@ Public Class vwTradingNamesDataAdapter
 										 Implements IvwTradingNamesDataAdapter.FillPage
 
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		vwTradingNamesSet = dataSet
 		SetFillParameters(intCompanyID)
 
@@ -323,6 +323,7 @@ Public Class vwTradingNamesDataAdapter
 		reverseOrderString = GetOrderString(Order, False)
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(startRow, maxRows)
 		Finally
 			Cleanup()
@@ -355,11 +356,11 @@ Public Class vwTradingNamesDataAdapter
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		Dim whereString As String
-		' Only the company condition is applied; Filter is not. The count can therefore exceed
+		' Filter goes before the company condition, as in executePrivate, so the count matches
 		' what a filtered Fill loads.
-		whereString = " " + "WHERE [CompanyID] = @intCompanyID"
+		whereString = " " + "WHERE " & filterString & "  TM1.[CompanyID] = @intCompanyID"
 
-		scmdbuf = "SELECT COUNT(*) " & "FROM [qTradingNames]" & whereString & "  "
+		scmdbuf = "SELECT COUNT(*) " & "FROM [qTradingNames] TM1" & whereString & "  "
 		cmqTradingNamesSelect1 = connDefault.GetCommand(scmdbuf, False)
 		' The parameter is added only when the command has none, so a command that already has
 		' it does not get a second one.
@@ -385,7 +386,7 @@ Public Class vwTradingNamesDataAdapter
 	''' Fill method. 
 	''' </summary> 
 	''' <param name="dataSet">DataSet to fill.</param>
-	''' <returns>0 if the fill is done.</returns>
+	''' <returns>the number of rows loaded.</returns>
 	''' <remarks>using a IDataAdapter interface.</remarks>
 	Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill,
 																								IvwTradingNamesDataAdapter.Fill
@@ -396,9 +397,9 @@ Public Class vwTradingNamesDataAdapter
 			Return Fill(vwTradingNamesSet)
 		Else
 			vwTradingNamesSet = New vwTradingNamesDataSet
-			Fill(vwTradingNamesSet)
+			Dim rowsLoaded As Integer = Fill(vwTradingNamesSet)
 			dataSet.Merge(vwTradingNamesSet)
-			Return 0
+			Return rowsLoaded
 		End If
 	End Function
 
@@ -428,13 +429,13 @@ Public Class vwTradingNamesDataAdapter
 	''' Fill method. 
 	''' </summary> 
 	''' <param name="dataSet">DataSet to fill.</param>
-	''' <returns>0 if the fill is done.</returns>
+	''' <returns>the number of rows loaded.</returns>
 	''' <remarks></remarks>
 	Public Overridable Function Fill(ByVal dataSet As vwTradingNamesDataSet) As Integer Implements IvwTradingNamesDataAdapter.Fill
 		' A company ID must already be stored by an earlier call that passed intCompanyID;
 		' otherwise ArgumentException.
-		If Not fillDataParameters Is Nothing Then
-			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+			Return Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
 		Else
 			Throw New System.ArgumentException
 		End If
@@ -453,7 +454,7 @@ Public Class vwTradingNamesDataAdapter
 										 ByVal startRow As Integer, _
 										 ByVal maxRows As Integer) As Integer _
 										 Implements IvwTradingNamesDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
 		Else
 			Throw New System.ArgumentException
@@ -642,9 +643,9 @@ Public Class vwTradingNamesDataAdapter
 		m__CompanyIDIsNull = False
 		m_CompanyID = 0
 
-		' A transaction set explicitly is kept. Only when none is set is the one stored in the
-		' named thread slot used.
-		If Transaction Is Nothing Then
+		' A transaction set explicitly is kept while it lasts. When none is set, or it has
+		' ended, the one stored in the named thread slot is used.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
 		End If
 	End Sub
@@ -732,6 +733,7 @@ Public Class vwTradingNamesDataReader
 	''' <returns>Dataset reader.</returns>
 	''' <remarks></remarks>
 	Public Function Open(ByVal intCompanyID As Long) As System.Data.IDataReader
+		Dispose()
 		init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -764,10 +766,10 @@ Public Class vwTradingNamesDataReader
 			' The nested Finally blocks make sure the connection is closed and the DataStore
 			' disposed even if closing the reader throws.
 			Try
-				qTradingNamesSelect3.Close()
+				If qTradingNamesSelect3 IsNot Nothing Then qTradingNamesSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -885,7 +887,7 @@ Public Class vwTradingNamesDataReader
 	''' </summary> 
 	''' <remarks></remarks>
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 	''' <summary> 
@@ -898,7 +900,7 @@ Public Class vwTradingNamesDataReader
 		scmdbuf = ""
 		m_WhereString = ""
 
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
 		End If
 	End Sub
