@@ -138,6 +138,7 @@ Public Class vwUsersDataReader
     ''' </summary>
     Public Function Open(ByVal strName As String, ByVal strDescription As String, ByVal blnIsActive As Boolean) As IDataReader
 
+        Dispose()
         init_reader()
 
         m_Closed = False
@@ -195,11 +196,11 @@ Public Class vwUsersDataReader
 
             m_Disposed = True
             Try
-                xUsersSelect3.Close()
+                If xUsersSelect3 IsNot Nothing Then xUsersSelect3.Close()
 
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -272,7 +273,7 @@ Public Class vwUsersDataReader
 
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -284,9 +285,9 @@ Public Class vwUsersDataReader
         lV8strName = ""
         lV9strDesc = ""
 
-        If Me.Transaction Is Nothing Then
-            ' The transaction comes from the current thread's named data slot, and only when none
-            ' was set explicitly.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+            ' The transaction comes from the current thread's named data slot when none was set
+            ' explicitly, or when the one held has ended.
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
