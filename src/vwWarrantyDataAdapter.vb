@@ -183,15 +183,14 @@ Public Class vwWarrantyDataAdapter
 	Private Sub SetFillParameters(ByVal strWarrantyDescription As String)
 		If Me.fillDataParameters Is Nothing Then
 			GetFillParameters()
-
-			'set parameter values
-			fillDataParameters(0).Value = strWarrantyDescription
 		End If
+
+		'set parameter values
+		fillDataParameters(0).Value = strWarrantyDescription
 	End Sub
 
 	Public Overridable Function Fill(ByVal dataSet As vwWarrantyDataSet, ByVal strWarrantyDescription As String) As Integer Implements IvwWarrantyDataAdapter.Fill
 		Me.Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		vwWarrantySet = dataSet
 		SetFillParameters(strWarrantyDescription)
 		AV8strWarr = strWarrantyDescription
@@ -199,8 +198,10 @@ Public Class vwWarrantyDataAdapter
 		' effect here.
 		Me.orderString = GetOrderString(Order, True)
 		Me.reverseOrderString = GetOrderString(Order, False)
+		Dim rowsBefore As Integer = dataSet.qWarranty.Rows.Count
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			Dim startRow As Int32 = 0
 			' maxRows -1 selects the unpaged query in executePrivate. It also never equals the row
 			' counter, so every match is read.
@@ -209,12 +210,11 @@ Public Class vwWarrantyDataAdapter
 		Finally
 			Cleanup()
 		End Try
-		Return Nothing
+		Return dataSet.qWarranty.Rows.Count - rowsBefore
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As vwWarrantyDataSet, ByVal strWarrantyDescription As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwWarrantyDataAdapter.FillPage
 		Me.Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		vwWarrantySet = dataSet
 		SetFillParameters(strWarrantyDescription)
 		AV8strWarr = strWarrantyDescription
@@ -222,6 +222,7 @@ Public Class vwWarrantyDataAdapter
 		Me.reverseOrderString = GetOrderString(Order, False)
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(startRow, maxRows)
 		Finally
 			Cleanup()
@@ -241,15 +242,15 @@ Public Class vwWarrantyDataAdapter
 
 
 	''' <summary>
-	''' Counts matches on the description alone; the Filter condition is not part of this query.
+	''' Counts matches on the description and the Filter condition, as executePrivate does.
 	''' </summary>
 	Private Function GetInternalRecordCount(ByVal strWarrantyDescription As String) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		Dim whereString As String
-		whereString = " WHERE [WarrantyDescription] like '%' + @strWarrantyDescription + '%'"
+		whereString = " WHERE " & filterString & "  TM1.[WarrantyDescription] like '%' + @strWarrantyDescription + '%'"
 
-		scmdbuf = "SELECT COUNT(*) FROM [qWarranty]" & whereString & "  "
+		scmdbuf = "SELECT COUNT(*) FROM [qWarranty] TM1" & whereString & "  "
 		cmqWarrantySelect1 = connDefault.GetCommand(scmdbuf, False)
 		' The parameter is added only when the command has none, so it is never added twice.
 		If cmqWarrantySelect1.IDbCommand.Parameters.Count = 0 Then
@@ -284,10 +285,10 @@ Public Class vwWarrantyDataAdapter
 			Return Fill(vwWarrantySet)
 		Else
 			vwWarrantySet = New vwWarrantyDataSet
-			Fill(vwWarrantySet)
+			Dim rowsLoaded As Integer = Fill(vwWarrantySet)
 			dataSet.Merge(vwWarrantySet)
 
-			Return Nothing
+			Return rowsLoaded
 		End If
 	End Function
 
@@ -312,12 +313,12 @@ Public Class vwWarrantyDataAdapter
 
 	''' <summary>
 	''' Reuses the search text last stored in the fill parameter. Throws ArgumentException when no
-	''' fill parameter has been created yet.
+	''' search text has been stored yet.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As vwWarrantyDataSet) As Integer Implements IvwWarrantyDataAdapter.Fill
-		If Not Me.fillDataParameters Is Nothing Then
+		If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
 
-			Fill(dataSet, Me.fillDataParameters(0).Value.ToString)
+			Return Fill(dataSet, Me.fillDataParameters(0).Value.ToString)
 		Else
 
 			Throw New ArgumentException
@@ -327,7 +328,7 @@ Public Class vwWarrantyDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As vwWarrantyDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwWarrantyDataAdapter.FillPage
-		If Not Me.fillDataParameters Is Nothing Then
+		If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
 
 			FillPage(dataSet, Me.fillDataParameters(0).Value.ToString, startRow, maxRows)
 		Else
@@ -347,10 +348,15 @@ Public Class vwWarrantyDataAdapter
 		' With no Filter set, filterString is Nothing, which concatenates as an empty string.
 		m_WhereString = " WHERE " & filterString & "  TM1.[WarrantyDescription] like '%' + @strWarrantyDescription + '%'"
 		If maxRows >= 0 Then
+			' Paging needs a fixed order, so an empty Order pages by WarrantyID.
+			Dim pageOrderString As String = orderString
+			If pageOrderString = "" Then
+				pageOrderString = " ORDER BY TM1.[WarrantyID]"
+			End If
 			' The first page needs only TOP; later pages need the match count first.
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[WarrantyID], " & "TM1.[WarrantyDescription]" & " FROM [qWarranty] TM1" & m_WhereString & _
-				"" & orderString & _
+				"" & pageOrderString & _
 				""
 			Else
 				Dim m_RecordCount_wcl0 As Integer
@@ -372,14 +378,14 @@ Public Class vwWarrantyDataAdapter
 				End If
 				' The inner TOP startRow picks the rows to skip, the middle TOP maxRows takes the
 				' next rows from the rest, and the outer query returns them. All three use
-				' orderString, so skipped and returned rows follow the same order.
+				' pageOrderString, so skipped and returned rows follow the same order.
 				scmdbuf = "SELECT TM1.[WarrantyID], " & "TM1.[WarrantyDescription]" & " FROM [qWarranty] TM1" & " WHERE " & "TM1.[WarrantyID]" & " IN ( SELECT TOP " & maxRows.ToString & " " & "TM1.[WarrantyID]" & " " & _
 				" FROM [qWarranty] TM1" & m_WhereString & _
 				"" & sWhereSep & "" & "TM1.[WarrantyID]" & " NOT IN ( SELECT TOP " & startRow.ToString & " " & "TM1.[WarrantyID]" & " " & _
 				" FROM [qWarranty] TM1" & m_WhereString & _
-				"" & orderString & _
-				")" & orderString & _
-				")" & orderString & _
+				"" & pageOrderString & _
+				")" & pageOrderString & _
+				")" & pageOrderString & _
 				""
 			End If
 		Else
@@ -508,9 +514,9 @@ Public Class vwWarrantyDataAdapter
 		m_WarrantyDescription = ""
 
 
-		' An explicitly set Transaction wins. Otherwise the one stored in the named thread slot is
-		' used, and it stays set for later calls.
-		If Transaction Is Nothing Then
+		' An explicitly set Transaction wins while it lasts. Otherwise the one stored in the named
+		' thread slot is used.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			'extract from current thread context 
 			Transaction = Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
