@@ -72,6 +72,7 @@ Public Class vwWarrantyDataReader
 #Region "Methods"
 
 	Public Function Open(ByVal strWarrantyDescription As String) As IDataReader
+		Dispose()
 		init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -106,10 +107,10 @@ Public Class vwWarrantyDataReader
 		If Not m_Disposed Then
 			m_Disposed = True
 			Try
-				qWarrantySelect3.Close()
+				If qWarrantySelect3 IsNot Nothing Then qWarrantySelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -219,7 +220,7 @@ Public Class vwWarrantyDataReader
 	}
 #End Region
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 #Region " Initialize "
@@ -232,9 +233,9 @@ Public Class vwWarrantyDataReader
 		lV8strWarr = ""
 
 
-		' An explicitly set Transaction wins. Otherwise the one in the named thread slot is used,
-		' and it stays set for later opens.
-		If Transaction Is Nothing Then
+		' An explicitly set Transaction wins while it lasts. Otherwise the one in the named thread
+		' slot is used.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			'extract from current thread context 
 			Transaction = Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
