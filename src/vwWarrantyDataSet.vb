@@ -95,6 +95,7 @@ Public Class vwWarrantyDataSet
 
         ' Rebinds the clone's typed fields to the tables the clone actually holds.
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
 
         Return cln
     End Function
@@ -407,7 +408,7 @@ Public Class vwWarrantyDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "qWarrantyDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
