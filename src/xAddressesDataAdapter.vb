@@ -374,8 +374,8 @@ Public Class xAddressesDataAdapter
 #Region "Fill Schema"
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -429,7 +429,6 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillByAddressID(ByVal dataSet As xAddressesDataSet, ByVal addressID As Int64) As Boolean Implements IxAddressesDataAdapter.FillByAddressID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
@@ -438,6 +437,7 @@ Public Class xAddressesDataAdapter
         rowxAddresses.AddressID = addressID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByAddressID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -453,7 +453,6 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillByPostcodeID(ByVal dataSet As xAddressesDataSet, ByVal postcodeID As Int64) As Integer Implements IxAddressesDataAdapter.FillByPostcodeID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         ' This row only carries the filter value for the scan. The first record read is
@@ -462,6 +461,7 @@ Public Class xAddressesDataAdapter
         rowxAddresses.PostcodeID = postcodeID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByPostcodeID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -472,13 +472,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillPageByPostcodeID(ByVal dataSet As xAddressesDataSet, ByVal postcodeID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressesDataAdapter.FillPageByPostcodeID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.PostcodeID = postcodeID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByPostcodeID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -525,13 +525,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillByAddressTypeID(ByVal dataSet As xAddressesDataSet, ByVal addressTypeID As Int64) As Integer Implements IxAddressesDataAdapter.FillByAddressTypeID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.AddressTypeID = addressTypeID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByAddressTypeID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -542,13 +542,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillPageByAddressTypeID(ByVal dataSet As xAddressesDataSet, ByVal addressTypeID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressesDataAdapter.FillPageByAddressTypeID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.AddressTypeID = addressTypeID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByAddressTypeID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -588,13 +588,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillByStateID(ByVal dataSet As xAddressesDataSet, ByVal stateID As Int64) As Integer Implements IxAddressesDataAdapter.FillByStateID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.StateID = stateID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByStateID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -605,13 +605,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillPageByStateID(ByVal dataSet As xAddressesDataSet, ByVal stateID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressesDataAdapter.FillPageByStateID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.StateID = stateID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByStateID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -651,13 +651,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillBySuburbID(ByVal dataSet As xAddressesDataSet, ByVal suburbID As Int64) As Integer Implements IxAddressesDataAdapter.FillBySuburbID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.SuburbID = suburbID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadBySuburbID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -668,13 +668,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillPageBySuburbID(ByVal dataSet As xAddressesDataSet, ByVal suburbID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressesDataAdapter.FillPageBySuburbID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.SuburbID = suburbID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadBySuburbID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -714,13 +714,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillByCountryID(ByVal dataSet As xAddressesDataSet, ByVal countryID As Int64) As Integer Implements IxAddressesDataAdapter.FillByCountryID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.CountryID = countryID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByCountryID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -731,13 +731,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillPageByCountryID(ByVal dataSet As xAddressesDataSet, ByVal countryID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressesDataAdapter.FillPageByCountryID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.CountryID = countryID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByCountryID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -777,13 +777,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillByCompanyID(ByVal dataSet As xAddressesDataSet, ByVal companyID As Int64) As Integer Implements IxAddressesDataAdapter.FillByCompanyID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.CompanyID = companyID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByCompanyID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -794,13 +794,13 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillPageByCompanyID(ByVal dataSet As xAddressesDataSet, ByVal companyID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressesDataAdapter.FillPageByCompanyID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
 
         rowxAddresses = xAddressesSet.xAddresses.NewxAddressesRow()
         rowxAddresses.CompanyID = companyID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByCompanyID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -859,9 +859,9 @@ Public Class xAddressesDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As xAddressesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressesDataAdapter.FillPage
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAddressesSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadChildXaddresses(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -954,10 +954,10 @@ Public Class xAddressesDataAdapter
                         End If
                     End If
                 Next xAddressesRow
-                ' AcceptChanges runs only after every row succeeded. On failure the DataSet
-                ' keeps its pending changes.
-                dataSet.AcceptChanges()
+                ' AcceptChanges runs only after every row succeeded and the commit went through.
+                ' On failure the DataSet keeps its pending changes.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -966,6 +966,7 @@ Public Class xAddressesDataAdapter
             End Try
         Else
             ' Reached when dataSet is Nothing.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -1268,7 +1269,11 @@ Public Class xAddressesDataAdapter
             ' The generated key is written back to the row, so the caller sees the new
             ' AddressID after Update.
             rowxAddresses.AddressID = Convert.ToInt64(resultSet.GetDecimal(0))
-            resultSet.Close()
+        End If
+        resultSet.Close()
+
+        If command1.DupKey Then
+            Throw New System.Data.ConstraintException()
         End If
 
         ' The database reports only that some reference failed, so each referenced table is
@@ -1352,6 +1357,10 @@ Public Class xAddressesDataAdapter
         command.ErrorMask = DirectCast(command.ErrorMask Or ErrorMask.ForeignKeyError, Deklarit.Data.ErrorMask)
         command.SetParameter(0, rowxAddresses("AddressID"))
         command.ExecuteStmt()
+
+        If command.ForeignKeyError Then
+            Throw New ForeignKeyNotFoundException(resourceManager.GetString("refinterror"))
+        End If
 
         ' The Updated event fires before the row is marked deleted.
         OnxAddressesUpdated(New xAddressesEventArgs(rowxAddresses, StatementType.Delete))
@@ -1845,10 +1854,9 @@ Public Class xAddressesDataAdapter
         _Condition = False
         IsModified = 0
         m_WhereString = ""
-        ' With no transaction set on the adapter, one stored in the thread's named data slot
-        ' is picked up, so work on the same thread can share it. Once picked up, it stays in
-        ' Transaction for later calls on this adapter.
-        If Transaction Is Nothing Then
+        ' With no transaction set on the adapter, or one that has ended, the one stored in the
+        ' thread's named data slot is picked up, so work on the same thread can share it.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
