@@ -90,6 +90,7 @@ Public Class xAddressesDataSet
         ' The clone has its own table object, so the cached table and column fields are rebound to
         ' it instead of those of the source.
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
@@ -418,7 +419,7 @@ Public Class xAddressesDataTable
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xAddressesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
