@@ -170,13 +170,13 @@ Public Class xAttachmentDataAdapter
 	Public Overridable Overloads Function FillByAttachmentID(ByVal dataSet As xAttachmentDataSet, ByVal attachmentID As Long) As Boolean Implements IxAttachmentDataAdapter.FillByAttachmentID
 
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xAttachmentSet = dataSet
 		' The detached row only carries the key into the query. The scan overwrites it with the
 		' first match and adds it to the table.
 		rowxAttachment = xAttachmentSet.xAttachment.NewxAttachmentRow()
 		rowxAttachment.AttachmentID = attachmentID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByAttachmentID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -195,11 +195,11 @@ Public Class xAttachmentDataAdapter
 	Public Overridable Overloads Function FillByAttachmentTypeID(ByVal dataSet As xAttachmentDataSet, ByVal attachmentTypeID As Long) As Integer Implements IxAttachmentDataAdapter.FillByAttachmentTypeID
 
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xAttachmentSet = dataSet
 		rowxAttachment = xAttachmentSet.xAttachment.NewxAttachmentRow()
 		rowxAttachment.AttachmentTypeID = attachmentTypeID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByAttachmentTypeID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -212,11 +212,11 @@ Public Class xAttachmentDataAdapter
 	Public Overridable Overloads Function FillPageByAttachmentTypeID(ByVal dataSet As xAttachmentDataSet, ByVal attachmentTypeID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAttachmentDataAdapter.FillPageByAttachmentTypeID
 
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xAttachmentSet = dataSet
 		rowxAttachment = xAttachmentSet.xAttachment.NewxAttachmentRow()
 		rowxAttachment.AttachmentTypeID = attachmentTypeID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByAttachmentTypeID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -279,9 +279,9 @@ Public Class xAttachmentDataAdapter
 	Public Overridable Overloads Function FillPage(ByVal dataSet As xAttachmentDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAttachmentDataAdapter.FillPage
 
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xAttachmentSet = dataSet
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadChildXattachment(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -337,7 +337,7 @@ Public Class xAttachmentDataAdapter
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		If xAttachmentSet Is Nothing = False Then
 			' All changed rows are written in one transaction. Any exception rolls back every row
-			' already written and is thrown again. Changes are accepted on the DataSet just before
+			' already written and is thrown again. Changes are accepted on the DataSet just after
 			' commit, so on failure the rows keep their pending state.
 			Try
 				connDefault.BeginTransaction()
@@ -358,8 +358,8 @@ Public Class xAttachmentDataAdapter
 						End If
 					End If
 				Next
-				dataSet.AcceptChanges()
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch e As Exception
 				connDefault.Rollback()
 				Throw e
@@ -367,6 +367,7 @@ Public Class xAttachmentDataAdapter
 				Cleanup()
 			End Try
 		Else
+			Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 		Return 0
@@ -515,11 +516,12 @@ tryLbl23:
 			' SCOPE_IDENTITY returns a decimal, so the new key is read as decimal and narrowed to
 			' Int64 before being stored in the row.
 			rowxAttachment.AttachmentID = Convert.ToInt64(dr.GetDecimal(0))
-			dr.Close()
 		End If
+		dr.Close()
 		' CheckIntegrityErrorsXattachment always throws, so the Updated event is not raised after
 		' a foreign key error.
 		If command.ForeignKeyError = True Then CheckIntegrityErrorsXattachment()
+		If command.DupKey = True Then Throw New System.Data.ConstraintException([String].Format(System.Globalization.CultureInfo.InvariantCulture, "{0}: duplicate key", resourceManagerTables.GetString("xAttachment")))
 		OnxAttachmentUpdated(New xAttachmentEventArgs(rowxAttachment, StatementType.Insert))
 		EndLevelXattachment()
 	End Sub 'InsertXattachment 
@@ -560,6 +562,7 @@ tryLbl23:
 		command.ErrorMask = command.ErrorMask Or ErrorMask.CATCH_FOREIGN_KEY_ERROR
 		command.SetParameter(0, rowxAttachment("AttachmentID"))
 		command.ExecuteStmt()
+		If command.ForeignKeyError = True Then Throw New xAttachmentDataAdapter.ForeignKeyNotFoundException(resourceManager.GetString("refinterror"))
 		OnxAttachmentUpdated(New xAttachmentEventArgs(rowxAttachment, StatementType.Delete))
 		' rowxAttachment is the copy made in ReadRowXattachment for deleted rows, so this marks
 		' the copy.
@@ -941,9 +944,9 @@ tryLbl23:
 		IsModified = 0
 		m_WhereString = ""
 
-		' With no transaction set, the one stored in the thread's named slot is used, so a
-		' transaction opened earlier on the same thread is joined.
-		If Me.Transaction Is Nothing Then
+		' With no transaction set, or one that has ended, the one stored in the thread's named
+		' slot is used, so a transaction opened earlier on the same thread is joined.
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 
