@@ -41,6 +41,11 @@ Public Class xAttachmentTypeDataReader
     ' Fix for running multiple DataReaders
     ' (and ExecuteScalar as well)
     Private Sub init_reader()
+        If Not (dsDefault Is Nothing) Then
+            Dispose()
+            connDefault = Nothing
+            xAttachmentTypeSelect5 = Nothing
+        End If
         Initialize()
 
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -125,7 +130,9 @@ Public Class xAttachmentTypeDataReader
                 ' The nested Finally blocks make the connection close and the store disposal
                 ' run even when closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not (connDefault Is Nothing) Then
+                        connDefault.Close()
+                    End If
                 Finally
                     CleanUp()
                 End Try
@@ -141,7 +148,9 @@ Public Class xAttachmentTypeDataReader
 
 #Region "Cleanup"
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not (dsDefault Is Nothing) Then
+            dsDefault.Dispose()
+        End If
     End Sub
 #End Region
 
@@ -151,9 +160,9 @@ Public Class xAttachmentTypeDataReader
         m_Closed = False
         scmdbuf = ""
 
-        ' A Transaction set explicitly before Open wins. Otherwise the transaction stored in
-        ' the thread's named slot is joined, or Nothing if there is none.
-        If (Transaction Is Nothing) Then
+        ' A Transaction set explicitly before Open wins while it lasts. Otherwise the transaction
+        ' stored in the thread's named slot is joined, or Nothing if there is none.
+        If (Transaction Is Nothing) OrElse (Transaction.Connection Is Nothing) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
