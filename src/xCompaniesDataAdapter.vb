@@ -613,7 +613,11 @@ Public Class xCompaniesDataAdapter
 			' The generated key is written into the row so that the caller's data set holds
 			' the new CompanyID after the update.
 			rowxCompanies.CompanyID = CType(reader.GetDecimal(0), Int64)
-			reader.Close()
+		End If
+		reader.Close()
+		If cm.DupKey Then
+			Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, _
+			"Duplicate key in {0}.", resourceManagerTables.GetString("xCompanies")))
 		End If
 		If cm.ForeignKeyError Then
 			' CheckIntegrityErrorsXcompanies always throws, so on a foreign-key failure
