@@ -113,7 +113,9 @@ Public Class xCompaniesDataReader
                 ' Nested Finally blocks close the connection and dispose the DataStore even when
                 ' closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then
+                        connDefault.Close()
+                    End If
                 Finally
                     Cleanup()
                 End Try
@@ -126,16 +128,18 @@ Public Class xCompaniesDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then
+            dsDefault.Dispose()
+        End If
     End Sub
 
     Private Sub Initialize()
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        ' A transaction set through the property wins; otherwise the one stored in the thread's
-        ' named slot is joined, which may also be Nothing.
-        If Transaction Is Nothing Then
+        ' A transaction set through the property wins while it runs; otherwise, or once it has
+        ' ended, the one stored in the thread's named slot is joined, which may also be Nothing.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
