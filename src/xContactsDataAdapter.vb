@@ -1085,6 +1085,12 @@ Public Class xContactsDataAdapter
             ' trigger.
             rowxContacts.ContactID = System.Convert.ToInt64(xInsert.GetDecimal(0))
             xInsert.Close()
+        Else
+            xInsert.Close()
+        End If
+        ' A row that breaks a unique key is not inserted.
+        If cmInsert.DupKey Then
+            Throw New ConstraintException()
         End If
         ' On a foreign-key failure the parent tables are probed to throw the exception naming the
         ' missing parent.
