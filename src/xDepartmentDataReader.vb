@@ -118,7 +118,7 @@ Public Class xDepartmentDataReader
                 ' The nested Finally blocks still close the connection and dispose the data
                 ' store when closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -134,7 +134,7 @@ Public Class xDepartmentDataReader
     'operational reasons (Associated DataStore objects and other
     'resources).
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
 
