@@ -270,6 +270,8 @@ Public Class xErrorLoggingDataAdapter
             Throw New xErrorLoggingNotFoundException(String.Format(culture, resourceManager.GetString("inex"), resourceManagerTables.GetString("xErrorLogging")))
         End If
 
+        ' LogId is the primary key, so a found entry is exactly one row.
+        Return 1
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As xErrorLoggingDataSet) As Integer Implements IxErrorLoggingDataAdapter.Fill
@@ -280,7 +282,7 @@ Public Class xErrorLoggingDataAdapter
         If Not fillDataParameters Is Nothing Then
             _recordsReturned = Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 
-            Exit Function
+            Return _recordsReturned
         End If
 
 
@@ -291,29 +293,32 @@ Public Class xErrorLoggingDataAdapter
 
 
             xErrorLoggingSet = dataSet
+            _recordsReturned = xErrorLoggingSet.xErrorLogging.Count
 
             LoadChildXerrorlogging(0, -1)
+            _recordsReturned = xErrorLoggingSet.xErrorLogging.Count - _recordsReturned
 
             dataSet.AcceptChanges()
         Finally
             Cleanup()
         End Try
+        Return _recordsReturned
     End Function
 
 
     Public Overridable Function FillByLogId(ByVal dataSet As xErrorLoggingDataSet, ByVal logId As Long) As Boolean Implements IxErrorLoggingDataAdapter.FillByLogId
 
-        InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
-        xErrorLoggingSet = dataSet
-        ' This detached row only carries LogId into the @LogId parameter of ScanByLogId. Loaded
-        ' values then overwrite it, and it is added to the table.
-        rowxErrorLogging = xErrorLoggingSet.xErrorLogging.NewxErrorLoggingRow
-
-        rowxErrorLogging.LogId = logId
-
         Try
+            InitializeMembers()
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+
+            xErrorLoggingSet = dataSet
+            ' This detached row only carries LogId into the @LogId parameter of ScanByLogId. Loaded
+            ' values then overwrite it, and it is added to the table.
+            rowxErrorLogging = xErrorLoggingSet.xErrorLogging.NewxErrorLoggingRow
+
+            rowxErrorLogging.LogId = logId
+
             LoadByLogId(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -339,19 +344,19 @@ Public Class xErrorLoggingDataAdapter
         End If
 
         xErrorLoggingSet = New xErrorLoggingDataSet
-        Fill(xErrorLoggingSet)
+        Fill = Fill(xErrorLoggingSet)
         dataSet.Merge(xErrorLoggingSet)
     End Function
 
 
     Public Overridable Function FillPage(ByVal dataSet As xErrorLoggingDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxErrorLoggingDataAdapter.FillPage
 
-        InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
-        xErrorLoggingSet = dataSet
-
         Try
+            InitializeMembers()
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+
+            xErrorLoggingSet = dataSet
+
             LoadChildXerrorlogging(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -409,18 +414,25 @@ Public Class xErrorLoggingDataAdapter
 
     Public Overridable Overloads Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update, IxErrorLoggingDataAdapter.Update
         'Update data in the database using the data in the DataSet
+        Dim _recordsUpdated As Integer
 
         InitializeMembers()
 
-        xErrorLoggingSet = dataSet
+        Try
+            ' A DataSet of another type throws InvalidCastException here; the store is still released.
+            xErrorLoggingSet = dataSet
 
 
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 
-        If xErrorLoggingSet Is Nothing Then
-            Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
-        End If
+            If xErrorLoggingSet Is Nothing Then
+                Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
+            End If
+        Catch
+            Cleanup()
+            Throw
+        End Try
         Try
             ' All added, changed and deleted rows are written in one transaction. Any exception
             ' rolls back every row and is rethrown.
@@ -428,6 +440,7 @@ Public Class xErrorLoggingDataAdapter
 
             For Each rowxErrorLogging In xErrorLoggingSet.xErrorLogging
                 If Deklarit.Data.Helpers.IsRowChanged(rowxErrorLogging) Then
+                    _recordsUpdated += 1
                     ReadRowXerrorlogging()
                     If rowxErrorLogging.RowState = DataRowState.Added Then
                         InsertXerrorlogging()
@@ -441,9 +454,9 @@ Public Class xErrorLoggingDataAdapter
                 End If
             Next
 
-            ' Changes are accepted only after every row has been written.
-            dataSet.AcceptChanges()
+            ' Changes are accepted only after every row has been written and committed.
             connDefault.Commit()
+            dataSet.AcceptChanges()
 
         Catch Ex As Exception
             connDefault.Rollback()
@@ -452,6 +465,7 @@ Public Class xErrorLoggingDataAdapter
         Finally
             Cleanup()
         End Try
+        Return _recordsUpdated
     End Function
 
 #End Region
@@ -1011,9 +1025,9 @@ Public Class xErrorLoggingDataAdapter
         IsModified = 0
         m_WhereString = ""
 
-        ' A transaction assigned through the Transaction property wins. Otherwise the one stored
-        ' in the thread's named data slot is used, if any.
-        If Transaction Is Nothing Then
+        ' A transaction assigned through the Transaction property wins while it runs. Otherwise, or
+        ' once it has ended, the one stored in the thread's named data slot is used, if any.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
 
