@@ -100,8 +100,8 @@ Public Class xLicenseServerDataAdapter
 #Region "Fill operations"
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim mDataTables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(mDataTables, dataSet.Tables.Count)
+    Dim mDataTables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(mDataTables, 0)
     Return mDataTables
   End Function
 
@@ -299,11 +299,11 @@ Public Class xLicenseServerDataAdapter
             End If
           End If
         Next
-        ' AcceptChanges runs only after every changed row was written. If any row throws, the
-        ' transaction is rolled back and the DataSet keeps its pending changes, so the save can be
-        ' retried.
-        dataSet.AcceptChanges()
+        ' AcceptChanges runs only after every changed row was written and the commit succeeded. If
+        ' any row or the commit throws, the transaction is rolled back and the DataSet keeps its
+        ' pending changes, so the save can be retried.
         connDefault.Commit()
+        dataSet.AcceptChanges()
       Catch e As Exception
         connDefault.Rollback()
         Throw e
