@@ -33,6 +33,10 @@ Implements IDisposable
 
 	Private Sub init_reader()
 
+		If dsDefault IsNot Nothing Then
+			Dispose()
+		End If
+
 		Initialize()
 
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -110,7 +114,9 @@ Implements IDisposable
 			Finally
 				' Close the connection.
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then
+						connDefault.Close()
+					End If
 				Finally
 					' Runs even when closing the connection throws, so the data store is always
 					' released.
@@ -130,7 +136,9 @@ Implements IDisposable
 
 	Protected Sub Cleanup()
 
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then
+			dsDefault.Dispose()
+		End If
 
 	End Sub
 
