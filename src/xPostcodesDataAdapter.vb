@@ -67,8 +67,8 @@ Public Class xPostcodesDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim returnTables(0 To dataSet.Tables.Count) As System.Data.DataTable
-		dataSet.Tables.CopyTo(returnTables, dataSet.Tables.Count)
+		Dim returnTables(0 To dataSet.Tables.Count - 1) As System.Data.DataTable
+		dataSet.Tables.CopyTo(returnTables, 0)
 		Return returnTables
 	End Function
 
@@ -243,8 +243,8 @@ Public Class xPostcodesDataAdapter
                 Next
                 ' AcceptChanges clears the Added, Modified and Deleted states, so a later Update
                 ' of the same dataset sends none of these rows again.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch Ex As Exception
                 ' Any failure rolls back every row saved so far in this call, so a batch is stored
                 ' whole or not at all.
@@ -254,6 +254,7 @@ Public Class xPostcodesDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
