@@ -28,6 +28,7 @@ Public Class xPostcodesDataReader
     ''' the object can be opened again after Close.
     ''' </summary>
     Private Sub init_reader()
+        Dispose()
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -96,7 +97,7 @@ Public Class xPostcodesDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If Not (connDefault Is Nothing) Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -110,16 +111,16 @@ Public Class xPostcodesDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        ' The slot is read only when no transaction was assigned, so an explicit Transaction
-        ' takes precedence.
-        If Transaction Is Nothing Then
+        ' The slot is read only when no transaction was assigned or the one held has ended, so an
+        ' explicit Transaction that is still open takes precedence.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
