@@ -196,6 +196,7 @@ Public Class xPostcodesDataSet
    Public Overrides Function Clone() As DataSet
            Dim cln As xPostcodesDataSet = CType(MyBase.Clone(), xPostcodesDataSet)
            cln.InitVars()
+           cln.SchemaSerializationMode = Me.SchemaSerializationMode
            Return cln
    End Function
 
@@ -447,7 +448,7 @@ Public Class xPostcodesDataSet
 		type.Attributes.Add(attribute1)
 		Dim attribute2 as System.Xml.Schema.XmlSchemaAttribute = new System.Xml.Schema.XmlSchemaAttribute()
 		attribute2.Name = "tableTypeName"
-		attribute2.FixedValue = "InvoiceDataTable"
+		attribute2.FixedValue = "xPostcodesDataTable"
 		type.Attributes.Add(attribute2)
 		type.Particle = sequence
 		Return type
