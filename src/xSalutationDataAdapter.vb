@@ -105,9 +105,9 @@ Public Class xSalutationDataAdapter
 
 
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim d(dataSet.Tables.Count) As DataTable
+		Dim d(dataSet.Tables.Count - 1) As DataTable
 
-		dataSet.Tables.CopyTo(d, dataSet.Tables.Count)
+		dataSet.Tables.CopyTo(d, 0)
 
 		Return d
 	End Function
@@ -281,6 +281,7 @@ Public Class xSalutationDataAdapter
 			End Try
 		Else
 			' A null or untyped DataSet is refused here; no transaction has been opened.
+			Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 		Return 0
