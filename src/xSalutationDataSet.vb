@@ -556,7 +556,7 @@ Public Class xSalutationDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xSalutationDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
