@@ -116,8 +116,8 @@ Public Class xStatusDataAdapter
 	''' is statically built.
 	''' </summary>
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim retTables() As DataTable = New DataTable(dataSet.Tables.Count) {}
-		dataSet.Tables.CopyTo(retTables, dataSet.Tables.Count)
+		Dim retTables() As DataTable = New DataTable(dataSet.Tables.Count - 1) {}
+		dataSet.Tables.CopyTo(retTables, 0)
 		Return retTables
 	End Function
 
@@ -185,6 +185,7 @@ Public Class xStatusDataAdapter
 	Overloads Public Overridable Function FillByStatusID(ByVal dataSet As xStatusDataSet, ByVal statusID As Long) As Boolean Implements IxStatusDataAdapter.FillByStatusID
 		Dim returnValue As Boolean
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		Me.xStatusSet = dataSet
@@ -195,7 +196,6 @@ Public Class xStatusDataAdapter
 		rowxStatus.StatusID = statusID
 
 
-		Try
 			LoadByStatusID(0, - 1)
 			dataSet.AcceptChanges()
 		Finally
@@ -241,9 +241,9 @@ Public Class xStatusDataAdapter
 	''' </summary>
 	Overridable Public Function FillPage(ByVal dataSet As xStatusDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxStatusDataAdapter.FillPage
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.xStatusSet = dataSet
-		Try
                   LoadChildXstatus(startRow, maxRows)
 														
 			dataSet.AcceptChanges()
@@ -324,9 +324,14 @@ Public Class xStatusDataAdapter
 		InitializeMembers()
 		' A DataSet that is not an xStatusDataSet fails here with an InvalidCastException.
 		' Nothing passes through and is rejected at the Else branch.
+		Try
 		Me.xStatusSet = CType(dataSet, xStatusDataSet)
 
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+		Catch
+			Cleanup()
+			Throw
+		End Try
 
 
 		If Not Me.xStatusSet Is Nothing Then
@@ -336,7 +341,7 @@ Public Class xStatusDataAdapter
                       ' All rows share one database transaction. Any exception, including one
                       ' thrown by an Updating or Updated handler, rolls back every row written
                       ' so far and rethrows. AcceptChanges is reached only after every row has
-                      ' succeeded.
+                      ' succeeded and the commit has gone through.
                       connDefault.BeginTransaction()
 			Try
 				rowXStatus_enumerator = xStatusSet.xStatus.GetEnumerator
@@ -368,8 +373,8 @@ Public Class xStatusDataAdapter
                       CType(rowXStatus_enumerator, IDisposable).Dispose()
                   End If
 			End Try
-			dataSet.AcceptChanges()
 			connDefault.Commit()				
+			dataSet.AcceptChanges()
               Catch e As Exception
                       connDefault.Rollback()
                       Throw e
@@ -377,6 +382,7 @@ Public Class xStatusDataAdapter
 		        Cleanup()
 	        End Try
 					Else
+		Cleanup()
 		Throw New ArgumentException(resourceManager.GetString("nulldset"))
 	End If
 	Return 0
