@@ -49,8 +49,8 @@ Private fillDataParameters As DbParameter()
     
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
         '.. do nothing
-        Dim reval(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(reval, dataSet.Tables.Count)
+        Dim reval(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(reval, 0)
         Return reval
     End Function
     
@@ -247,7 +247,7 @@ Private fillDataParameters As DbParameter()
 '   Added ability of updating from a generic DataSet by verifying the type of dataSet.
 '
         InitializeMembers()
-        xUsersSet = dataSet
+        xUsersSet = TryCast(dataSet, xUsersDataSet)
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         If Not (xUsersSet Is Nothing ) Then
             Try
@@ -408,10 +408,13 @@ Private fillDataParameters As DbParameter()
         InsertXusersdbreader = InsertXusersdbcmd.FetchData
         If ((Not InsertXusersdbcmd.ForeignKeyError)) AndAlso ((Not InsertXusersdbcmd.DupKey)) Then
             rowxUsers.USERID = Convert.ToInt64(InsertXusersdbreader.GetDecimal(0))
-            InsertXusersdbreader.Close()
         End If
+        InsertXusersdbreader.Close()
         If (InsertXusersdbcmd.ForeignKeyError) Then
             CheckIntegrityErrorsXusers
+        End If
+        If (InsertXusersdbcmd.DupKey) Then
+            Throw New System.Data.ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("xUsers")))
         End If
         OnxUsersUpdated(new xUsersEventArgs(rowxUsers, StatementType.Insert))
 
