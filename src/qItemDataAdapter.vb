@@ -159,13 +159,13 @@ Public Class qItemDataAdapter
     Public Overridable Function FillByItemID(ByVal dataSet As qItemDataSet, ByVal itemID As Long) As Boolean Implements IqItemDataAdapter.FillByItemID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         ' The scan reads its key from this detached row. It then overwrites the row with the
         ' first result, and that row is what gets added to the table.
         Me.rowqItem.ItemID = itemID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByItemID(0, -1)
 
             dataSet.AcceptChanges()
@@ -183,11 +183,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillByCompanyID(ByVal dataSet As qItemDataSet, ByVal companyID As Long) As Integer Implements IqItemDataAdapter.FillByCompanyID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.CompanyID = companyID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByCompanyID(0, -1)
 
             dataSet.AcceptChanges()
@@ -204,11 +204,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillPageByCompanyID(ByVal dataSet As qItemDataSet, ByVal companyID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqItemDataAdapter.FillPageByCompanyID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.CompanyID = companyID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByCompanyID(startRow, maxRows)
 
             dataSet.AcceptChanges()
@@ -259,11 +259,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillByWarrantyID(ByVal dataSet As qItemDataSet, ByVal warrantyID As Long) As Integer Implements IqItemDataAdapter.FillByWarrantyID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.WarrantyID = warrantyID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByWarrantyID(0, -1)
 
             dataSet.AcceptChanges()
@@ -276,11 +276,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillPageByWarrantyID(ByVal dataSet As qItemDataSet, ByVal warrantyID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqItemDataAdapter.FillPageByWarrantyID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.WarrantyID = warrantyID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByWarrantyID(startRow, maxRows)
 
             dataSet.AcceptChanges()
@@ -321,11 +321,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillByLeadTimeID(ByVal dataSet As qItemDataSet, ByVal leadTimeID As Long) As Integer Implements IqItemDataAdapter.FillByLeadTimeID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.LeadTimeID = leadTimeID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByLeadTimeID(0, -1)
 
             dataSet.AcceptChanges()
@@ -338,11 +338,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillPageByLeadTimeID(ByVal dataSet As qItemDataSet, ByVal leadTimeID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqItemDataAdapter.FillPageByLeadTimeID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.LeadTimeID = leadTimeID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByLeadTimeID(startRow, maxRows)
 
             dataSet.AcceptChanges()
@@ -383,11 +383,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillByItemTypeID(ByVal dataSet As qItemDataSet, ByVal itemTypeID As Long) As Integer Implements IqItemDataAdapter.FillByItemTypeID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.ItemTypeID = itemTypeID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByItemTypeID(0, -1)
 
             dataSet.AcceptChanges()
@@ -400,11 +400,11 @@ Public Class qItemDataAdapter
     Public Overridable Function FillPageByItemTypeID(ByVal dataSet As qItemDataSet, ByVal itemTypeID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqItemDataAdapter.FillPageByItemTypeID
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Me.rowqItem = Me.qItemSet.qItem.NewqItemRow
         Me.rowqItem.ItemTypeID = itemTypeID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByItemTypeID(startRow, maxRows)
 
             dataSet.AcceptChanges()
@@ -465,9 +465,9 @@ Public Class qItemDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As qItemDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqItemDataAdapter.FillPage
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadChildQitem(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -1320,10 +1320,10 @@ Public Class qItemDataAdapter
         _Condition = False
         IsModified = 0
         m_WhereString = ""
-        ' An explicitly set transaction is kept. Otherwise the one stored in the thread's
-        ' named data slot, if any, is used, so this adapter joins a transaction already open
-        ' on the thread.
-        If Transaction Is Nothing Then
+        ' An explicitly set transaction is kept while it is open. Otherwise, or once it has
+        ' ended, the one stored in the thread's named data slot, if any, is used, so this adapter
+        ' joins a transaction already open on the thread.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
