@@ -320,10 +320,10 @@ End Function
         
         scmdbuf = ""
         
-        If (Transaction Is Nothing) Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             ' With no transaction assigned, the one stored in this thread's named data slot is
             ' adopted, so work started elsewhere on the same thread joins that transaction. A
-            ' Transaction set explicitly is kept.
+            ' Transaction set explicitly is kept until it has ended.
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)) 
         End If
     End Sub
