@@ -151,11 +151,11 @@ Public Class qItemTypeDataAdapter
     ''' </summary>
     Public Overloads Overridable Function [FillByItemTypeID](ByVal dataSet As qItemTypeDataSet, ByVal itemTypeID As Long) As Boolean Implements IqItemTypeDataAdapter.FillByItemTypeID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemTypeSet = dataSet
         rowqItemType = qItemTypeSet.qItemType.NewqItemTypeRow
         rowqItemType.ItemTypeID = itemTypeID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             Me.LoadByItemTypeID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -184,9 +184,9 @@ Public Class qItemTypeDataAdapter
 
     Public Overloads Overridable Function [FillPage](ByVal dataSet As qItemTypeDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqItemTypeDataAdapter.FillPage
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.qItemTypeSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             Me.LoadChildQitemtype(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -259,8 +259,8 @@ Public Class qItemTypeDataAdapter
                         End If
                     End If
                 Next
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -268,6 +268,7 @@ Public Class qItemTypeDataAdapter
                 Me.Cleanup()
             End Try
         Else
+            Me.Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -638,9 +639,9 @@ Public Class qItemTypeDataAdapter
         IsModified = 0
         m_WhereString = ""
 
-        ' When no Transaction is set, one is taken from the thread's named data slot. Once set,
-        ' the property keeps that transaction for later calls on this instance.
-        If Me.Transaction Is Nothing Then
+        ' When no Transaction is set, or the one held has ended, the one in the thread's named
+        ' data slot is taken.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
