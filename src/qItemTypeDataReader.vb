@@ -52,8 +52,8 @@ Public Class qItemTypeDataReader
     End Property
 
     Public Function Open() As IDataReader
-        ' Every Open first picks up the thread's transaction if none is set, then builds a fresh
-        ' DataStore.
+        ' Every Open first picks up the thread's transaction if none is set or the held one has
+        ' ended, then builds a fresh DataStore.
         init_reader()
         m_Closed = False
 
@@ -139,7 +139,7 @@ Public Class qItemTypeDataReader
 
 
         ' initialize the current transaction
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Dim slot As LocalDataStoreSlot
             slot = System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)
             Transaction = CType(System.Threading.Thread.GetData(slot), IDbTransaction)
