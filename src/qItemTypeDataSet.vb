@@ -86,6 +86,7 @@ Public Class qItemTypeDataSet
     ' table and columns.
     Dim cln As qItemTypeDataSet = CType(MyBase.Clone, qItemTypeDataSet)
     cln.InitVars
+    cln.SchemaSerializationMode = Me.SchemaSerializationMode
     Return cln
   End Function
 
