@@ -716,9 +716,10 @@ Public Class qLeadTimeDataAdapter
         _LeadTimeIsActive_Description = New Object
         IsModified = 0
         m_WhereString = ""
-        ' With no transaction set, the one stored in the thread's named data slot is used, so
-        ' adapters on the same thread can share one transaction.
-        If (Transaction Is Nothing) Then
+        ' With no transaction set, or once the one held has ended, the one stored in the
+        ' thread's named data slot is used, so adapters on the same thread can share one
+        ' transaction.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
