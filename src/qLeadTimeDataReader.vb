@@ -142,7 +142,7 @@ Public Class qLeadTimeDataReader : Implements IDisposable
         ' Clear sql statement buffer
         scmdbuf = ""
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             ' Set the default transaction stored in the thread context slot
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
