@@ -116,9 +116,9 @@ Public Class qPaymentDataAdapter
     ''' <remarks>FillSchema always returns an empty schema, but should not throw an exception. This ensures
     ''' maximum compatibility with the basic <see cref="System.Data.IDataAdapter"></see> implementation.</remarks>
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        ' return the empty collection of tables.
-        Dim result(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(result, dataSet.Tables.Count)
+        ' return the collection of tables the data set already holds.
+        Dim result(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(result, 0)
         Return result
     End Function
 
@@ -186,13 +186,13 @@ Public Class qPaymentDataAdapter
 
     Public Overridable Function FillByPaymentID(ByVal dataSet As qPaymentDataSet, ByVal paymentID As Long) As Boolean Implements IqPaymentDataAdapter.FillByPaymentID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         qPaymentSet = dataSet
         ' This detached row carries the key into the scan parameter. The scan then fills it and
         ' adds it to the table if the key is found.
         rowqPayment = qPaymentSet.qPayment.NewqPaymentRow
         rowqPayment.PaymentID = paymentID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadByPaymentID(0, -1)
 
             dataSet.AcceptChanges()
@@ -234,9 +234,9 @@ Public Class qPaymentDataAdapter
     ''' <returns>The number of rows in <param>dataset</param>.</returns>
     Public Overridable Function FillPage(ByVal dataSet As qPaymentDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqPaymentDataAdapter.FillPage
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         qPaymentSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             LoadChildQpayment(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -340,10 +340,10 @@ Public Class qPaymentDataAdapter
                     End If
                 Next
 
-                ' Changes are accepted on the dataset before the commit, so the rows are marked
-                ' unchanged only when no row failed.
-                dataSet.AcceptChanges()
+                ' Changes are accepted on the dataset after the commit, so the rows are marked
+                ' unchanged only when every row and the commit succeeded.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As System.Exception
                 connDefault.Rollback()
                 Throw ex
@@ -353,6 +353,7 @@ Public Class qPaymentDataAdapter
         Else
             ' A null dataset is rejected after the connection is obtained but before any
             ' transaction begins.
+            Cleanup()
             Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -866,9 +867,9 @@ Public Class qPaymentDataAdapter
         IsModified = 0
         m_WhereString = ""
 
-        ' When no transaction was set explicitly, the one stored in the thread's named data slot
-        ' is used. Assigning it through the property keeps it for later calls on this adapter.
-        If Transaction Is Nothing Then
+        ' When no transaction was set explicitly, or the one held has ended, the one stored in
+        ' the thread's named data slot is used.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
