@@ -28,6 +28,7 @@ Public Class qPaymentDataReader
     End Sub
 
     Private Sub init_reader()
+        If Not (dsDefault Is Nothing) Then Dispose()
         Initialize()
         dsDefault = New DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString,  DeklaritTransaction.TransactionSlotName)
 
@@ -124,9 +125,9 @@ Public Class qPaymentDataReader
 
         scmdbuf = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             ' Uses the transaction stored in the thread's named slot only when none was set
-            ' through Transaction.
+            ' through Transaction or the one held has ended.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
