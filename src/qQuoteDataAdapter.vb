@@ -269,11 +269,11 @@ Private sMode36 As StatementType
     ''' </summary>
     Public Overridable Function FillByQuoteID(ByVal dataSet As qQuoteDataSet, ByVal quoteID As Int64) As Boolean Implements IqQuoteDataAdapter.FillByQuoteID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qQuoteSet = dataSet
 		rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		rowqQuote.QuoteID = quoteID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByQuoteID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -293,12 +293,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillByqCustomerContactContactID(ByVal dataSet As qQuoteDataSet, ByVal qCustomerContactContactID As Int64) As Integer Implements IqQuoteDataAdapter.FillByqCustomerContactContactID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.qCustomerContactContactID = qCustomerContactContactID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByqCustomerContactContactID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -316,12 +316,12 @@ Private sMode36 As StatementType
     ''' </summary>
     Public Overridable Overloads Function FillPageByqCustomerContactContactID(ByVal dataSet As qQuoteDataSet, ByVal qCustomerContactContactID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPageByqCustomerContactContactID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.qCustomerContactContactID = qCustomerContactContactID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByqCustomerContactContactID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -376,12 +376,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillByqEmployeeContactContactID(ByVal dataSet As qQuoteDataSet, ByVal qEmployeeContactContactID As Int64) As Integer Implements IqQuoteDataAdapter.FillByqEmployeeContactContactID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.qEmployeeContactContactID = qEmployeeContactContactID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByqEmployeeContactContactID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -395,12 +395,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillPageByqEmployeeContactContactID(ByVal dataSet As qQuoteDataSet, ByVal qEmployeeContactContactID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPageByqEmployeeContactContactID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.qEmployeeContactContactID = qEmployeeContactContactID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByqEmployeeContactContactID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -447,12 +447,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillByqQuoteCustomerCompanyCompanyID(ByVal dataSet As qQuoteDataSet, ByVal qQuoteCustomerCompanyCompanyID As Int64) As Integer Implements IqQuoteDataAdapter.FillByqQuoteCustomerCompanyCompanyID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.qQuoteCustomerCompanyCompanyID = qQuoteCustomerCompanyCompanyID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByqQuoteCustomerCompanyCompanyID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -466,12 +466,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillPageByqQuoteCustomerCompanyCompanyID(ByVal dataSet As qQuoteDataSet, ByVal qQuoteCustomerCompanyCompanyID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPageByqQuoteCustomerCompanyCompanyID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.qQuoteCustomerCompanyCompanyID = qQuoteCustomerCompanyCompanyID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByqQuoteCustomerCompanyCompanyID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -518,12 +518,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillByStageID(ByVal dataSet As qQuoteDataSet, ByVal stageID As Int64) As Integer Implements IqQuoteDataAdapter.FillByStageID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.StageID = stageID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByStageID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -537,12 +537,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillPageByStageID(ByVal dataSet As qQuoteDataSet, ByVal stageID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPageByStageID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.StageID = stageID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByStageID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -589,12 +589,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillByReferralID(ByVal dataSet As qQuoteDataSet, ByVal referralID As Int64) As Integer Implements IqQuoteDataAdapter.FillByReferralID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.ReferralID = referralID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByReferralID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -608,12 +608,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillPageByReferralID(ByVal dataSet As qQuoteDataSet, ByVal referralID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPageByReferralID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.ReferralID = referralID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByReferralID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -660,12 +660,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillByPaymentID(ByVal dataSet As qQuoteDataSet, ByVal paymentID As Int64) As Integer Implements IqQuoteDataAdapter.FillByPaymentID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.PaymentID = paymentID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByPaymentID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -679,12 +679,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillPageByPaymentID(ByVal dataSet As qQuoteDataSet, ByVal paymentID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPageByPaymentID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.PaymentID = paymentID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByPaymentID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -731,12 +731,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillByTradingNameID(ByVal dataSet As qQuoteDataSet, ByVal tradingNameID As Int64) As Integer Implements IqQuoteDataAdapter.FillByTradingNameID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.TradingNameID = tradingNameID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByTradingNameID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -750,12 +750,12 @@ Private sMode36 As StatementType
 
     Public Overridable Overloads Function FillPageByTradingNameID(ByVal dataSet As qQuoteDataSet, ByVal tradingNameID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPageByTradingNameID
 		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Me.rowqQuote = qQuoteSet.qQuote.NewqQuoteRow()
  		Me.rowqQuote.TradingNameID = tradingNameID
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByTradingNameID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -819,9 +819,9 @@ Private sMode36 As StatementType
     ''' </summary>
     Public Overridable Overloads Function FillPage(ByVal dataSet As qQuoteDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteDataAdapter.FillPage
  		InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.qQuoteSet = dataSet
 		Try
+		   connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		   LoadChildQquote(startRow, maxRows)
 		   dataSet.AcceptChanges()
 		Finally
@@ -2421,9 +2421,8 @@ CondEvalEndIfLblqQuote3:
         m_QuoteItemTotalPrice = 0
 
 
-        ' Only an unset value is replaced. Once taken from the slot, the transaction stays on this
-        ' adapter for later calls.
-        If Me.Transaction Is Nothing Then
+        ' Only an unset value, or one whose transaction has ended, is replaced by the slot's.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
