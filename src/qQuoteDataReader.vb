@@ -6,8 +6,8 @@ Imports System.Data.SqlClient
 Imports Deklarit.Data
 ''' <summary>
 ''' Reads and deletes rows of qQuote. One instance holds one DataStore, one connection and at most
-''' one open reader at a time. Every Open or Delete call replaces them, and Dispose releases only
-''' the latest set.
+''' one open reader at a time. Every Open or Delete call first releases the earlier set, and
+''' Dispose releases the latest one.
 ''' </summary>
 Public Class qQuoteDataReader
     Implements IDisposable
@@ -15,8 +15,8 @@ Public Class qQuoteDataReader
 #Region "Class Data"
 
     ''' <summary>
-    ''' Set through the Transaction property or, while still Nothing, from the thread slot in
-    ''' Initialize. Every Open and Delete method passes it to GetReadWriteConnection.
+    ''' Set through the Transaction property or, while still Nothing or ended, from the thread slot
+    ''' in Initialize. Every Open and Delete method passes it to GetReadWriteConnection.
     ''' </summary>
     Private daCurrentTransaction As IDbTransaction
     Private scmdbuf As String
@@ -63,7 +63,10 @@ Public Class qQuoteDataReader
     End Sub
 
     Private Sub init_reader()
-        ' Runs first so the transaction is resolved before the connection is requested.
+        ' Releases the reader, connection and DataStore of an earlier Open or Delete call.
+        If Not dsDefault Is Nothing Then Dispose()
+        ' Runs before the DataStore is built so the transaction is resolved before the
+        ' connection is requested.
         Initialize()
         ' Builds the store with the SQL Server 2005 handler, the SqlClient provider, the
         ' configured connection string and the same transaction slot name that Initialize reads.
@@ -882,11 +885,10 @@ Public Class qQuoteDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        ' An explicitly set Transaction wins. The thread slot named by
-        ' DeklaritTransaction.TransactionSlotName is read only while the field is still Nothing.
-        ' Once filled from the slot, the value stays in daCurrentTransaction, so later calls on
-        ' this instance keep using it even if the slot's contents change.
-        If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+        ' An explicitly set Transaction wins while it is open. The thread slot named by
+        ' DeklaritTransaction.TransactionSlotName is read only while the field is still Nothing
+        ' or holds a transaction that has ended.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
     End Sub
 
 #End Region
