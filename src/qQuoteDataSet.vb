@@ -107,6 +107,7 @@ Imports System.Xml
     Public Overrides Function Clone() As DataSet
         Dim cln As qQuoteDataSet = CType(MyBase.Clone, qQuoteDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
