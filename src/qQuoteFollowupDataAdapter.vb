@@ -105,8 +105,8 @@ Public Class qQuoteFollowupDataAdapter
 	End Property
 	
 	Public Overridable Function FillSchema(dataSet As DataSet, schemaType As  SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim tables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 	
@@ -160,11 +160,11 @@ Public Class qQuoteFollowupDataAdapter
 	''' </summary>
 	Public Overridable Function FillByQuoteFollowupID(dataSet As qQuoteFollowupDataSet, quoteFollowupID As Int64) As Boolean Implements IqQuoteFollowupDataAdapter.FillByQuoteFollowupID
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qQuoteFollowupSet = dataSet
 		rowqQuoteFollowup = qQuoteFollowupSet.qQuoteFollowup.NewqQuoteFollowupRow()
 		rowqQuoteFollowup.QuoteFollowupID = quoteFollowupID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByQuoteFollowupID(0,-1)
 			dataSet.AcceptChanges()
 		Finally
@@ -182,11 +182,11 @@ Public Class qQuoteFollowupDataAdapter
 	''' </summary>
 	Public Overridable Function FillByQuoteID(dataSet As qQuoteFollowupDataSet, quoteID As Int64) As Int32 Implements IqQuoteFollowupDataAdapter.FillByQuoteID
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qQuoteFollowupSet = dataSet
 		rowqQuoteFollowup = qQuoteFollowupSet.qQuoteFollowup.NewqQuoteFollowupRow()
 		rowqQuoteFollowup.QuoteID = quoteID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByQuoteID(0,-1)
 			dataSet.AcceptChanges()
 		Finally
@@ -200,11 +200,11 @@ Public Class qQuoteFollowupDataAdapter
 	''' </summary>
 	Public Overridable Function FillPageByQuoteID(dataSet As qQuoteFollowupDataSet, quoteID As Int64, startRow As Int32, maxRows As Int32) As Int32 Implements IqQuoteFollowupDataAdapter.FillPageByQuoteID
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qQuoteFollowupSet = dataSet
 		rowqQuoteFollowup = qQuoteFollowupSet.qQuoteFollowup.NewqQuoteFollowupRow()
 		rowqQuoteFollowup.QuoteID = quoteID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadByQuoteID(startRow,maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -257,9 +257,9 @@ Public Class qQuoteFollowupDataAdapter
 
 	Public Overridable Function FillPage(dataSet As qQuoteFollowupDataSet, startRow As Int32, maxRows As Int32) As Int32 Implements IqQuoteFollowupDataAdapter.FillPage
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qQuoteFollowupSet = dataSet
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			LoadChildQquotefollowup(startRow,maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -333,11 +333,11 @@ Public Class qQuoteFollowupDataAdapter
 						End If
 					End If
 				Next row
-				' Changes are accepted only after every row has been saved. If any row fails, the
-				' transaction is rolled back and row states stay as they were, so the same data
-				' set can be saved again.
-				dataSet.AcceptChanges()
+				' Changes are accepted only after every row has been saved and committed. If any row
+				' or the commit fails, the transaction is rolled back and row states stay as they
+				' were, so the same data set can be saved again.
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch e as Exception
 				connDefault.Rollback()
 				Throw e
@@ -346,6 +346,7 @@ Public Class qQuoteFollowupDataAdapter
 			End Try
 		Else
 			' Only a data set of Nothing reaches this branch.
+			Cleanup
 			Throw New ArgumentException(m_resourceManager.GetString("nulldset"))
 		End If
 		Return 0
@@ -490,10 +491,13 @@ Public Class qQuoteFollowupDataAdapter
 		' key nor a duplicate key error.
 		If Not c.ForeignKeyError AndAlso Not c.DupKey Then
 			rowqQuoteFollowup.QuoteFollowupID = Convert.ToInt64(r.GetDecimal(0))
-			r.Close()
 		End If
+		r.Close()
 		If c.ForeignKeyError Then
 			CheckIntegrityErrorsQquotefollowup
+		End If
+		If c.DupKey Then
+			Throw New ConstraintException()
 		End If
 		OnqQuoteFollowupUpdated(New qQuoteFollowupEventArgs(rowqQuoteFollowup, StatementType.[Insert]))
 		' Clears the modified flag once the row has been written.
@@ -893,9 +897,9 @@ Public Class qQuoteFollowupDataAdapter
 		m__QuoteIDOriginal = New Object()		
 		IsModified = 0
 		m_WhereString = ""
-		' When no transaction has been set, the adapter takes the one stored in the thread's named
-		' data slot, so work on the same thread joins that transaction.
-		If (Transaction Is Nothing ) Then
+		' When no transaction has been set, or the one held has ended, the adapter takes the one
+		' stored in the thread's named data slot, so work on the same thread joins that transaction.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 		    Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
