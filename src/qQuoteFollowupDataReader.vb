@@ -37,6 +37,7 @@ Public Class qQuoteFollowupDataReader
     Private m_Closed As Boolean
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         Call Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -161,15 +162,15 @@ Public Class qQuoteFollowupDataReader
 
     ''' <summary>
     ''' Fills the transaction from the thread's named data slot only when none was set through the
-    ''' property, so an assigned transaction takes priority and otherwise the reader joins the
-    ''' shared transaction.
+    ''' property or the one held has ended, so an open assigned transaction takes priority and
+    ''' otherwise the reader joins the shared transaction.
     ''' </summary>
     Private Sub Initialize()
         m_Disposed = False
         m_Closed = False
 
         scmdbuf = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
