@@ -279,13 +279,13 @@ Implements IDataAdapter
   ''' <returns>True if the row was found, otherwise False.</returns>
   Public Overridable Function FillByQuoteItemID(ByVal dataSet As qQuoteItemDataSet, ByVal quoteItemID As Long) As Boolean Implements IqQuoteItemDataAdapter.FillByQuoteItemID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     ' This row is not added to the table. It only carries the key that the scan reads as its
     ' filter value.
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.QuoteItemID = quoteItemID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByQuoteItemID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -300,11 +300,11 @@ Implements IDataAdapter
 
   Public Overridable Function FillByItemID(ByVal dataSet As qQuoteItemDataSet, ByVal itemID As Long) As Integer Implements IqQuoteItemDataAdapter.FillByItemID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.ItemID = itemID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByItemID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -318,11 +318,11 @@ Implements IDataAdapter
   ''' </summary>
   Public Overridable Function FillPageByItemID(ByVal dataSet As qQuoteItemDataSet, ByVal itemID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteItemDataAdapter.FillPageByItemID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.ItemID = itemID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByItemID(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -367,11 +367,11 @@ Implements IDataAdapter
 
   Public Overridable Function FillByQuoteSectionID(ByVal dataSet As qQuoteItemDataSet, ByVal quoteSectionID As Long) As Integer Implements IqQuoteItemDataAdapter.FillByQuoteSectionID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.QuoteSectionID = quoteSectionID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByQuoteSectionID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -382,11 +382,11 @@ Implements IDataAdapter
 
   Public Overridable Function FillPageByQuoteSectionID(ByVal dataSet As qQuoteItemDataSet, ByVal quoteSectionID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteItemDataAdapter.FillPageByQuoteSectionID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.QuoteSectionID = quoteSectionID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByQuoteSectionID(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -423,11 +423,11 @@ Implements IDataAdapter
 
   Public Overridable Function FillByQuoteID(ByVal dataSet As qQuoteItemDataSet, ByVal quoteID As Long) As Integer Implements IqQuoteItemDataAdapter.FillByQuoteID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.QuoteID = quoteID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByQuoteID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -438,11 +438,11 @@ Implements IDataAdapter
 
   Public Overridable Function FillPageByQuoteID(ByVal dataSet As qQuoteItemDataSet, ByVal quoteID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteItemDataAdapter.FillPageByQuoteID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.QuoteID = quoteID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByQuoteID(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -479,11 +479,11 @@ Implements IDataAdapter
 
   Public Overridable Function FillByqLeadLeadTimeID(ByVal dataSet As qQuoteItemDataSet, ByVal qLeadLeadTimeID As Long) As Integer Implements IqQuoteItemDataAdapter.FillByqLeadLeadTimeID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.qLeadLeadTimeID = qLeadLeadTimeID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByqLeadLeadTimeID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -494,11 +494,11 @@ Implements IDataAdapter
 
   Public Overridable Function FillPageByqLeadLeadTimeID(ByVal dataSet As qQuoteItemDataSet, ByVal qLeadLeadTimeID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteItemDataAdapter.FillPageByqLeadLeadTimeID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     rowqQuoteItem = qQuoteItemSet.qQuoteItem.NewqQuoteItemRow()
     rowqQuoteItem.qLeadLeadTimeID = qLeadLeadTimeID
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadByqLeadLeadTimeID(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -556,9 +556,9 @@ Implements IDataAdapter
   ''' </summary>
   Public Overridable Function FillPage(ByVal dataSet As qQuoteItemDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqQuoteItemDataAdapter.FillPage
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     qQuoteItemSet = dataSet
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       LoadChildQquoteitem(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -649,11 +649,11 @@ Implements IDataAdapter
           End If
         Loop
 
-        'Accept changes
-        dataSet.AcceptChanges()
-
         'Commit transaction
         connDefault.Commit()
+
+        'Accept changes
+        dataSet.AcceptChanges()
       Catch ex As Exception
         ' Rollback happens before Cleanup disposes the DataStore, and the exception still
         ' reaches the caller.
@@ -666,6 +666,7 @@ Implements IDataAdapter
     Else
       ' A DataSet that is not a qQuoteItemDataSet fails at the CType above with a cast error.
       ' Only Nothing reaches this line.
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -954,6 +955,9 @@ Implements IDataAdapter
     ' Because that call always throws, the Updated event is not raised for a failed insert.
     If cmdBuffer.ForeignKeyError Then
       CheckIntegrityErrorsQquoteitem()
+    End If
+    If cmdBuffer.DupKey Then
+      Throw New ConstraintException()
     End If
     OnqQuoteItemUpdated(New qQuoteItemEventArgs(rowqQuoteItem, StatementType.Insert))
     EndLevelQquoteitem()
@@ -1469,9 +1473,10 @@ Implements IDataAdapter
     _Condition = False
     IsModified = 0
     m_WhereString = ""
-    If Transaction Is Nothing Then
-      ' With no transaction set explicitly, one stored in the thread's named data slot is used.
-      ' This lets an outer transaction on the same thread span this adapter's work.
+    If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+      ' With no transaction set explicitly, or once it has ended, one stored in the thread's
+      ' named data slot is used. This lets an outer transaction on the same thread span this
+      ' adapter's work.
       Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
     End If
   End Sub
