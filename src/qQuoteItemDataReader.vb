@@ -3,9 +3,8 @@ Imports System.Data
 Imports DeKlarit.Data
 
 ''' <summary>
-''' Reads and deletes qQuoteItem rows. Each Open or Delete call builds a new DataStore and
-''' connection, and Dispose or Close releases them. Dispose after each call; a second call before
-''' Dispose replaces the fields holding the first call's reader and connection.
+''' Reads and deletes qQuoteItem rows. Each Open or Delete call releases what an earlier call
+''' holds and builds a new DataStore and connection, and Dispose or Close releases them.
 ''' </summary>
 Public Class qQuoteItemDataReader
     Implements IDisposable
@@ -37,7 +36,8 @@ Public Class qQuoteItemDataReader
     Private Sub init_reader()
         ' Initialize must run before the DataStore and connection are built, because
         ' GetReadWriteConnection receives daCurrentTransaction and only then does it hold any
-        ' ambient transaction.
+        ' ambient transaction. Whatever an earlier Open or Delete call holds is released first.
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
         
         dsDefault = New DataStore(New DeKlarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -291,10 +291,9 @@ Public Class qQuoteItemDataReader
         
         scmdbuf = ""
 
-        If Transaction Is Nothing Then
-            ' Only an unset Transaction is filled from the thread's named data slot, so a
-            ' transaction the caller assigned always wins. Once filled, the value stays on this
-            ' instance for every later call.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' Only an unset Transaction, or one that has ended, is filled from the thread's named
+            ' data slot, so an open transaction the caller assigned always wins.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
         
