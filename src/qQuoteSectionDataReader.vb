@@ -155,9 +155,10 @@ Public Class qQuoteSectionDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Transaction Is Nothing Then
-            ' A transaction set through the Transaction property takes precedence; otherwise the
-            ' one stored in the thread's named slot is joined, if any.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' A live transaction set through the Transaction property takes precedence; otherwise
+            ' (none set, or the held one has ended) the one stored in the thread's named slot is
+            ' joined, if any.
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
     End Sub
