@@ -146,9 +146,9 @@ Public Class qReferralDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        ' With no transaction set, the reader joins whatever transaction the current thread holds
-        ' in the DeklaritTransaction named data slot.
-        If Transaction Is Nothing Then
+        ' With no transaction set, or when the one held has ended, the reader joins whatever
+        ' transaction the current thread holds in the DeklaritTransaction named data slot.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
         
