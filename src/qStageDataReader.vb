@@ -28,6 +28,8 @@ Public Class qStageDataReader : Implements IDisposable
     End Sub
 
     Private Sub init_reader()
+        ' A second Open first releases what the earlier one holds.
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
 
         dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -129,9 +131,9 @@ Public Class qStageDataReader : Implements IDisposable
 
         scmdbuf = ""
 
-        ' A transaction set through the property wins; otherwise the one stored in the thread's
-        ' named slot is joined, if any.
-        If Transaction Is Nothing Then Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+        ' A live transaction set through the property wins; otherwise (none set, or the held one
+        ' has ended) the one stored in the thread's named slot is joined, if any.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 
     End Sub
 
