@@ -140,10 +140,10 @@ Public Class qTradingNamesDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If (Transaction Is Nothing) Then
-            ' A transaction set explicitly is kept. Otherwise the one stored in the thread's
-            ' named DeklaritTransaction slot is picked up, so reads and deletes join a
-            ' transaction opened elsewhere on this thread.
+        If (Transaction Is Nothing) OrElse Transaction.Connection Is Nothing Then
+            ' A live transaction set explicitly is kept. Otherwise (none set, or the held one
+            ' has ended) the one stored in the thread's named DeklaritTransaction slot is picked
+            ' up, so reads and deletes join a transaction opened elsewhere on this thread.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
