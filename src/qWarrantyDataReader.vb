@@ -121,9 +121,9 @@ Public Class qWarrantyDataReader
 		m_Disposed = False
 		m_Closed = False
 		scmdbuf = ""
-		If Me.Transaction Is Nothing Then
-			' An explicitly assigned transaction wins; otherwise the one stored in the
-			' thread's named slot is joined.
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+			' A live, explicitly assigned transaction wins; otherwise (none set, or the held
+			' one has ended) the one stored in the thread's named slot is joined.
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
