@@ -6,8 +6,8 @@ Imports System.Data
 Imports System.Data.SqlTypes
 Imports Deklarit.Data
 ''' <summary>
-''' Each Open or Delete call builds a new DataStore and connection, so call Dispose or Close after
-''' every use.
+''' Each Open or Delete call builds a new DataStore and connection, first releasing those of the
+''' previous call; call Dispose or Close when done.
 ''' </summary>
 Public Class qUserContactDataReader
 	Implements IDisposable
@@ -25,6 +25,7 @@ Public Class qUserContactDataReader
 	Private Sub init_reader()
 		' Initialize must run before the connection is requested, because it fills Transaction
 		' from the thread slot that GetReadWriteConnection receives.
+		If Me.dsDefault IsNot Nothing Then Me.Dispose()
 		Me.Initialize()
 		Me.dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 		Me.m_Disposed = False
@@ -144,7 +145,7 @@ Public Class qUserContactDataReader
 				End If
 			Finally
 				Try
-					Me.connDefault.Close()
+					If Me.connDefault IsNot Nothing Then Me.connDefault.Close()
 				Finally
 					Me.Cleanup()
 				End Try
@@ -157,16 +158,17 @@ Public Class qUserContactDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		Me.dsDefault.Dispose()
+		If Me.dsDefault IsNot Nothing Then Me.dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
 		Me.m_Disposed = False
 		Me.m_Closed = False
 		scmdbuf = ""
-		If (Transaction Is Nothing) Then
+		If (Transaction Is Nothing) OrElse Transaction.Connection Is Nothing Then
 			' Picks up the transaction stored in the thread's named slot only when none was set
-			' through Transaction, so an explicitly assigned transaction always wins.
+			' through Transaction, or the one held has ended, so a live explicitly assigned
+			' transaction always wins.
 			Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
