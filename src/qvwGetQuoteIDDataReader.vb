@@ -39,6 +39,8 @@ Public Class qvwGetQuoteIDDataReader
 	''' Order.
 	''' </summary>
 	Private Sub init_reader
+		' A second Open first releases what the earlier one holds.
+		If dsDefault IsNot Nothing Then Dispose
 		Initialize
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -63,8 +65,8 @@ Public Class qvwGetQuoteIDDataReader
 	Private qQuoteSelect3 As IDataReader
 	
 	''' <summary>
-	''' Returns the open reader, with no paging. Each Open replaces the reader and connection
-	''' fields, so dispose the earlier one before opening again.
+	''' Returns the open reader, with no paging. Each Open first releases the reader, connection
+	''' and data store of the earlier one.
 	''' </summary>
 	Public Function Open( 
 			strQuoteNo As String, 
@@ -218,8 +220,9 @@ Public Class qvwGetQuoteIDDataReader
 		scmdbuf = ""
 		m_WhereString = ""
 		lV8strQuot = ""
-		' Uses the transaction in the thread's named slot only when none is set.
-		If Transaction Is Nothing Then
+		' Uses the transaction in the thread's named slot only when none is set, or the one held
+		' has ended.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
