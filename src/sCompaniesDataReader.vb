@@ -92,13 +92,14 @@ Public Class sCompaniesDataReader : Implements IDisposable
 	#Region "Subroutines"
 
 	Private Sub init_reader()
+		' A second Open first releases what the earlier one holds.
+		If Me.dsDefault IsNot Nothing Then Me.Dispose()
 		Me.Initialize()
 		' If Order holds one ascending CompanyID item, orderString is " ORDER BY  TM1.[CompanyID]"
 		' and reverseOrderString is the same text followed by " DESC".
 		Me.orderString = Me.GetOrderString(orderArray, True)
 		Me.reverseOrderString = Me.GetOrderString(orderArray, False)
-		' Every Open builds a new DataStore, because Dispose releases the previous one through
-		' Cleanup.
+		' Every Open builds a new DataStore; the previous one was released above or by Dispose.
 		Me.dsDefault = new DataStore(new SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 		m_Disposed = False
 		m_Closed = True		
@@ -214,7 +215,7 @@ Public Class sCompaniesDataReader : Implements IDisposable
 		scmdbuf = ""
 		m_WhereString = ""
 
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If 
 	End Sub
