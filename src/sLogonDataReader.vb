@@ -189,7 +189,7 @@ Public Class sLogonDataReader
         m_Closed = False
         scmdbuf = ""
         m_WhereString = ""
-        If (Transaction Is Nothing) Then
+        If (Transaction Is Nothing) OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
