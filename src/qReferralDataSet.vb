@@ -86,6 +86,7 @@ Public Class qReferralDataSet
         Dim cln As qReferralDataSet = CType(MyBase.Clone,qReferralDataSet)
         ' Rebinds the typed fields to the clone's own table and columns.
         cln.InitVars
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
     
