@@ -86,6 +86,7 @@ Public Class qStageDataSet
         ' and column fields to the table the clone actually holds.
         Dim cln As qStageDataSet = CType(MyBase.Clone, qStageDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
