@@ -82,6 +82,7 @@ Public Class qvwGetQuoteIDDataSet
            ' InitVars then points the fields at the clone's own table and columns.
            Dim cln As qvwGetQuoteIDDataSet = CType(MyBase.Clone, qvwGetQuoteIDDataSet)
            cln.InitVars()
+           cln.SchemaSerializationMode = Me.SchemaSerializationMode
            Return cln
        End Function
 
