@@ -92,6 +92,7 @@ Public Class sLogonDataSet
     Public Overrides Function Clone() As System.Data.DataSet
         Dim cln As sLogonDataSet = CType(MyBase.Clone, sLogonDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
