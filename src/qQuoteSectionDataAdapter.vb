@@ -104,8 +104,8 @@ Public Class qQuoteSectionDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
 
         Return tables
 
@@ -174,17 +174,16 @@ Public Class qQuoteSectionDataAdapter
 
         Me.InitializeMembers()
 
-        ' Initialize transaction
-        Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.Transaction)
-        Me.qQuoteSectionSet = dataSet
-
-        ' Create a new row
-        Me.rowqQuoteSection = Me.qQuoteSectionSet.qQuoteSection.NewqQuoteSectionRow()
-
-        ' Load the primary key in the row
-        rowqQuoteSection.QuoteSectionID = quoteSectionID
-
         Try
+            ' Initialize transaction
+            Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.Transaction)
+            Me.qQuoteSectionSet = dataSet
+
+            ' Create a new row
+            Me.rowqQuoteSection = Me.qQuoteSectionSet.qQuoteSection.NewqQuoteSectionRow()
+
+            ' Load the primary key in the row
+            rowqQuoteSection.QuoteSectionID = quoteSectionID
 
             Me.LoadByQuoteSectionID(0, -1)
 
@@ -229,12 +228,11 @@ Public Class qQuoteSectionDataAdapter
         ' Initialize object members
         Me.InitializeMembers()
 
-        ' Initialize transaction
-        Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.Transaction)
-        Me.qQuoteSectionSet = dataSet
-
         ' For fill all we go down one level
         Try
+            ' Initialize transaction
+            Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.Transaction)
+            Me.qQuoteSectionSet = dataSet
 
             LoadChildQquotesection(startRow, maxRows)
 
@@ -294,10 +292,13 @@ Public Class qQuoteSectionDataAdapter
 
     Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update, IqQuoteSectionDataAdapter.Update
 
+        ' The cast runs before the data store is made, so a set of another type leaves nothing open.
+        Dim typedSet As qQuoteSectionDataSet = CType(dataSet, qQuoteSectionDataSet)
+
         ' Initialize object members
         Me.InitializeMembers()
 
-        Me.qQuoteSectionSet = CType(dataSet, qQuoteSectionDataSet)
+        Me.qQuoteSectionSet = typedSet
         Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.Transaction)
 
         If Not Me.qQuoteSectionSet Is Nothing Then
@@ -328,10 +329,11 @@ Public Class qQuoteSectionDataAdapter
                     End If
                 Next
 
-                ' The accept call is needed to consume the deletes
-                dataSet.AcceptChanges()
-
                 Me.connDefault.Commit()
+
+                ' The accept call is needed to consume the deletes. It runs only after the commit,
+                ' so a failed commit leaves the rows' pending changes in place.
+                dataSet.AcceptChanges()
 
             Catch e As Exception
 
@@ -346,6 +348,7 @@ Public Class qQuoteSectionDataAdapter
 
         Else
 
+            Me.Cleanup()
             Throw New ArgumentException(ResourceManager.GetString("nulldset"))
 
         End If
@@ -998,9 +1001,9 @@ Public Class qQuoteSectionDataAdapter
 
         Me.m_WhereString = ""
 
-        If Me.Transaction Is Nothing Then
-            ' When no transaction was set, a transaction stored in the thread's named data slot is
-            ' picked up, so these calls join an outer unit of work.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+            ' When no transaction was set, or the one held has ended, a transaction stored in the
+            ' thread's named data slot is picked up, so these calls join an outer unit of work.
             Me.Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
