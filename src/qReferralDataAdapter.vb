@@ -204,17 +204,17 @@ Public Class qReferralDataAdapter
     Public Overridable Function FillByReferralID(ByVal dataSet As qReferralDataSet, ByVal referralID As Long) As Boolean Implements IqReferralDataAdapter.FillByReferralID
         ' Member variables initialization
         InitializeMembers()
-        ' Obtains the default connection to fill the DataSet
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        qReferralSet = dataSet
-
-        ' The new row is not added to the table. It only carries the key for the scan parameter
-        ' and is filled and added when a match is found.
-        rowqReferral = qReferralSet.qReferral.NewqReferralRow
-
-        rowqReferral.ReferralID = referralID
-
         Try
+            ' Obtains the default connection to fill the DataSet
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+            qReferralSet = dataSet
+
+            ' The new row is not added to the table. It only carries the key for the scan parameter
+            ' and is filled and added when a match is found.
+            rowqReferral = qReferralSet.qReferral.NewqReferralRow
+
+            rowqReferral.ReferralID = referralID
+
             LoadByReferralID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -255,10 +255,10 @@ Public Class qReferralDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As qReferralDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqReferralDataAdapter.FillPage
         ' Member variables initialization
         InitializeMembers()
-        ' Obtains the default connection to fill the DataSet
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        qReferralSet = dataSet
         Try
+            ' Obtains the default connection to fill the DataSet
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+            qReferralSet = dataSet
             LoadChildQreferral(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -324,10 +324,11 @@ Public Class qReferralDataAdapter
 
         ' InitializeMembers replaces qReferralSet with a new empty set, so the caller's DataSet
         ' must be assigned after it. With Option Strict Off, a DataSet that is not a
-        ' qReferralDataSet fails with a cast error on the next line, while Nothing falls through
-        ' to the ArgumentException below.
+        ' qReferralDataSet fails with a cast error on the next line, before any data store is
+        ' made, while Nothing falls through to the ArgumentException below.
+        Dim typedSet As qReferralDataSet = dataSet
         InitializeMembers()
-        qReferralSet = dataSet
+        qReferralSet = typedSet
         ' Obtains the default transactional connection to execute the command.
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         If Not qReferralSet Is Nothing Then
@@ -349,10 +350,11 @@ Public Class qReferralDataAdapter
                         End If
                     End If
                 Next
-                ' AcceptChanges only runs when every row succeeded. It drops deleted rows and
-                ' marks the rest Unchanged, so a second Update call does not write them again.
-                dataSet.AcceptChanges()
+                ' AcceptChanges only runs when every row succeeded and the commit went through. It
+                ' drops deleted rows and marks the rest Unchanged, so a second Update call does not
+                ' write them again.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -470,6 +472,10 @@ Public Class qReferralDataAdapter
         cmd.SetParameter(0, rowqReferral("ReferralDescription"))
         cmd.SetParameter(1, rowqReferral("ReferralIsActive"))
         dataReader = cmd.FetchData()
+        If cmd.DupKey Then
+            dataReader.Close()
+            Throw New System.Data.ConstraintException()
+        End If
         ' Writing the generated key back into the row keeps the DataSet in step with the table
         ' after AcceptChanges.
         rowqReferral.ReferralID = Convert.ToInt64(dataReader.GetDecimal(0))
@@ -758,9 +764,9 @@ Public Class qReferralDataAdapter
         m__ReferralIsActiveOriginal = New Object
         IsModified = 0
         m_WhereString = ""
-        ' Without an explicitly set transaction, the adapter picks up the one stored in the
-        ' thread's named data slot. Once set, it is kept for later calls.
-        If (Me.Transaction Is Nothing) Then
+        ' Without an explicitly set transaction, or once the one held has ended, the adapter
+        ' picks up the one stored in the thread's named data slot.
+        If (Me.Transaction Is Nothing) OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
