@@ -142,8 +142,8 @@ Public ReadOnly Property TableMappings() As ITableMappingCollection Implements I
 End Property
 
 Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim tables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+    Dim tables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(tables, 0)
     Return tables
 End Function
 
@@ -184,15 +184,15 @@ End Function
 
 Public Overridable Overloads Function FillByStageID(ByVal dataSet As qStageDataSet, ByVal stageID As Long) As Boolean Implements IqStageDataAdapter.FillByStageID
     Me.InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-    Me.qStageSet = dataSet
-
-    ' This detached row only carries the StageID into the query parameter. When the stage exists,
-    ' the scan fills this same row and adds it to the table.
-    rowqStage = qStageSet.qStage.NewqStageRow()
-    rowqStage.StageID = stageID
-
     Try
+        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
+        Me.qStageSet = dataSet
+
+        ' This detached row only carries the StageID into the query parameter. When the stage
+        ' exists, the scan fills this same row and adds it to the table.
+        rowqStage = qStageSet.qStage.NewqStageRow()
+        rowqStage.StageID = stageID
+
         Me.LoadByStageID(0, -1)
         dataSet.AcceptChanges()
     Finally
@@ -221,9 +221,9 @@ End Function
 
 Public Overridable Overloads Function FillPage(ByVal dataSet As qStageDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqStageDataAdapter.FillPage
     Me.InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-    Me.qStageSet = dataSet
     Try
+        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
+        Me.qStageSet = dataSet
         Me.LoadChildQstage(startRow, maxRows)
         dataSet.AcceptChanges()
     Finally
@@ -277,8 +277,10 @@ Public Overridable Overloads Function GetFillParameters() As IDataParameter() Im
 End Function
 
 Public Overridable Overloads Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update, IqStageDataAdapter.Update
+    ' The cast runs before the data store is made, so a set of another type leaves nothing open.
+    Dim typedSet As qStageDataSet = CType(dataSet, qStageDataSet)
     Me.InitializeMembers()
-    Me.qStageSet = CType(dataSet, qStageDataSet)
+    Me.qStageSet = typedSet
     connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
     If Not qStageSet Is Nothing Then
         Try
@@ -301,9 +303,10 @@ Public Overridable Overloads Function Update(ByVal dataSet As DataSet) As Intege
                     End If
                 End If
             Next
-            ' Changes are accepted only after every row has been written without an exception.
-            dataSet.AcceptChanges()
+            ' Changes are accepted only after every row has been written without an exception and
+            ' the commit went through.
             connDefault.Commit()
+            dataSet.AcceptChanges()
         Catch e As Exception
             connDefault.Rollback()
             Throw e
@@ -311,6 +314,7 @@ Public Overridable Overloads Function Update(ByVal dataSet As DataSet) As Intege
             Me.Cleanup()
         End Try
     Else
+        Me.Cleanup()
         Throw New ArgumentException(Me.resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -699,11 +703,12 @@ End Sub
 
 
         ' Current transaction
-        If Not Me.Transaction Is Nothing Then
+        If Not Me.Transaction Is Nothing AndAlso Not Me.Transaction.Connection Is Nothing Then
             ' Inherit transaction from the dataset
         Else
-            ' When no transaction is set, the one stored in the thread's DeklaritTransaction slot
-            ' is used, so calls on the same thread share that transaction.
+            ' When no transaction is set, or the one held has ended, the one stored in the
+            ' thread's DeklaritTransaction slot is used, so calls on the same thread share that
+            ' transaction.
             Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)),IDbTransaction)
 
         End If
