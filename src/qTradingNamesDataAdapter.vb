@@ -218,15 +218,15 @@ Public Class qTradingNamesDataAdapter
     '********************************
     Public Overridable Function FillByTradingNameID(ByVal dataSet As qTradingNamesDataSet, ByVal tradingNameID As Long) As Boolean Implements IqTradingNamesDataAdapter.FillByTradingNameID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
-        qTradingNamesSet = dataSet
-        ' This detached row only carries the key into ScanByTradingNameID as the query parameter.
-        ' It is filled with the result and added to the table only if the record is found.
-        rowqTradingNames = qTradingNamesSet.qTradingNames.NewqTradingNamesRow()
-
-        rowqTradingNames.TradingNameID = tradingNameID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+
+            qTradingNamesSet = dataSet
+            ' This detached row only carries the key into ScanByTradingNameID as the query parameter.
+            ' It is filled with the result and added to the table only if the record is found.
+            rowqTradingNames = qTradingNamesSet.qTradingNames.NewqTradingNamesRow()
+
+            rowqTradingNames.TradingNameID = tradingNameID
             LoadByTradingNameID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -250,15 +250,15 @@ Public Class qTradingNamesDataAdapter
     '********************************
     Public Overridable Function FillByCompanyID(ByVal dataSet As qTradingNamesDataSet, ByVal companyID As Long) As Integer Implements IqTradingNamesDataAdapter.FillByCompanyID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
-        qTradingNamesSet = dataSet
-        ' The detached row carries CompanyID as the query parameter. Every matching row is loaded,
-        ' ordered by TradingNameID.
-        rowqTradingNames = qTradingNamesSet.qTradingNames.NewqTradingNamesRow()
-
-        rowqTradingNames.CompanyID = companyID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+
+            qTradingNamesSet = dataSet
+            ' The detached row carries CompanyID as the query parameter. Every matching row is loaded,
+            ' ordered by TradingNameID.
+            rowqTradingNames = qTradingNamesSet.qTradingNames.NewqTradingNamesRow()
+
+            rowqTradingNames.CompanyID = companyID
             LoadByCompanyID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -285,13 +285,13 @@ Public Class qTradingNamesDataAdapter
         ' startRow is a zero-based offset and maxRows the page size. A negative maxRows loads
         ' every remaining row.
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
-        qTradingNamesSet = dataSet
-        rowqTradingNames = qTradingNamesSet.qTradingNames.NewqTradingNamesRow()
-
-        rowqTradingNames.CompanyID = companyID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+
+            qTradingNamesSet = dataSet
+            rowqTradingNames = qTradingNamesSet.qTradingNames.NewqTradingNamesRow()
+
+            rowqTradingNames.CompanyID = companyID
             LoadByCompanyID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -379,10 +379,10 @@ Public Class qTradingNamesDataAdapter
     '********************************
     Public Overridable Function FillPage(ByVal dataSet As qTradingNamesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqTradingNamesDataAdapter.FillPage
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
-        qTradingNamesSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+
+            qTradingNamesSet = dataSet
             LoadChildQtradingnames(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -454,8 +454,10 @@ Public Class qTradingNamesDataAdapter
     ' Return:
     '********************************
     Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update, IqTradingNamesDataAdapter.Update
+        ' The cast runs before the data store is made, so a set of another type leaves nothing open.
+        Dim typedSet As qTradingNamesDataSet = CType(dataSet, qTradingNamesDataSet)
         InitializeMembers()
-        qTradingNamesSet = CType(dataSet, qTradingNamesDataSet)
+        qTradingNamesSet = typedSet
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         If Not (qTradingNamesSet Is Nothing) Then
@@ -479,10 +481,10 @@ Public Class qTradingNamesDataAdapter
                         End If
                     End If
                 Next rowqTradingNames
-                ' Runs only after every row has been written. A failure on any row therefore
-                ' leaves the DataSet's pending changes in place.
-                dataSet.AcceptChanges()
+                ' Runs only after every row has been written and committed. A failure on any row,
+                ' or of the commit, therefore leaves the DataSet's pending changes in place.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch dbEx As Exception
                 connDefault.Rollback()
                 Throw dbEx
@@ -490,6 +492,7 @@ Public Class qTradingNamesDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -1165,10 +1168,11 @@ Public Class qTradingNamesDataAdapter
         IsModified = 0
         m_WhereString = ""
 
-        ' When no transaction has been assigned, the one stored in the thread's named data slot is
-        ' used. Calls on the same thread thus join a transaction opened elsewhere. GetData returns
-        ' Nothing for an empty slot, and commands then run without a transaction.
-        If (Me.Transaction Is Nothing) Then
+        ' When no transaction has been assigned, or the one held has ended, the one stored in the
+        ' thread's named data slot is used. Calls on the same thread thus join a transaction opened
+        ' elsewhere. GetData returns Nothing for an empty slot, and commands then run without a
+        ' transaction.
+        If (Me.Transaction Is Nothing) OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = DirectCast((System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))), IDbTransaction)
         End If
 
