@@ -138,12 +138,12 @@ Public Class qUserContactDataAdapter
 
 	Public Overridable Function FillByUserID(ByVal dataSet As qUserContactDataSet, ByVal userID As Long) As Integer Implements IqUserContactDataAdapter.FillByUserID
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		qUserContactSet = CType(dataSet, qUserContactDataSet)
-		' Same pattern as above: the row only carries UserID into the scan.
-		rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
-		rowqUserContact.UserID = userID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+			qUserContactSet = CType(dataSet, qUserContactDataSet)
+			' Same pattern as above: the row only carries UserID into the scan.
+			rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
+			rowqUserContact.UserID = userID
 			LoadByUserID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -154,11 +154,11 @@ Public Class qUserContactDataAdapter
 
 	Public Overridable Function FillPageByUserID(ByVal dataSet As qUserContactDataSet, ByVal userID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqUserContactDataAdapter.FillPageByUserID
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		qUserContactSet = CType(dataSet, qUserContactDataSet)
-		rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
-		rowqUserContact.UserID = userID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+			qUserContactSet = CType(dataSet, qUserContactDataSet)
+			rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
+			rowqUserContact.UserID = userID
 			' startRow is zero-based and maxRows caps the page. A negative maxRows returns all
 			' rows for this user.
 			LoadByUserID(startRow, maxRows)
@@ -198,11 +198,11 @@ Public Class qUserContactDataAdapter
 
 	Public Overridable Function FillByContactID(ByVal dataSet As qUserContactDataSet, ByVal contactID As Long) As Integer Implements IqUserContactDataAdapter.FillByContactID
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		qUserContactSet = CType(dataSet, qUserContactDataSet)
-		rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
-		rowqUserContact.ContactID = contactID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+			qUserContactSet = CType(dataSet, qUserContactDataSet)
+			rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
+			rowqUserContact.ContactID = contactID
 			LoadByContactID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -213,11 +213,11 @@ Public Class qUserContactDataAdapter
 
 	Public Overridable Function FillPageByContactID(ByVal dataSet As qUserContactDataSet, ByVal contactID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqUserContactDataAdapter.FillPageByContactID
 		InitializeMembers()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		qUserContactSet = CType(dataSet, qUserContactDataSet)
-		rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
-		rowqUserContact.ContactID = contactID
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+			qUserContactSet = CType(dataSet, qUserContactDataSet)
+			rowqUserContact = qUserContactSet.qUserContact.NewqUserContactRow()
+			rowqUserContact.ContactID = contactID
 			LoadByContactID(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -264,9 +264,9 @@ Public Class qUserContactDataAdapter
 
 	Public Overridable Function FillPage(ByVal dataSet As qUserContactDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IqUserContactDataAdapter.FillPage
 			InitializeMembers()
-			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-			qUserContactSet = CType(dataSet, qUserContactDataSet)
 			Try
+				connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+				qUserContactSet = CType(dataSet, qUserContactDataSet)
 				LoadChildQusercontact(startRow, maxRows)
 				dataSet.AcceptChanges()
 			Finally
@@ -311,10 +311,15 @@ Public Class qUserContactDataAdapter
 
 
 	Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update, IqUserContactDataAdapter.Update
+		' The cast runs before the data store is made, so a set of another type leaves nothing open.
+		Dim typedSet As qUserContactDataSet = CType(dataSet, qUserContactDataSet)
 		InitializeMembers()
-		qUserContactSet = CType(dataSet, qUserContactDataSet)
+		qUserContactSet = typedSet
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		If qUserContactSet Is Nothing Then Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
+		If qUserContactSet Is Nothing Then
+			Cleanup()
+			Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
+		End If
 		Try
 			' All rows are written inside one transaction. Any exception rolls back every row
 			' already written in this call.
@@ -1029,8 +1034,9 @@ Public Class qUserContactDataAdapter
 		m__UserIDOriginal = New Object
 		IsModified = CShort(0)
 	m_WhereString = ""
-       ' With no transaction assigned, the adapter joins the one stored in the thread's named
-       ' data slot. That lets callers run several adapters in one transaction.
-       If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+       ' With no transaction assigned, or once the one held has ended, the adapter joins the one
+       ' stored in the thread's named data slot. That lets callers run several adapters in one
+       ' transaction.
+       If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
        End Sub
 End Class
