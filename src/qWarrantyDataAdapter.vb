@@ -191,14 +191,14 @@ End Function  ' Fill
 ''' <remarks></remarks>
 Public Overridable Function FillByWarrantyID(dataSet As qWarrantyDataSet, warrantyID As Int64) As Boolean Implements IqWarrantyDataAdapter.FillByWarrantyID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-    qWarrantySet = dataSet
-    ' This row is not yet in the table; it only carries the key for the WHERE parameter and
-    ' receives the values read.
-    rowqWarranty = qWarrantySet.qWarranty.NewqWarrantyRow()
-    rowqWarranty.WarrantyID = warrantyID
-
     Try
+        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+        qWarrantySet = dataSet
+        ' This row is not yet in the table; it only carries the key for the WHERE parameter and
+        ' receives the values read.
+        rowqWarranty = qWarrantySet.qWarranty.NewqWarrantyRow()
+        rowqWarranty.WarrantyID = warrantyID
+
         LoadByWarrantyID(0, -1)
         dataSet.AcceptChanges()
     Finally
@@ -244,9 +244,9 @@ End Function ' Fill
 ''' not include rows affected by statements that do not return rows.</returns>
 Public Overridable Function FillPage(dataSet As qWarrantyDataSet, startRow As Integer, maxRows As Integer) As Integer Implements IqWarrantyDataAdapter.FillPage
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-    qWarrantySet = dataSet
     Try
+        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+        qWarrantySet = dataSet
         LoadChildQwarranty(startRow, maxRows)
         dataSet.AcceptChanges()
     Finally
@@ -765,9 +765,9 @@ Private Sub Initialize()
     m__WarrantyIsActiveOriginal = New Object()
     IsModified = 0
     m_WhereString = ""
-    ' When no transaction was assigned, the one stored in the thread's named data slot is used.
-    ' This lets the adapter join work already started on the same thread.
-    If Transaction Is Nothing Then
+    ' When no transaction was assigned, or the one held has ended, the one stored in the thread's
+    ' named data slot is used. This lets the adapter join work already started on the same thread.
+    If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
         Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
     End If
 End Sub
