@@ -160,13 +160,12 @@ Public Class qvwGetQuoteIDDataAdapter
 	Private m_TopRowCount As Integer
 	
   ''' <summary>
-  ''' Always returns 0, not the number of rows. Order is re-read here, so changes to Order after
+  ''' Returns the number of rows added. Order is re-read here, so changes to Order after
   ''' construction take effect. The data store is disposed in Finally even when the query fails.
   ''' </summary>
   Public Overridable Function Fill(dataSet As qvwGetQuoteIDDataSet, 
   		strQuoteNo As String, blnIsActive As Boolean) As Integer Implements IqvwGetQuoteIDDataAdapter.Fill
 		Initialize
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qvwGetQuoteIDSet = dataSet
 		SetFillParameters(strQuoteNo, blnIsActive)
 		' executePrivate reads these fields, not the method arguments, so they must be set before
@@ -175,8 +174,10 @@ Public Class qvwGetQuoteIDDataAdapter
 		AV9blnIsAc = blnIsActive
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
+		Dim rowsBefore As Integer = dataSet.qQuote.Rows.Count
 
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       ' startRow 0 with maxRows -1 selects every row. The row counter starts at 0 and only grows,
       ' so it never equals -1.
       executePrivate(0, -1)
@@ -184,13 +185,12 @@ Public Class qvwGetQuoteIDDataAdapter
       Cleanup
     End Try
     
-    Return 0
+    Return dataSet.qQuote.Rows.Count - rowsBefore
   End Function 'Fill
 
   Public Overridable Function FillPage(dataSet As qvwGetQuoteIDDataSet, 
   		strQuoteNo As String, blnIsActive As Boolean, startRow As Integer, maxRows As Integer) As Integer Implements IqvwGetQuoteIDDataAdapter.FillPage
   	Initialize
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		qvwGetQuoteIDSet = dataSet
   	SetFillParameters(strQuoteNo, blnIsActive)
 		AV8strQuot = strQuoteNo
@@ -199,6 +199,7 @@ Public Class qvwGetQuoteIDDataAdapter
 		reverseOrderString = GetOrderString(Order, False)
 
     Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(startRow, maxRows)
     Finally
       Cleanup
@@ -208,7 +209,7 @@ Public Class qvwGetQuoteIDDataAdapter
   End Function
 
   ''' <summary>
-  ''' The count uses only the QuoteNo pattern and the active flag. Filter is not applied.
+  ''' The count uses the QuoteNo pattern, the active flag and Filter, as Fill does.
   ''' </summary>
   Public Overridable Function GetRecordCount(
   		strQuoteNo As String, blnIsActive As Boolean) As Integer Implements IqvwGetQuoteIDDataAdapter.GetRecordCount
@@ -224,9 +225,9 @@ Public Class qvwGetQuoteIDDataAdapter
   Private Function GetInternalRecordCount(
   		strQuoteNo As String, blnIsActive As Boolean) As Integer
 			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-			Dim countCondition As String = " WHERE ([QuoteNo] like @strQuoteNo) AND ([QuoteIsActive] = @blnIsActive)"
+			Dim countCondition As String = " WHERE " & filterString & "  (TM1.[QuoteNo] like @strQuoteNo) AND (TM1.[QuoteIsActive] = @blnIsActive)"
 
-			scmdbuf = "SELECT COUNT(*) FROM [qQuote]" + countCondition + "  "
+			scmdbuf = "SELECT COUNT(*) FROM [qQuote] TM1" + countCondition + "  "
 
 			cmqQuoteSelect1 = connDefault.GetCommand(scmdbuf, False)
 
@@ -268,9 +269,9 @@ Public Class qvwGetQuoteIDDataAdapter
 		  Return Fill(qvwGetQuoteIDSet)
 	  End If
 	  qvwGetQuoteIDSet = New qvwGetQuoteIDDataSet
-	  Fill(qvwGetQuoteIDSet)
+	  Dim rowsAdded As Integer = Fill(qvwGetQuoteIDSet)
 	  dataSet.Merge( qvwGetQuoteIDSet )
-	  Return 0
+	  Return rowsAdded
   End Function 'Fill
 
   Public Overridable Function FillPage(dataSet As DataSet, startRow As Integer, maxRows As Integer) As Integer Implements IqvwGetQuoteIDDataAdapter.FillPage
@@ -290,7 +291,7 @@ Public Class qvwGetQuoteIDDataAdapter
   ''' </summary>
   Public Overridable Function Fill(dataSet As qvwGetQuoteIDDataSet) As Integer Implements IqvwGetQuoteIDDataAdapter.Fill
     If fillDataParameters IsNot Nothing Then
-      Fill(dataSet, fillDataParameters(0).Value.ToString(), Boolean.Parse(fillDataParameters(1).Value.ToString()))
+      Return Fill(dataSet, fillDataParameters(0).Value.ToString(), Boolean.Parse(fillDataParameters(1).Value.ToString()))
     Else
       Throw New ArgumentException
     End If
@@ -327,9 +328,14 @@ Public Class qvwGetQuoteIDDataAdapter
 
 		Dim recordCount As Integer
 		If maxRows >= 0 Then
+			' Pages need a fixed order, so without an Order they are taken in QuoteID order.
+			Dim pageOrderString As String = orderString
+			If pageOrderString = "" Then
+				pageOrderString = " ORDER BY TM1.[QuoteID]"
+			End If
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString() & "  TM1.[QuoteID], TM1.[QuoteIsActive], " + _
-					"TM1.[QuoteNo] FROM [qQuote] TM1" + m_WhereString + "" + orderString + ""
+					"TM1.[QuoteNo] FROM [qQuote] TM1" + m_WhereString + "" + pageOrderString + ""
 			Else
 				' m_WhereString always contains the fixed conditions, so this always picks " AND
 				' ".
@@ -341,18 +347,17 @@ Public Class qvwGetQuoteIDDataAdapter
 				recordCount = GetInternalRecordCount( AV8strQuot,  AV9blnIsAc)
 				' Works out how many rows the page can hold. Example: 25 matching rows, startRow
 				' 20, maxRows 10 gives 5. With 15 rows it gives 0, and the method returns with the
-				' data set unchanged. The count ignores Filter.
+				' data set unchanged.
 				m_TopRowCount = IIf(recordCount >= startRow + maxRows, maxRows, IIf(recordCount >= startRow, recordCount - startRow, 0))
 				If m_TopRowCount = 0 Then
 					Return
 				End If
 				' Takes the first maxRows QuoteIDs that are not among the first startRow QuoteIDs
-				' in the same order. Without an Order, TOP has no fixed order in SQL Server, so
-				' pages can overlap or skip rows. QuoteID must be unique for exactly startRow rows
-				' to be skipped.
+				' in the same order. QuoteID must be unique for exactly startRow rows to be
+				' skipped.
 				scmdbuf = "SELECT TM1.[QuoteID], TM1.[QuoteIsActive], TM1.[QuoteNo] FROM [qQuote] TM1 WHERE TM1.[QuoteID] IN ( SELECT TOP " & _
 					maxRows.ToString() & " TM1.[QuoteID]  FROM [qQuote] TM1" + m_WhereString + "" + sWhereSep & "TM1.[QuoteID] NOT IN ( SELECT TOP " & _
-					startRow.ToString() & " TM1.[QuoteID]  FROM [qQuote] TM1" + m_WhereString + "" + orderString & ")" + orderString & ")" + orderString & ""
+					startRow.ToString() & " TM1.[QuoteID]  FROM [qQuote] TM1" + m_WhereString + "" + pageOrderString & ")" + pageOrderString & ")" + pageOrderString & ""
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[QuoteID], TM1.[QuoteIsActive], TM1.[QuoteNo] FROM [qQuote] TM1" + m_WhereString + "" + orderString + " "
@@ -465,8 +470,8 @@ Public Class qvwGetQuoteIDDataAdapter
     End Function
 
 	''' <summary>
-	''' Clears all per-call state. The transaction is taken from the thread's named slot only when
-	''' none is set. Once taken, it stays on the adapter for later calls.
+	''' Clears all per-call state. The transaction is taken from the thread's named slot when none
+	''' is set or the one held has ended.
 	''' </summary>
 	Private Sub Initialize
 		resourceManager = Deklarit.Utils.ResourceManager.Instance
@@ -485,7 +490,7 @@ Public Class qvwGetQuoteIDDataAdapter
 		m_QuoteIsActive = False
 		m__QuoteNoIsNull = False
 		m_QuoteNo = ""
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
