@@ -212,7 +212,6 @@ Public Class sCompaniesDataAdapter
 		, ByVal strName As String _
 		) As Integer Implements IsCompaniesDataAdapter.Fill
 		Me.Initialize
-		connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 		Me.sCompaniesSet = dataSet
 
 		Me.SetFillParameters(strCode , strName )
@@ -222,14 +221,16 @@ Public Class sCompaniesDataAdapter
 		' construction apply to the next call.
 		Me.orderString = Me.GetOrderString(orderArray, True)
 		Me.reverseOrderString = Me.GetOrderString(orderArray, False)
+		Dim rowsBefore As Integer = dataSet.xCompanies.Rows.Count
 		
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 			' A startRow of 0 and a maxRows of -1 fetch every matching row.
 			executePrivate(0, -1)
 		Finally
 			Me.Cleanup()
 		End Try
-		Return 0
+		Return dataSet.xCompanies.Rows.Count - rowsBefore
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As sCompaniesDataSet _
@@ -239,7 +240,6 @@ Public Class sCompaniesDataAdapter
 		, ByVal maxRows As Integer _
 		) As Integer Implements IsCompaniesDataAdapter.FillPage
 		Me.Initialize
-		connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 		Me.sCompaniesSet = dataSet
 
 		Me.SetFillParameters(strCode , strName )
@@ -249,6 +249,7 @@ Public Class sCompaniesDataAdapter
 		Me.reverseOrderString = Me.GetOrderString(orderArray, False)
 		
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 			executePrivate(startRow, maxRows)
 		Finally
 			Me.Cleanup()
@@ -273,8 +274,9 @@ Public Class sCompaniesDataAdapter
 		, ByVal strName As String _
 		) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-		Dim tmp As String = " WHERE ([CompanyCode] = @strCode) AND ([CompanyName] = @strName)"
-			scmdbuf = "SELECT COUNT(*) FROM [xCompanies]" & tmp & "  "
+		' The count applies Filter the same way the fills do.
+		Dim tmp As String = " WHERE " + filterString + "  (TM1.[CompanyCode] = @strCode) AND (TM1.[CompanyName] = @strName)"
+			scmdbuf = "SELECT COUNT(*) FROM [xCompanies] TM1" & tmp & "  "
 		cmxCompaniesSelect1 = connDefault.GetCommand(scmdbuf, False)
 
 		If cmxCompaniesSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -298,7 +300,7 @@ Public Class sCompaniesDataAdapter
 
 	''' <summary>
 	''' An untyped dataset is filled through a temporary typed set, which is then merged into the
-	''' caller's set. Like every Fill here, this returns 0, not the row count.
+	''' caller's set. Like every Fill here, this returns the number of rows added.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IsCompaniesDataAdapter.Fill
 		Me.sCompaniesSet = TryCast(dataSet, sCompaniesDataSet)
@@ -306,9 +308,9 @@ Public Class sCompaniesDataAdapter
 	 		Return Me.Fill(Me.sCompaniesSet)
 		Else
 			Me.sCompaniesSet = New sCompaniesDataSet
-			Me.Fill(Me.sCompaniesSet)
+			Dim rowsAdded As Integer = Me.Fill(Me.sCompaniesSet)
 			dataSet.Merge(Me.sCompaniesSet)
-			Return 0
+			Return rowsAdded
 		End If
 	End Function
 
@@ -330,7 +332,7 @@ Public Class sCompaniesDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As sCompaniesDataSet) As Integer Implements IsCompaniesDataAdapter.Fill
 		If fillDataParameters IsNot Nothing Then
-			Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString())
+			Return Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString())
 		Else 
 			Throw New ArgumentException
 		End If
@@ -440,6 +442,8 @@ Public Class sCompaniesDataAdapter
 	Protected Sub Cleanup()
 		'Clean up code 
 		dsDefault.Dispose()
+		' The next call gets a fresh store rather than the disposed one.
+		dsDefault = new DataStore(new SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 	End Sub 
 
 	Private Sub AddRowXcompanies()
@@ -503,9 +507,9 @@ Public Class sCompaniesDataAdapter
 		m__CompanyCodeIsNull = false
 		m_CompanyCode = ""
   
-		' An explicitly set Transaction takes precedence. Otherwise the one stored in the thread's
-		' named data slot, if any, is used.
-		If Me.Transaction Is Nothing Then
+		' A live, explicitly set Transaction takes precedence. Otherwise (none set, or the held one
+		' has ended) the one stored in the thread's named data slot, if any, is used.
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If 
 	End Sub
