@@ -199,7 +199,6 @@ Public Class sLogonDataAdapter
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As sLogonDataSet, ByVal strName As String, ByVal strPassword As String, ByVal blnIsActive As Boolean) As Integer Implements IsLogonDataAdapter.Fill
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
 		sLogonSet = dataSet
 
 		SetFillParameters(strName, strPassword, blnIsActive)
@@ -210,18 +209,19 @@ Public Class sLogonDataAdapter
 
 		OrderString = GetOrderString(Me.Order, True)
 		reverseOrderString = GetOrderString(Me.Order, False)
+		Dim rowsBefore As Integer = dataSet.xUsers.Rows.Count
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
 			executePrivate(0, - 1)
 		Finally
 			Cleanup()
 		End Try
-		Return 0
+		Return dataSet.xUsers.Rows.Count - rowsBefore
 	End Function
 
 	Public Overridable Overloads Function FillPage(ByVal dataSet As sLogonDataSet, ByVal strName As String, ByVal strPassword As String, ByVal blnIsActive As Boolean, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IsLogonDataAdapter.FillPage
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
 		sLogonSet = dataSet
 
 		SetFillParameters(strName, strPassword, blnIsActive)
@@ -234,6 +234,7 @@ Public Class sLogonDataAdapter
 		reverseOrderString = GetOrderString(Me.Order, False)
 
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
 			executePrivate(startRow, maxRows)
 		Finally
 			Cleanup()
@@ -252,9 +253,10 @@ Public Class sLogonDataAdapter
 
 	Private Function GetInternalRecordCount(ByVal strName As String, ByVal strPassword As String, ByVal blnIsActive As Boolean) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
-		Dim m_WhereStringRC As String = " WHERE (T1.[UserName] = @strName)" & " AND (T1.[UserPassword] = @strPassword)" & " AND (T1.[UserIsActive] = @blnIsActive)"
+		' The count applies Filter the same way the fills do.
+		Dim m_WhereStringRC As String = " WHERE " & filterString & "  (TM1.[UserName] = @strName)" & " AND (TM1.[UserPassword] = @strPassword)" & " AND (TM1.[UserIsActive] = @blnIsActive)"
 
-		scmdbuf = "SELECT COUNT(*) " & "FROM ([xUsers] T1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = T1.[PrivilegeID])" & m_WhereStringRC & "  "
+		scmdbuf = "SELECT COUNT(*) " & "FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereStringRC & "  "
 		cmxUsersSelect1 = connDefault.GetCommand(scmdbuf, False)
 		With cmxUsersSelect1
 			If .IDbCommand.Parameters.Count = 0 Then
@@ -283,9 +285,9 @@ Public Class sLogonDataAdapter
 			Return Fill(sLogonSet)
 		Else
 			sLogonSet = New sLogonDataSet
-			Fill(sLogonSet)
+			Dim rowsAdded As Integer = Fill(sLogonSet)
 			dataSet.Merge(sLogonSet)
-			Return 0
+			Return rowsAdded
 		End If
 	End Function
 
@@ -303,7 +305,7 @@ Public Class sLogonDataAdapter
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As sLogonDataSet) As Integer Implements IsLogonDataAdapter.Fill
 		If (Not fillDataParameters Is Nothing) Then
-			Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Boolean.Parse(fillDataParameters(2).Value.ToString))
+			Return Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Boolean.Parse(fillDataParameters(2).Value.ToString))
 		Else
 			Throw New System.ArgumentException
 		End If
@@ -321,8 +323,13 @@ Public Class sLogonDataAdapter
 	Public Sub executePrivate(ByVal startRow As Integer, ByVal maxRows As Integer)
 		m_WhereString = " WHERE " & filterString & "  (TM1.[UserName] = @strName)" & " AND (TM1.[UserPassword] = @strPassword)" & " AND (TM1.[UserIsActive] = @blnIsActive)"
 			If maxRows >= 0 Then
+				' Pages need a fixed order, so without an Order they are taken in UserID order.
+				Dim pageOrderString As String = orderString
+				If pageOrderString = "" Then
+					pageOrderString = " ORDER BY TM1.[UserID]"
+				End If
 				If startRow = 0 Then
-					scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[UserID], T2.[PrivilegeLevel], T2.[PrivilegeDescription], TM1.[UserIsActive], TM1.[PrivilegeID], TM1.[UserPassword], TM1.[UserName] " & "FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereString & "" & orderString & ""
+					scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[UserID], T2.[PrivilegeLevel], T2.[PrivilegeDescription], TM1.[UserIsActive], TM1.[PrivilegeID], TM1.[UserPassword], TM1.[UserName] " & "FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereString & "" & pageOrderString & ""
 				Else
 					If m_WhereString.TrimEnd(" "c) = "".TrimEnd(" "c) Then
 						sWhereSep = " WHERE "
@@ -333,7 +340,7 @@ Public Class sLogonDataAdapter
 
 					m_TopRowCount = CInt(IIf(rcount >= startRow + maxRows, maxRows, IIf(rcount >= startRow, rcount - startRow, 0)))
 					If m_TopRowCount = 0 Then Exit Sub
-					scmdbuf = "SELECT TM1.[UserID], T2.[PrivilegeLevel], T2.[PrivilegeDescription], TM1.[UserIsActive], TM1.[PrivilegeID], TM1.[UserPassword], TM1.[UserName] " & "FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & " WHERE TM1.[UserID] IN ( SELECT TOP " & maxRows.ToString & " TM1.[UserID] " & " FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereString & "" & sWhereSep & "TM1.[UserID] NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[UserID] " & " FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereString & "" & orderString & ")" & orderString & ")" & orderString & ""
+					scmdbuf = "SELECT TM1.[UserID], T2.[PrivilegeLevel], T2.[PrivilegeDescription], TM1.[UserIsActive], TM1.[PrivilegeID], TM1.[UserPassword], TM1.[UserName] " & "FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & " WHERE TM1.[UserID] IN ( SELECT TOP " & maxRows.ToString & " TM1.[UserID] " & " FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereString & "" & sWhereSep & "TM1.[UserID] NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[UserID] " & " FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereString & "" & pageOrderString & ")" & pageOrderString & ")" & pageOrderString & ""
 				End If
 			Else
 				scmdbuf = "SELECT TM1.[UserID], T2.[PrivilegeLevel], T2.[PrivilegeDescription], TM1.[UserIsActive], TM1.[PrivilegeID], TM1.[UserPassword], TM1.[UserName] " & "FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" & m_WhereString & "" & orderString & " "
@@ -437,7 +444,7 @@ Public Class sLogonDataAdapter
 		m_UserPassword = ""
 		m__UserNameIsNull = False
 		m_UserName = ""
-		If (Transaction Is Nothing) Then
+		If (Transaction Is Nothing) OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
