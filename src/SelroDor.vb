@@ -196,14 +196,13 @@ Public Class sAttachmentDataAdapter
     Private Sub SetFillParameters(ByVal intForeignID As Integer)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-
-            fillDataParameters(0).Value = intForeignID
         End If
+
+        fillDataParameters(0).Value = intForeignID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As sAttachmentDataSet, ByVal intForeignID As Integer) As Integer Implements IsAttachmentDataAdapter.Fill
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.sAttachmentSet = dataSet
         SetFillParameters(intForeignID)
         AV8intFore = intForeignID
@@ -211,22 +210,24 @@ Public Class sAttachmentDataAdapter
         ' take effect on the next fill.
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.xAttachment.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
-            Return 0
+            Return dataSet.xAttachment.Rows.Count - rowsBefore
         Finally
             Cleanup()
         End Try
     End Function
     Public Overridable Function FillPage(ByVal dataSet As sAttachmentDataSet, ByVal intForeignID As Integer, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IsAttachmentDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.sAttachmentSet = dataSet
         SetFillParameters(intForeignID)
         AV8intFore = intForeignID
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
             Return 0
         Finally
@@ -246,10 +247,10 @@ Public Class sAttachmentDataAdapter
     Private Function GetInternalRecordCount(ByVal intForeignID As Integer) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim m_WhereString As String
-        m_WhereString = " WHERE T1.[ForeignID] = @intForeignID"
-        ' The count uses the same inner join as the selects, so attachments without a matching
-        ' xAttachmentType row are not counted.
-        scmdbuf = "SELECT COUNT(*) FROM ([xAttachment] T1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = T1.[AttachmentTypeID])" & m_WhereString & "  "
+        m_WhereString = " WHERE " & filterString & "  TM1.[ForeignID] = @intForeignID"
+        ' The count uses the same inner join and Filter as the selects, so attachments without a
+        ' matching xAttachmentType row are not counted.
+        scmdbuf = "SELECT COUNT(*) FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID])" & m_WhereString & "  "
         cmxAttachmentSelect1 = connDefault.GetCommand(scmdbuf, False)
         If cmxAttachmentSelect1.IDbCommand.Parameters.Count = 0 Then
             cmxAttachmentSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@intForeignID", DbType.Int32))
@@ -275,11 +276,11 @@ Public Class sAttachmentDataAdapter
         End If
 
         Me.sAttachmentSet = New sAttachmentDataSet()
-        Fill(Me.sAttachmentSet)
+        Dim rowsAdded As Integer = Fill(Me.sAttachmentSet)
 
         dataSet.Merge(Me.sAttachmentSet)
 
-        Return 0
+        Return rowsAdded
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IsAttachmentDataAdapter.FillPage
@@ -300,7 +301,7 @@ Public Class sAttachmentDataAdapter
         ' The parameterless overloads reuse the foreign ID held in fillDataParameters. If no
         ' parameter array exists yet, they throw ArgumentException.
         If Not (fillDataParameters Is Nothing) Then
-            Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
+            Return Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New ArgumentException()
         End If
@@ -327,8 +328,13 @@ Public Class sAttachmentDataAdapter
         ' A negative maxRows means no limit. Fill passes -1, and the counter below can never reach
         ' it.
         If maxRows >= 0 Then
+            ' Pages need a fixed order, so without an Order they are taken in AttachmentID order.
+            Dim pageOrderString As String = orderString
+            If pageOrderString = "" Then
+                pageOrderString = " ORDER BY TM1.[AttachmentID]"
+            End If
             If startRow = 0 Then
-                scmdbuf = "SELECT TOP " & CStr(maxRows) & "  TM1.[AttachmentID], TM1.[AttachmentFileName], T2.[AttachmentTypeDescription], TM1.[AttachmentTypeID], TM1.[ForeignID] FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID])" & m_WhereString & "" & orderString & ""
+                scmdbuf = "SELECT TOP " & CStr(maxRows) & "  TM1.[AttachmentID], TM1.[AttachmentFileName], T2.[AttachmentTypeDescription], TM1.[AttachmentTypeID], TM1.[ForeignID] FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID])" & m_WhereString & "" & pageOrderString & ""
             Else
                 ' m_WhereString is always assigned a WHERE clause above, so this check picks " AND
                 ' ".
@@ -350,9 +356,9 @@ Public Class sAttachmentDataAdapter
                 ' Paging nests three selects. The innermost takes the first startRow
                 ' AttachmentIDs, the middle one takes the next maxRows IDs not among them, and the
                 ' outer one loads those rows. With startRow 20 and maxRows 10, IDs 21 to 30 in
-                ' sort order are returned. All three levels use the same orderString, so the
-                ' skipped rows and the page rows come from one ordering.
-                scmdbuf = "SELECT TM1.[AttachmentID], TM1.[AttachmentFileName], T2.[AttachmentTypeDescription], TM1.[AttachmentTypeID], TM1.[ForeignID] FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID]) WHERE TM1.[AttachmentID] IN ( SELECT TOP " & CStr(maxRows) & " TM1.[AttachmentID]  FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID])" & m_WhereString & "" & sWhereSep & "TM1.[AttachmentID] NOT IN ( SELECT TOP " & CStr(startRow) & " TM1.[AttachmentID]  FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID])" & m_WhereString & "" & orderString & ")" & orderString & ")" & orderString & ""
+                ' sort order are returned. All three levels use the same order, so the skipped
+                ' rows and the page rows come from one ordering.
+                scmdbuf = "SELECT TM1.[AttachmentID], TM1.[AttachmentFileName], T2.[AttachmentTypeDescription], TM1.[AttachmentTypeID], TM1.[ForeignID] FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID]) WHERE TM1.[AttachmentID] IN ( SELECT TOP " & CStr(maxRows) & " TM1.[AttachmentID]  FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID])" & m_WhereString & "" & sWhereSep & "TM1.[AttachmentID] NOT IN ( SELECT TOP " & CStr(startRow) & " TM1.[AttachmentID]  FROM ([xAttachment] TM1 INNER JOIN [xAttachmentType] T2 ON T2.[AttachmentTypeID] = TM1.[AttachmentTypeID])" & m_WhereString & "" & pageOrderString & ")" & pageOrderString & ")" & pageOrderString & ""
             End If
         Else
             'no optimization
@@ -442,9 +448,9 @@ Public Class sAttachmentDataAdapter
         m_AttachmentTypeID = 0
         m__ForeignIDIsNull = False
         m_ForeignID = 0
-        ' An explicitly set Transaction takes precedence. Otherwise the transaction stored in the
-        ' thread's named data slot is used, and it stays assigned on later calls.
-        If Transaction Is Nothing Then
+        ' A live, explicitly set Transaction takes precedence. Otherwise (none set, or the held
+        ' one has ended) the transaction stored in the thread's named data slot is used.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
@@ -479,6 +485,8 @@ Public Class sAttachmentDataReader
         reverseOrderString = GetOrderString(Order, False)
     End Sub
     Private Sub init_reader()
+        ' A second Open first releases what the earlier one holds.
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -524,10 +532,10 @@ Public Class sAttachmentDataReader
             ' The nested Finally blocks close the reader, then the connection, then dispose the
             ' store. A failure in one step still runs the steps after it.
             Try
-                xAttachmentSelect3.Close()
+                If xAttachmentSelect3 IsNot Nothing Then xAttachmentSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -613,7 +621,7 @@ Public Class sAttachmentDataReader
         Return attributeNames(attribute)
     End Function
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -622,8 +630,8 @@ Public Class sAttachmentDataReader
         scmdbuf = ""
         m_WhereString = ""
         ' This uses the same fallback as the adapter: an explicit Transaction first, otherwise the
-        ' one in the thread's named data slot.
-        If Transaction Is Nothing Then
+        ' one in the thread's named data slot when none is set or the one held has ended.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
