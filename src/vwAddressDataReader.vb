@@ -13,6 +13,9 @@ Public Class vwAddressDataReader
         reverseOrderString = GetOrderString(Order, False)
     End Sub
     Private Sub init_reader()
+        Dispose()
+        xAddressesSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         'perhaps for future extension of the reader,
         'or to apply same filter and sort on other objects.
@@ -56,10 +59,10 @@ Public Class vwAddressDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                xAddressesSelect3.Close()
+                If xAddressesSelect3 IsNot Nothing Then xAddressesSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -190,7 +193,7 @@ Public Class vwAddressDataReader
 
 #End Region
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -198,7 +201,7 @@ Public Class vwAddressDataReader
         m_Closed = False
         scmdbuf = ""
         m_WhereString = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
