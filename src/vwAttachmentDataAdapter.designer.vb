@@ -114,8 +114,8 @@ Public Class vwAttachmentDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim result As System.Data.DataTable() = New System.Data.DataTable(dataSet.Tables.Count) {}
-        dataSet.Tables.CopyTo(result, dataSet.Tables.Count)
+        Dim result As System.Data.DataTable() = New System.Data.DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(result, 0)
         Return result
     End Function
 
@@ -139,13 +139,12 @@ Public Class vwAttachmentDataAdapter
     Private Sub SetFillParameters(ByVal intForeignID As Integer)
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            fillDataParameters(0).Value = intForeignID
         End If
+        fillDataParameters(0).Value = intForeignID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwAttachmentDataSet, ByVal intForeignID As Integer) As Integer Implements IvwAttachmentDataAdapter.Fill
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwAttachmentSet = dataSet
 
         SetFillParameters(intForeignID)
@@ -155,20 +154,21 @@ Public Class vwAttachmentDataAdapter
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.xAttachment.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             ' Make sure that resources are freed also in case of exceptions.
             Cleanup()
         End Try
 
-        Return 0
+        Return dataSet.xAttachment.Rows.Count - rowsBefore
 
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwAttachmentDataSet, ByVal intForeignID As Integer, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwAttachmentDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwAttachmentSet = dataSet
 
         SetFillParameters(intForeignID)
@@ -179,6 +179,7 @@ Public Class vwAttachmentDataAdapter
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             ' Make sure that resources are freed also in case of exceptions.
@@ -202,9 +203,9 @@ Public Class vwAttachmentDataAdapter
         Dim m_WhereString As String
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-        m_WhereString = " WHERE [ForeignID] = @intForeignID"
+        m_WhereString = " WHERE " + filterString + "  TM1.[ForeignID] = @intForeignID"
 
-        scmdbuf = "SELECT COUNT(*) FROM [xAttachment]" + m_WhereString + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [xAttachment] TM1" + m_WhereString + "  "
         cmxAttachmentSelect1 = connDefault.GetCommand(scmdbuf, False)
         If (cmxAttachmentSelect1.IDbCommand.Parameters.Count = 0) Then
             cmxAttachmentSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@intForeignID", System.Data.DbType.Int32))
@@ -225,9 +226,9 @@ Public Class vwAttachmentDataAdapter
         vwAttachmentSet = TryCast(dataSet, vwAttachmentDataSet)
         If vwAttachmentSet Is Nothing Then
             vwAttachmentSet = New vwAttachmentDataSet
-            Fill(vwAttachmentSet)
+            Dim rowsLoaded As Integer = Fill(vwAttachmentSet)
             dataSet.Merge(vwAttachmentSet)
-            Return 0
+            Return rowsLoaded
         Else
             Return Fill(vwAttachmentSet)
         End If
@@ -247,7 +248,7 @@ Public Class vwAttachmentDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As vwAttachmentDataSet) As Integer Implements IvwAttachmentDataAdapter.Fill
         If (Not (fillDataParameters) Is Nothing) Then
-            Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
+            Return Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New System.ArgumentException
         End If
@@ -270,8 +271,12 @@ Public Class vwAttachmentDataAdapter
         m_WhereString = " WHERE " + filterString + "  TM1.[ForeignID] = @intForeignID"
 
         If maxRows >= 0 Then
+            Dim pageOrderString As String = orderString
+            If pageOrderString = "" Then
+                pageOrderString = " ORDER BY TM1.[AttachmentID]"
+            End If
             If startRow = 0 Then
-                scmdbuf = "SELECT TOP " + maxRows.ToString + "  TM1.[AttachmentID], TM1.[ForeignID], TM1.[AttachmentTypeID], TM1.[AttachmentFileName] FROM [xAttachment] TM1" + m_WhereString + "" + orderString + ""
+                scmdbuf = "SELECT TOP " + maxRows.ToString + "  TM1.[AttachmentID], TM1.[ForeignID], TM1.[AttachmentTypeID], TM1.[AttachmentFileName] FROM [xAttachment] TM1" + m_WhereString + "" + pageOrderString + ""
             Else
                 If String.Compare(m_WhereString.TrimEnd(" "c), "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0 Then
                     sWhereSep = " WHERE "
@@ -284,7 +289,7 @@ Public Class vwAttachmentDataAdapter
                 m_TopRowCount = IIf(recordCount >= (startRow + maxRows), maxRows, IIf(recordCount >= startRow, (recordCount - startRow), 0))
                 If m_TopRowCount = 0 Then Return
 
-                scmdbuf = "SELECT TM1.[AttachmentID], TM1.[ForeignID], TM1.[AttachmentTypeID], TM1.[AttachmentFileName] FROM [xAttachment] TM1 WHERE TM1.[AttachmentID] IN ( SELECT TOP " + maxRows.ToString + " TM1.[AttachmentID]  FROM [xAttachment] TM1" + m_WhereString + "" + sWhereSep + "TM1.[AttachmentID] NOT IN ( SELECT TOP " + startRow.ToString + " TM1.[AttachmentID]  FROM [xAttachment] TM1" + m_WhereString + "" + orderString + ")" + orderString + ")" + orderString + ""
+                scmdbuf = "SELECT TM1.[AttachmentID], TM1.[ForeignID], TM1.[AttachmentTypeID], TM1.[AttachmentFileName] FROM [xAttachment] TM1 WHERE TM1.[AttachmentID] IN ( SELECT TOP " + maxRows.ToString + " TM1.[AttachmentID]  FROM [xAttachment] TM1" + m_WhereString + "" + sWhereSep + "TM1.[AttachmentID] NOT IN ( SELECT TOP " + startRow.ToString + " TM1.[AttachmentID]  FROM [xAttachment] TM1" + m_WhereString + "" + pageOrderString + ")" + pageOrderString + ")" + pageOrderString + ""
             End If
         Else
             scmdbuf = "SELECT TM1.[AttachmentID], TM1.[ForeignID], TM1.[AttachmentTypeID], TM1.[AttachmentFileName] FROM [xAttachment] TM1" + m_WhereString + "" + orderString + " "
@@ -371,7 +376,7 @@ Public Class vwAttachmentDataAdapter
         m__AttachmentFileNameIsNull = False
         m_AttachmentFileName = ""
 
-        If (Me.Transaction Is Nothing) Then Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+        If (Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing) Then Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
     End Sub
 
     Public Class OrderAttribute
