@@ -154,13 +154,12 @@ Public Class vwAttachmentTypeDataAdapter
 	Private Sub SetFillParameters(ByVal strAttachmentTypeDescription As String)
         If Me.fillDataParameters Is Nothing Then
             Me.GetFillParameters()
-            Me.fillDataParameters(0).Value = strAttachmentTypeDescription
         End If
+        Me.fillDataParameters(0).Value = strAttachmentTypeDescription
 	End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwAttachmentTypeDataSet, ByVal strAttachmentTypeDescription As String) As Integer Implements IvwAttachmentTypeDataAdapter.Fill
 		Me.Initialize()
-        Me.connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		' set the result Data Set, i.e. the caller Data Set
 		vwAttachmentTypeSet = dataSet
 		' set the values into the internal parameter fields
@@ -168,18 +167,19 @@ Public Class vwAttachmentTypeDataAdapter
 		AV8strAtta = strAttachmentTypeDescription
 		orderString = VwAttachmentTypeDataAdapter.GetOrderString(Order, True)
 		reverseOrderString = VwAttachmentTypeDataAdapter.GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.xAttachmentType.Rows.Count
 		' execute the procedure
         Try
+            Me.connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             Me.executePrivate(0, -1)
         Finally
             Me.Cleanup()
         End Try
-        Return 0
+        Return dataSet.xAttachmentType.Rows.Count - rowsBefore
 	End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwAttachmentTypeDataSet, ByVal strAttachmentTypeDescription As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwAttachmentTypeDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         ' set the result Data Set, i.e. the caller Data Set
         vwAttachmentTypeSet = dataSet
         ' set the values into the internal parameter fields
@@ -189,6 +189,7 @@ Public Class vwAttachmentTypeDataAdapter
         reverseOrderString = VwAttachmentTypeDataAdapter.GetOrderString(Order, False)
         ' execute the procedure
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -208,8 +209,8 @@ Public Class vwAttachmentTypeDataAdapter
     Private Function GetInternalRecordCount(ByVal strAttachmentTypeDescription As String) As Integer
         Me.connDefault = Me.dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim sWhere As String
-        sWhere = " WHERE [AttachmentTypeDescription] like '%' + @strAttachmentTypeDescription + '%'"
-        Me.scmdbuf = "SELECT COUNT(*) FROM [xAttachmentType]" & sWhere & "  "
+        sWhere = " WHERE " & filterString & "  TM1.[AttachmentTypeDescription] like '%' + @strAttachmentTypeDescription + '%'"
+        Me.scmdbuf = "SELECT COUNT(*) FROM [xAttachmentType] TM1" & sWhere & "  "
         Me.cmxAttachmentTypeSelect1 = Me.connDefault.GetCommand(Me.scmdbuf, False)
 
         ' Add parameters
@@ -241,9 +242,9 @@ Public Class vwAttachmentTypeDataAdapter
             Return Me.Fill(vwAttachmentTypeSet)
         Else
             vwAttachmentTypeSet = New vwAttachmentTypeDataSet()
-            Me.Fill(vwAttachmentTypeSet)
+            Dim rowsLoaded As Integer = Me.Fill(vwAttachmentTypeSet)
             dataSet.Merge(vwAttachmentTypeSet)
-            Return 0
+            Return rowsLoaded
         End If
     End Function
 
@@ -263,7 +264,7 @@ Public Class vwAttachmentTypeDataAdapter
 	Public Overridable Function Fill(ByVal dataSet As vwAttachmentTypeDataSet) As Integer Implements IvwAttachmentTypeDataAdapter.Fill
 		' set the result Data Set, i.e. the caller Data Set
         If (Not (Me.fillDataParameters) Is Nothing) Then
-            Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString)
+            Return Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString)
         Else
             Throw New System.ArgumentException
         End If
@@ -285,8 +286,12 @@ Public Class vwAttachmentTypeDataAdapter
 		m_WhereString = " WHERE " & filterString & "  TM1.[AttachmentTypeDescription] like '%' + @strAttachmentTypeDescription + '%'"
 		Dim iCount As Integer
         If (maxRows >= 0) Then
+            Dim pageOrderString As String = Me.orderString
+            If (pageOrderString = "") Then
+                pageOrderString = " ORDER BY TM1.[AttachmentTypeID]"
+            End If
             If (startRow = 0) Then
-                Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  TM1.[AttachmentTypeID], TM1.[AttachmentTypeDescription] FROM [xAttachmentType] TM1" & Me.m_WhereString & "" & Me.orderString & ""
+                Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  TM1.[AttachmentTypeID], TM1.[AttachmentTypeDescription] FROM [xAttachmentType] TM1" & Me.m_WhereString & "" & pageOrderString & ""
             Else
                 Dim noWhere As Boolean
                 noWhere = (m_WhereString.TrimEnd(" ".ToCharArray) = "".TrimEnd(" ".ToCharArray))
@@ -300,7 +305,7 @@ Public Class vwAttachmentTypeDataAdapter
                 If (m_TopRowCount = 0) Then
                     Exit Sub
                 End If
-                Me.scmdbuf = "SELECT TM1.[AttachmentTypeID], TM1.[AttachmentTypeDescription] FROM [xAttachmentType] TM1 WHERE TM1.[AttachmentTypeID] IN ( SELECT TOP " & maxRows.ToString() & " TM1.[AttachmentTypeID] " & " FROM [xAttachmentType] TM1" & Me.m_WhereString & "" & sWhereSep & "TM1.[AttachmentTypeID] NOT IN ( SELECT TOP " & startRow.ToString() & " TM1.[AttachmentTypeID] " & " FROM [xAttachmentType] TM1" & Me.m_WhereString & "" & Me.orderString & ")" & Me.orderString & ")" & Me.orderString & ""
+                Me.scmdbuf = "SELECT TM1.[AttachmentTypeID], TM1.[AttachmentTypeDescription] FROM [xAttachmentType] TM1 WHERE TM1.[AttachmentTypeID] IN ( SELECT TOP " & maxRows.ToString() & " TM1.[AttachmentTypeID] " & " FROM [xAttachmentType] TM1" & Me.m_WhereString & "" & sWhereSep & "TM1.[AttachmentTypeID] NOT IN ( SELECT TOP " & startRow.ToString() & " TM1.[AttachmentTypeID] " & " FROM [xAttachmentType] TM1" & Me.m_WhereString & "" & pageOrderString & ")" & pageOrderString & ")" & pageOrderString & ""
             End If
         Else
             Me.scmdbuf = "SELECT TM1.[AttachmentTypeID], TM1.[AttachmentTypeDescription] FROM [xAttachmentType] TM1" & Me.m_WhereString & "" & Me.orderString & " "
@@ -388,7 +393,7 @@ Public Class vwAttachmentTypeDataAdapter
 		m__AttachmentTypeDescriptionIsNull = False
 		m_AttachmentTypeDescription = ""
 
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(System.Threading.Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
