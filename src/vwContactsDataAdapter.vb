@@ -173,8 +173,8 @@ Public Class vwContactsDataAdapter
     End Property
     
     Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim arr(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(arr, dataSet.Tables.Count)
+        Dim arr(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(arr, 0)
         return arr
     End Function
 
@@ -206,16 +206,15 @@ Public Class vwContactsDataAdapter
     Private Sub SetFillParameters(strCode As String, strFirstName As String, strLastName As String, intCompanyID As Integer)
         If Me.fillDataParameters Is Nothing Then
             GetFillParameters() 
-            Me.fillDataParameters(0).Value = strCode 
-            Me.fillDataParameters(1).Value = strFirstName 
-            Me.fillDataParameters(2).Value = strLastName 
-            Me.fillDataParameters(3).Value = intCompanyID 
         End If
+        Me.fillDataParameters(0).Value = strCode 
+        Me.fillDataParameters(1).Value = strFirstName 
+        Me.fillDataParameters(2).Value = strLastName 
+        Me.fillDataParameters(3).Value = intCompanyID 
     End Sub
     
     Public Overridable Function Fill( dataSet as vwContactsDataSet , strCode As String  , strFirstName As String  , strLastName As String  , intCompanyID As Integer  ) As Integer Implements IvwContactsDataAdapter.Fill
         Initialize() 
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Me.vwContactsSet = dataSet
         
@@ -226,19 +225,20 @@ Public Class vwContactsDataAdapter
         Me.AV11intCom = intCompanyID
         Me.orderString = vwContactsDataAdapter.GetOrderString(Order, True)
         Me.reverseOrderString = vwContactsDataAdapter.GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.xContacts.Rows.Count
             Try
+                connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
                 executePrivate(0, -1)
             Finally
                 Cleanup()
             End Try
             
-        Return 0
+        Return dataSet.xContacts.Rows.Count - rowsBefore
         
     End Function
 
     Public Overridable Function FillPage( dataSet as vwContactsDataSet , strCode As String  , strFirstName As String  , strLastName As String  , intCompanyID As Integer  , startRow As Integer, maxRows As Integer) As Integer Implements IvwContactsDataAdapter.FillPage
         Initialize() 
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Me.vwContactsSet = dataSet
         
@@ -250,6 +250,7 @@ Public Class vwContactsDataAdapter
         Me.orderString = vwContactsDataAdapter.GetOrderString(Order, True)
         Me.reverseOrderString = vwContactsDataAdapter.GetOrderString(Order, False)
             Try
+                connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
                 executePrivate(startRow, maxRows)
             Finally
                 Cleanup()
@@ -272,8 +273,8 @@ Public Class vwContactsDataAdapter
     Private Function GetInternalRecordCount(strCode As String  , strFirstName As String  , strLastName As String  , intCompanyID As Integer  ) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim m_WhereString_gen As String
-        m_WhereString_gen = " WHERE (T1.[CompanyID] = @intCompanyID) AND (T1.[ContactFirstName] like '%' + @strFirstName + '%') AND (T1.[ContactLastName] like '%' + @strLastName + '%') AND (T1.[ContactIsActive] = 1) AND (T1.[ContactCode] = @strCode)"
-        scmdbuf = "SELECT COUNT(*) FROM ([xContacts] T1 INNER JOIN [xSalutation] T2 ON T2.[SalutationID] = T1.[SalutationID])" + m_WhereString_gen + "  "
+        m_WhereString_gen = " WHERE " & filterString & " (TM1.[CompanyID] = @intCompanyID) AND (TM1.[ContactFirstName] like '%' + @strFirstName + '%') AND (TM1.[ContactLastName] like '%' + @strLastName + '%') AND (TM1.[ContactIsActive] = 1) AND (TM1.[ContactCode] = @strCode)"
+        scmdbuf = "SELECT COUNT(*) FROM ([xContacts] TM1 INNER JOIN [xSalutation] T2 ON T2.[SalutationID] = TM1.[SalutationID])" + m_WhereString_gen + "  "
         cmxContactsSelect1 =  connDefault.GetCommand(scmdbuf, False)
         If cmxContactsSelect1.IDbCommand.Parameters.Count = 0 Then
             cmxContactsSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@intCompanyID", System.Data.DbType.Int32))
@@ -306,8 +307,9 @@ Public Class vwContactsDataAdapter
             Return Fill(Me.vwContactsSet)
         Else
             Me.vwContactsSet = New vwContactsDataSet
-            Fill(Me.vwContactsSet)
+            Dim rowsLoaded As Integer = Fill(Me.vwContactsSet)
             dataSet.Merge(Me.vwContactsSet)
+            Return rowsLoaded
         End If
         return 0
     End Function
@@ -326,7 +328,7 @@ Public Class vwContactsDataAdapter
     
     Public Overridable Function Fill(dataSet As vwContactsDataSet) As Integer Implements IvwContactsDataAdapter.Fill
         If fillDataParameters IsNot Nothing Then
-            Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, fillDataParameters(2).Value.ToString, Integer.Parse(fillDataParameters(3).Value.ToString))
+            Return Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, fillDataParameters(2).Value.ToString, Integer.Parse(fillDataParameters(3).Value.ToString))
         Else
             throw New ArgumentException
         End If
@@ -551,7 +553,7 @@ Public Class vwContactsDataAdapter
         m_DepartmentID = 0
         Me.m__SalutationIDIsNull = False
         m_SalutationID = 0
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
