@@ -182,7 +182,6 @@ End Sub
 	' Initialize resets the per-call state and may pick up the thread's ambient transaction,
 	' so it must run before the connection is taken.
 	Initialize()
-       connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 	vwCountriesSet = dataSet
 	SetFillParameters(strCode, strName)
 	AV8strCode = strCode
@@ -192,7 +191,9 @@ End Sub
 	orderString = GetOrderString(Order, true)
 	reverseOrderString = GetOrderString(Order, false)
 	
+	Dim rowsBefore As Integer = dataSet.xCountries.Rows.Count
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			' A maxRows of -1 means no limit: the read loop stops only when i equals maxRows,
 			' which never happens at -1.
 			executePrivate(0,-1)
@@ -200,13 +201,11 @@ End Sub
 			Cleanup()
 		End Try
 	
-	' Always returns 0, whatever number of rows was added.
-	Fill = 0
+	Fill = dataSet.xCountries.Rows.Count - rowsBefore
    End Function
 
    Public Overridable  Function [FillPage](ByVal dataSet As vwCountriesDataSet, ByVal strCode As String, ByVal strName As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwCountriesDataAdapter.FillPage
 	Initialize()
-       connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 	vwCountriesSet = dataSet
 	SetFillParameters(strCode, strName)
 	AV8strCode = strCode
@@ -215,6 +214,7 @@ End Sub
 	reverseOrderString = GetOrderString(Order, false)
 	
 	Try
+		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		executePrivate(startRow, maxRows)
 	Finally
 		Cleanup()
@@ -238,8 +238,8 @@ End Function
    Private Function GetInternalRecordCount (ByVal strCode As String, ByVal strName as String) As Integer
        
        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-	Dim sWhereString as String = " WHERE ([CountryCode] like '%' + @strCode + '%') AND ([CountryName] like '%' + @strName + '%')"
-	scmdbuf = "SELECT COUNT(*) FROM [xCountries]" + sWhereString + "  " 
+	Dim sWhereString as String = " WHERE " & filterString & "  ([CountryCode] like '%' + @strCode + '%') AND ([CountryName] like '%' + @strName + '%')"
+	scmdbuf = "SELECT COUNT(*) FROM [xCountries] TM1" + sWhereString + "  " 
    	cmxCountriesSelect1 = connDefault.GetCommand(scmdbuf, False)
 	If cmxCountriesSelect1.IDbCommand.Parameters.Count = 0 Then
 	    cmxCountriesSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strCode", DbType.AnsiString, 50))
@@ -276,9 +276,9 @@ End Function
 		Return [Fill](vwCountriesSet)
 	End If
 	vwCountriesSet = new vwCountriesDataSet()
-		[Fill](vwCountriesSet)
+		Dim rowsAdded As Integer = [Fill](vwCountriesSet)
         dataSet.Merge(vwCountriesSet)
-	Return 0
+	Return rowsAdded
    End Function
 
 Public Overridable Function [FillPage](ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwCountriesDataAdapter.FillPage
@@ -296,7 +296,7 @@ Public Overridable Function [Fill] (ByVal dataSet As vwCountriesDataSet) As Inte
 	' The search values come from the stored fill parameters. If those were never created, an
 	' ArgumentException is thrown.
 	If Not (fillDataParameters Is Nothing) Then
-		[Fill](dataSet, fillDataParameters(0).Value.ToString(),fillDataParameters(1).Value.ToString())
+		Return [Fill](dataSet, fillDataParameters(0).Value.ToString(),fillDataParameters(1).Value.ToString())
 	Else
 		Throw New ArgumentException()
 	End If
@@ -342,9 +342,11 @@ Public Sub executePrivate(ByVal  startRow As Integer, ByVal maxRows As Integer)
 			
                ' The innermost TOP startRow picks the IDs to skip. The middle query takes the
                ' next maxRows IDs, and the outer query returns those rows in order. All three
-               ' levels use orderString, so pages follow each other only when Order is set;
-               ' without ORDER BY, SQL Server does not guarantee which rows TOP picks.
-               scmdbuf = "SELECT TM1.[CountryID], TM1.[CountryCode], TM1.[CountryName] FROM [xCountries] TM1 WHERE TM1.[CountryID] IN ( SELECT TOP " + maxRows.ToString() + " TM1.[CountryID]  FROM [xCountries] TM1" + m_WhereString + "" + sWhereSep + "TM1.[CountryID] NOT IN ( SELECT TOP " + startRow.ToString() + " TM1.[CountryID]  FROM [xCountries] TM1" + m_WhereString + "" + orderString + ")" + orderString + ")" + orderString + ""
+               ' levels use the same order; with Order empty they sort by CountryID, so TOP
+               ' picks the same rows at every level.
+               Dim pageOrder As String = orderString
+               If pageOrder = "" Then pageOrder = " ORDER BY TM1.[CountryID]"
+               scmdbuf = "SELECT TM1.[CountryID], TM1.[CountryCode], TM1.[CountryName] FROM [xCountries] TM1 WHERE TM1.[CountryID] IN ( SELECT TOP " + maxRows.ToString() + " TM1.[CountryID]  FROM [xCountries] TM1" + m_WhereString + "" + sWhereSep + "TM1.[CountryID] NOT IN ( SELECT TOP " + startRow.ToString() + " TM1.[CountryID]  FROM [xCountries] TM1" + m_WhereString + "" + pageOrder + ")" + pageOrder + ")" + pageOrder + ""
 		End If
 	Else
            scmdbuf = "SELECT TM1.[CountryID], TM1.[CountryCode], TM1.[CountryName] FROM [xCountries] TM1" + m_WhereString + "" + orderString + " " 
@@ -470,9 +472,9 @@ Private Sub Initialize
 	m__CountryNameIsNull = false
 	m_CountryName = "" 
 
-	If Transaction is Nothing Then
-           ' With no transaction set, the transaction stored in the thread's named slot is used,
-           ' so fills join an ambient transaction.
+	If Transaction is Nothing OrElse Transaction.Connection Is Nothing Then
+           ' With no live transaction set, the transaction stored in the thread's named slot is
+           ' used, so fills join an ambient transaction.
            Transaction = Thread.GetData( Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
        End If
 End Sub
