@@ -213,8 +213,8 @@ m_WhereString = ""
 lV8strCode = ""
 lV9strName = ""
 
-If Transaction is Nothing Then
-        ' With no transaction set, the transaction stored in the thread's named slot is used.
+If Transaction is Nothing OrElse Transaction.Connection Is Nothing Then
+        ' With no live transaction set, the transaction stored in the thread's named slot is used.
         Transaction = Thread.GetData( Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
     End If
 End Sub
