@@ -221,7 +221,6 @@ Public Class vwDefaultsDataAdapter
         ' Initialize must come before the connection is requested, because it loads the
         ' transaction from the thread slot.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwDefaultsSet = dataSet
         SetFillParameters(strKey)
         AV8strKey = strKey
@@ -229,25 +228,27 @@ Public Class vwDefaultsDataAdapter
         ' take effect.
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.xDefaults.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             ' Cleanup runs even when executePrivate throws or returns early.
             Cleanup()
         End Try
-        Return 0
+        Return dataSet.xDefaults.Rows.Count - rowsBefore
     End Function
     Overridable Function FillPage(ByVal dataSet As vwDefaultsDataSet, _
                              ByVal strKey As String, _
                              ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwDefaultsDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwDefaultsSet = dataSet
         SetFillParameters(strKey)
         AV8strKey = strKey
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -259,7 +260,7 @@ Public Class vwDefaultsDataAdapter
         Try
             SetFillParameters(strKey)
 
-            ' Uses the same key match as the fill queries, without Filter.
+            ' Uses the same key match and Filter as the fill queries.
             Return GetInternalRecordCount(strKey)
             
         Finally
@@ -271,9 +272,9 @@ Public Class vwDefaultsDataAdapter
     Private Function GetInternalRecordCount(ByVal strKey As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim sWhere As String
-        sWhere = " WHERE [DefaultKey] like '%' + @strKey + '%'"
+        sWhere = " WHERE " & filterString & "  [DefaultKey] like '%' + @strKey + '%'"
         Me.scmdbuf = "SELECT COUNT(*) " & _
-                     "FROM [xDefaults]" & _
+                     "FROM [xDefaults] TM1" & _
                      sWhere & "  "
         cmxDefaultsSelect1 = connDefault.GetCommand(scmdbuf, False)
         ' @strKey is added only when the command has no parameters, so a command that already
@@ -314,9 +315,9 @@ Public Class vwDefaultsDataAdapter
         vwDefaultsSet = TryCast(dataSet, vwDefaultsDataSet)
         If (vwDefaultsSet IsNot Nothing) Then Return Fill(vwDefaultsSet)
         vwDefaultsSet = New vwDefaultsDataSet()
-        Me.Fill(vwDefaultsSet)
+        Dim rowsAdded As Integer = Me.Fill(vwDefaultsSet)
         dataSet.Merge(vwDefaultsSet)
-        Return 0
+        Return rowsAdded
     End Function
 
     Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, _
@@ -337,7 +338,7 @@ Public Class vwDefaultsDataAdapter
     Overridable Function Fill(ByVal dataSet As vwDefaultsDataSet) As Integer Implements IvwDefaultsDataAdapter.Fill
 
         If fillDataParameters IsNot Nothing Then
-            Me.Fill(dataSet, fillDataParameters(0).Value.ToString)
+            Return Me.Fill(dataSet, fillDataParameters(0).Value.ToString)
         Else
             Throw New ArgumentException()
         End If
@@ -387,7 +388,7 @@ Public Class vwDefaultsDataAdapter
                     sWhereSep = " AND "
                 End If
 
-                ' The count applies only the key match, not Filter.
+                ' The count applies the key match and Filter, as the page query does.
                 RowsCount1 = GetInternalRecordCount(Me.AV8strKey)                
 
                 ' This is the number of rows left for the page. For example, with 25 matches,
@@ -519,9 +520,8 @@ Public Class vwDefaultsDataAdapter
 
         m_DefaultID = 0
 
-        ' The thread-slot transaction is used only when none was set. Once stored, it is kept for
-        ' later calls.
-        If Me.Transaction Is Nothing Then
+        ' The thread-slot transaction is used when none was set or the one held has ended.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
         
@@ -602,6 +602,10 @@ Public Class vwDefaultsDataReader
     ''' Cleanup. m_Disposed is reset, so the reader can be opened again after Dispose.
     ''' </summary>
     Private Sub init_reader()
+        ' Releases what an earlier Open on this instance still holds.
+        If Not m_Disposed Then Dispose()
+        xDefaultsSelect3 = Nothing
+        connDefault = Nothing
         Initialize() 
 
         orderString = GetOrderString(Order, True)
@@ -662,10 +666,10 @@ Public Class vwDefaultsDataReader
         m_Disposed = True
 
         Try
-            xDefaultsSelect3.Close()
+            If xDefaultsSelect3 IsNot Nothing Then xDefaultsSelect3.Close()
         Finally
             Try
-                connDefault.Close()
+                If connDefault IsNot Nothing Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -736,7 +740,7 @@ Public Class vwDefaultsDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -747,7 +751,7 @@ Public Class vwDefaultsDataReader
         m_WhereString = ""
         lV8strKey = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If        
 
