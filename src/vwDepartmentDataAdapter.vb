@@ -174,8 +174,8 @@ Public Class vwDepartmentDataAdapter
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, _
                                         ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-        Dim ms(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(ms, dataSet.Tables.Count)
+        Dim ms(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(ms, 0)
 
         Return ms
     End Function
@@ -215,20 +215,18 @@ Public Class vwDepartmentDataAdapter
     End Function
 
     Private Sub SetFillParameters(ByVal strCode As String, ByVal strName As String)
-        ' Values are stored only on the call that creates the array. While the array already
-        ' exists, this call leaves the stored values unchanged.
+        ' The array is created on the first call. Every call stores the given values in it.
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strCode
-            fillDataParameters(1).Value = strName
         End If
+        fillDataParameters(0).Value = strCode
+        fillDataParameters(1).Value = strName
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwDepartmentDataSet, ByVal strCode As String, ByVal strName As String) As Integer Implements IvwDepartmentDataAdapter.Fill
         ' Initialize resets per-call state and may pick up the thread's transaction, so it must
         ' run before the connection is taken.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwDepartmentSet = dataSet
 
@@ -240,7 +238,9 @@ Public Class vwDepartmentDataAdapter
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.xDepartment.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' maxRows -1 means no limit, because the row loop counts up from 0 and never reaches
             ' it.
             executePrivate(0, -1)
@@ -248,13 +248,11 @@ Public Class vwDepartmentDataAdapter
             ' Runs even when the query throws, so the data store is released on every path.
             Cleanup()
         End Try
-        ' Always 0, not the number of rows loaded.
-        Return 0
+        Return dataSet.xDepartment.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwDepartmentDataSet, ByVal strCode As String, ByVal strName As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwDepartmentDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwDepartmentSet = dataSet
 
@@ -266,6 +264,7 @@ Public Class vwDepartmentDataAdapter
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' startRow is the number of rows to skip and maxRows the page size, both counted in
             ' the current Order.
             executePrivate(startRow, maxRows)
@@ -286,10 +285,9 @@ Public Class vwDepartmentDataAdapter
 
     Private Function GetInternalRecordCount(ByVal strCode As String, ByVal strName As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        ' Counts rows matching code and name only. The Filter condition is not part of this
-        ' statement.
-        Dim sWhereClause As String = " WHERE ([DepartmentCode] like '%' + @strCode + '%') AND ([DepartmentName] like '%' + @strName + '%')"
-        Me.scmdbuf = "SELECT COUNT(*) FROM [xDepartment]" + sWhereClause + "  "
+        ' Counts rows matching code and name, with Filter applied as in the fill queries.
+        Dim sWhereClause As String = " WHERE " + filterString + "  ([DepartmentCode] like '%' + @strCode + '%') AND ([DepartmentName] like '%' + @strName + '%')"
+        Me.scmdbuf = "SELECT COUNT(*) FROM [xDepartment] TM1" + sWhereClause + "  "
         Me.cmxDepartmentSelect1 = Me.connDefault.GetCommand(Me.scmdbuf, False)
         ' Parameters are added only when the command has none. Otherwise only their values are set
         ' below.
@@ -334,9 +332,9 @@ Public Class vwDepartmentDataAdapter
         End If
 
         vwDepartmentSet = New vwDepartmentDataSet
-        Me.Fill(vwDepartmentSet)
+        Dim rowsAdded As Integer = Me.Fill(vwDepartmentSet)
         dataSet.Merge(vwDepartmentSet)
-        Return 0
+        Return rowsAdded
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwDepartmentDataAdapter.FillPage
@@ -362,7 +360,7 @@ Public Class vwDepartmentDataAdapter
         If Not fillDataParameters Is Nothing Then
             strCode = fillDataParameters(0).Value.ToString
             strName = fillDataParameters(1).Value.ToString
-            Fill(dataSet, strCode, strName)
+            Return Fill(dataSet, strCode, strName)
         Else
             ' Fill arguments not set before Fill() is called
             Throw New ArgumentException
@@ -438,8 +436,10 @@ Public Class vwDepartmentDataAdapter
                 End If
                 ' Skips the first startRow IDs in Order, takes the next maxRows IDs, then reads
                 ' those rows sorted again. Example: startRow 20 and maxRows 10 return rows 21 to
-                ' 30. Pages stay stable only when Order gives a unique order, because without
-                ' ORDER BY SQL Server does not fix which rows TOP returns.
+                ' 30. With Order empty the page is sorted by DepartmentID, so TOP picks the same
+                ' rows at every level.
+                Dim pageOrder As String = orderString
+                If pageOrder = "" Then pageOrder = " ORDER BY TM1.[DepartmentID]"
                 Me.scmdbuf = "SELECT TM1.[DepartmentID], TM1.[DepartmentCode], TM1.[DepartmentName] FROM [xDepartment] TM1" + _
                 " WHERE TM1.[DepartmentID] IN (" & _
                 " SELECT TOP " & maxRows.ToString() & _
@@ -449,9 +449,9 @@ Public Class vwDepartmentDataAdapter
                 " NOT IN ( SELECT TOP " & startRow.ToString() & _
                 " TM1.[DepartmentID] " + _
                 " FROM [xDepartment] TM1" + m_WhereString + "" + _
-                orderString + ")" + _
-                orderString + ")" + _
-                orderString + ""
+                pageOrder + ")" + _
+                pageOrder + ")" + _
+                pageOrder + ""
             End If
 
         Else
@@ -609,9 +609,8 @@ Public Class vwDepartmentDataAdapter
 
 
         ' set default transaction if it is there and it hasn't been set already
-        If Transaction Is Nothing Then
-            ' Runs only when no transaction is set. Once taken from the thread slot, it stays on
-            ' this instance for later calls.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' Runs when no transaction is set or the one held has ended.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
