@@ -240,9 +240,8 @@ Public Class vwDepartmentDataReader
         lV8strCode = ""
         lV9strName = ""
         ' set default transaction if it is there and it hasn't been set already
-        If Transaction Is Nothing Then
-            ' Runs only when no transaction is set. Once taken from the thread slot, it stays for
-            ' later Open calls on this instance.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' Runs when no transaction is set or the one held has ended.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
