@@ -252,8 +252,6 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
     Initialize()
     ' Initialize must run before the section id is stored, because it resets AV8lngSect and the
     ' row buffers to zero and empty values.
-    connDefault = _
-        dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
     vwGetQuoteItemBySectionIDSet = dataSet
 
@@ -268,7 +266,10 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
     orderString = GetOrderString(Order, True)
     reverseOrderString = GetOrderString(Order, False)
 
+    Dim rowsBefore As Integer = dataSet.qQuoteItem.Rows.Count
     Try
+      connDefault = _
+          dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
       ' startRow 0 with maxRows -1 takes the unpaged query and reads every row.
       Call executePrivate(0, -1)
@@ -280,8 +281,7 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
 
     End Try
 
-    ' Always returns 0, not the number of rows loaded.
-    Return 0
+    Return dataSet.qQuoteItem.Rows.Count - rowsBefore
 
   End Function
 
@@ -291,8 +291,6 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
     'can be disposed (enlisted). If the connection can not be returned to the pool
     'on dispose, it is killed, closed immediately and discarded. 
     Initialize()
-    connDefault = _
-        dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
     vwGetQuoteItemBySectionIDSet = dataSet
 
@@ -307,6 +305,8 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
     reverseOrderString = GetOrderString(Order, False)
 
     Try
+      connDefault = _
+          dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
       Call executePrivate(startRow, maxRows)
     Finally
@@ -345,15 +345,15 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
 
     Dim m_WhereString As String
 
-    ' The Filter text is not applied to the count, so the count covers every item of the section
-    ' even when Fill is filtered.
-    m_WhereString = " WHERE T1.[QuoteSectionID] = @lngSectionID"
+    ' The Filter text is applied the same way as in executePrivate, so the count matches a
+    ' filtered Fill.
+    m_WhereString = " WHERE " + filterString & "  TM1.[QuoteSectionID] = @lngSectionID"
 
     scmdbuf = _
       "SELECT COUNT(*) " & _
-        "FROM (([qQuoteItem] T1" & _
+        "FROM (([qQuoteItem] TM1" & _
         " INNER JOIN [qItem] T2" & _
-        " ON T2.[ItemID] = T1.[ItemID])" & _
+        " ON T2.[ItemID] = TM1.[ItemID])" & _
         " INNER JOIN [qWarranty] T3" & _
         " ON T3.[WarrantyID] = T2.[WarrantyID])" & _
         m_WhereString & "  "
@@ -386,13 +386,14 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
   Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IvwGetQuoteItemBySectionIDDataAdapter.Fill
 
     ' If the caller's set is not the typed set, a new typed set is filled and then merged into
-    ' it. In that case the method returns 0.
+    ' it.
     vwGetQuoteItemBySectionIDSet = TryCast(dataSet, vwGetQuoteItemBySectionIDDataSet)
 
     If vwGetQuoteItemBySectionIDSet Is Nothing Then
       vwGetQuoteItemBySectionIDSet = New vwGetQuoteItemBySectionIDDataSet
-      Fill(vwGetQuoteItemBySectionIDSet)
+      Dim rowsAdded As Integer = Fill(vwGetQuoteItemBySectionIDSet)
       dataSet.Merge(vwGetQuoteItemBySectionIDSet)
+      Return rowsAdded
     Else
       Return Fill(vwGetQuoteItemBySectionIDSet)
     End If
@@ -426,7 +427,7 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
     ' Reuses the section id from the last SetFillParameters call. Throws if no parameters exist.
     ' If only GetFillParameters has run, Value is Nothing and the ToString call fails.
     If Not (fillDataParameters Is Nothing) Then
-      Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
+      Return Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
     Else
       Throw New ArgumentException()
     End If
@@ -736,9 +737,10 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
     m_QuoteItemTotalPrice = 0
 
 
-    ' An explicitly set Transaction takes precedence. Otherwise the transaction stored in the
-    ' thread's named data slot is used, under the same slot name given to the DataStore.
-    If Transaction Is Nothing Then
+    ' An explicitly set Transaction takes precedence until it ends. Otherwise the transaction
+    ' stored in the thread's named data slot is used, under the same slot name given to the
+    ' DataStore.
+    If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
     End If
 
