@@ -70,6 +70,10 @@ Public Class vwGetQuoteItemBySectionIDDataReader
     End Sub
 
     Private Sub init_reader()
+        ' Releases what an earlier Open on this instance still holds.
+        If Not m_Disposed Then Dispose()
+        qQuoteItemSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
 
         ' Rebuilt on every Open, so a change to Order after construction still takes effect.
@@ -203,9 +207,9 @@ Public Class vwGetQuoteItemBySectionIDDataReader
         scmdbuf = ""
         m_WhereString = ""
 
-        If Transaction Is Nothing Then
-            ' With no transaction set, the reader picks up the one stored in this thread's named
-            ' slot and so joins the caller's transaction.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' With no live transaction set, the reader picks up the one stored in this thread's
+            ' named slot and so joins the caller's transaction.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
