@@ -186,7 +186,6 @@ Public Class vwGetSectionByQuoteIDDataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As vwGetSectionByQuoteIDDataSet, ByVal lngQuoteID As Long) As Integer Implements IvwGetSectionByQuoteIDDataAdapter.Fill
         ' Initialize resets AV8lngQuot to 0, so it must run before the quote ID is stored.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwGetSectionByQuoteIDSet = dataSet
         SetFillParameters(lngQuoteID)
         ' executePrivate binds this field rather than the method argument.
@@ -195,25 +194,26 @@ Public Class vwGetSectionByQuoteIDDataAdapter
         ' construction take effect here.
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.qQuoteItem.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' startRow 0 and maxRows -1 mean all rows, unpaged.
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        ' Always returns 0, not the number of rows added.
-        Return 0
+        Return dataSet.qQuoteItem.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As vwGetSectionByQuoteIDDataSet, ByVal lngQuoteID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwGetSectionByQuoteIDDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwGetSectionByQuoteIDSet = dataSet
         SetFillParameters(lngQuoteID)
         AV8lngQuot = lngQuoteID
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -222,9 +222,9 @@ Public Class vwGetSectionByQuoteIDDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts every qQuoteItem row of the quote, not distinct sections. Filter is not applied,
-    ''' so the count can differ from what Fill returns when a filter is set. No Initialize call
-    ''' happens here, so only a transaction already held in Transaction is used.
+    ''' Counts every qQuoteItem row of the quote, not distinct sections, with Filter applied as in
+    ''' Fill. No Initialize call happens here, so only a transaction already held in Transaction
+    ''' is used.
     ''' </summary>
     Public Overridable Overloads Function GetRecordCount(ByVal lngQuoteID As Long) As Integer Implements IvwGetSectionByQuoteIDDataAdapter.GetRecordCount
         Try
@@ -237,8 +237,8 @@ Public Class vwGetSectionByQuoteIDDataAdapter
 
     Private Function GetInternalRecordCount(ByVal lngQuoteID As Long) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        Dim whereString As String = " WHERE T1.[QuoteID] = @lngQuoteID"
-        scmdbuf = "SELECT COUNT(*) FROM ([qQuoteItem] T1 LEFT JOIN [qQuoteSection] T2 ON T2.[QuoteSectionID] = T1.[QuoteSectionID])" & whereString & "  "
+        Dim whereString As String = " WHERE " & filterString & "  TM1.[QuoteID] = @lngQuoteID"
+        scmdbuf = "SELECT COUNT(*) FROM ([qQuoteItem] TM1 LEFT JOIN [qQuoteSection] T2 ON T2.[QuoteSectionID] = TM1.[QuoteSectionID])" & whereString & "  "
         cmqQuoteItemSelect1 = connDefault.GetCommand(scmdbuf, False)
         If cmqQuoteItemSelect1.IDbCommand.Parameters.Count = 0 Then
             cmqQuoteItemSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@lngQuoteID", System.Data.DbType.Int64))
@@ -266,9 +266,9 @@ Public Class vwGetSectionByQuoteIDDataAdapter
             Return Fill(vwGetSectionByQuoteIDSet)
         Else
             vwGetSectionByQuoteIDSet = New vwGetSectionByQuoteIDDataSet
-            Me.Fill(vwGetSectionByQuoteIDSet)
+            Dim rowsAdded As Integer = Me.Fill(vwGetSectionByQuoteIDSet)
             dataSet.Merge(vwGetSectionByQuoteIDSet)
-            Return 0
+            Return rowsAdded
         End If
     End Function
 
@@ -290,7 +290,7 @@ Public Class vwGetSectionByQuoteIDDataAdapter
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As vwGetSectionByQuoteIDDataSet) As Integer Implements IvwGetSectionByQuoteIDDataAdapter.Fill
         If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
+            Return Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New ArgumentException
         End If
@@ -473,9 +473,9 @@ Public Class vwGetSectionByQuoteIDDataAdapter
         m__QuoteIDIsNull = False
         m_QuoteID = 0
 
-        ' An explicitly set transaction wins. Only when none is set is the one stored in the
-        ' thread's named data slot picked up.
-        If Me.Transaction Is Nothing Then
+        ' An explicitly set transaction wins while it is live. When none is set, or the one held
+        ' has ended, the one stored in the thread's named data slot is picked up.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
 
@@ -522,6 +522,10 @@ Public Class vwGetSectionByQuoteIDDataReader
     ''' before Open has no store to release.
     ''' </summary>
     Private Sub init_reader()
+        ' Releases what an earlier Open on this instance still holds.
+        If m_Disposed = False Then Dispose()
+        qQuoteItemSelect3 = Nothing
+        connDefault = Nothing
         Me.Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -572,10 +576,10 @@ Public Class vwGetSectionByQuoteIDDataReader
         If m_Disposed = False Then
             m_Disposed = True
             Try
-                qQuoteItemSelect3.Close()
+                If qQuoteItemSelect3 IsNot Nothing Then qQuoteItemSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -686,14 +690,14 @@ Public Class vwGetSectionByQuoteIDDataReader
 
     Protected Sub Cleanup()
 
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
 
 
     End Sub
 
     ''' <summary>
     ''' This reader's Initialize also takes the thread-slot transaction only when Transaction is
-    ''' Nothing.
+    ''' Nothing or has ended.
     ''' </summary>
     Private Sub Initialize()
 
@@ -702,7 +706,7 @@ Public Class vwGetSectionByQuoteIDDataReader
         scmdbuf = ""
         m_WhereString = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
 
