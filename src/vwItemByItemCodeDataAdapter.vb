@@ -151,8 +151,8 @@ Public Class vwItemByItemCodeDataAdapter
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
 		' Returns an array of DataTable objects if successful and throws an error if not.
-		Dim tables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count())
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 
 	End Function
@@ -180,37 +180,36 @@ Public Class vwItemByItemCodeDataAdapter
 	End Function
 
 	''' <summary>
-	''' The value is stored only on the call that creates the cached array. Later calls leave
-	''' the first item code in place, and the parameterless Fill and FillPage read that value.
+	''' Creates the cached array if needed and stores the item code in it on every call. The
+	''' parameterless Fill and FillPage read that value.
 	''' </summary>
 	Private Sub SetFillParameters(ByVal strItemCode As String)
 		Dim Parameters As Common.DbParameter()
-		If fillDataParameters Is Nothing Then
-			Parameters = Me.GetFillParameters()
-			Parameters(0).Value = strItemCode
-		End If
+		Parameters = Me.GetFillParameters()
+		Parameters(0).Value = strItemCode
 
 	End Sub
 	''' <summary>
-	''' Always returns 0, not the row count. A maxRows of -1 means no row limit.
+	''' Returns the number of rows added. A maxRows of -1 means no row limit.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As vwItemByItemCodeDataSet, ByVal strItemCode As String) As Integer Implements IvwItemByItemCodeDataAdapter.Fill
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.vwItemByItemCodeSet = dataSet
 		SetFillParameters(strItemCode)
 		AV8strItem = strItemCode
 		' Recomputed here so changes made to Order after construction take effect.
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
+		Dim rowsBefore As Integer = dataSet.qItem.Rows.Count
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 			Me.executePrivate(0, -1)
 
 		Finally
 			Cleanup()
 		End Try
-		Return 0
+		Return dataSet.qItem.Rows.Count - rowsBefore
 	End Function
 
 	''' <summary>
@@ -219,13 +218,13 @@ Public Class vwItemByItemCodeDataAdapter
 	''' </summary>
 	Public Overridable Function FillPage(ByVal dataSet As vwItemByItemCodeDataSet, ByVal strItemCode As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwItemByItemCodeDataAdapter.FillPage
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Me.vwItemByItemCodeSet = dataSet
 		SetFillParameters(strItemCode)
 		AV8strItem = strItemCode
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 			Me.executePrivate(startRow, maxRows)
 
@@ -236,7 +235,7 @@ Public Class vwItemByItemCodeDataAdapter
 	End Function
 
 	''' <summary>
-	''' The count uses only the item code condition. Filter is not applied.
+	''' The count uses the item code condition and Filter, as Fill does.
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal strItemCode As String) As Integer Implements IvwItemByItemCodeDataAdapter.GetRecordCount
 		Try
@@ -250,8 +249,8 @@ Public Class vwItemByItemCodeDataAdapter
 
 	Private Function GetInternalRecordCount(ByVal strItemCode As String) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		Dim sWherePrivateAndSecurity As String = " WHERE [ItemCode] = @strItemCode"
-		scmdbuf = "SELECT COUNT(*) FROM [qItem]" & sWherePrivateAndSecurity & "  "
+		Dim sWherePrivateAndSecurity As String = " WHERE " & filterString & "  [ItemCode] = @strItemCode"
+		scmdbuf = "SELECT COUNT(*) FROM [qItem] TM1" & sWherePrivateAndSecurity & "  "
 		cmqItemSelect1 = connDefault.GetCommand(scmdbuf, False)
 		' Guarded so the command holds exactly one parameter, which SetParameter(0) addresses.
 		If cmqItemSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -281,9 +280,10 @@ Public Class vwItemByItemCodeDataAdapter
 			' Create My own Typed dataset and call the strongly typed fill method of this data adapter
 			' then merge the resultset into the base dataset
 			vwItemByItemCodeSet = New vwItemByItemCodeDataSet()
-			Me.Fill(vwItemByItemCodeSet)
+			Dim rowsAdded As Integer = Me.Fill(vwItemByItemCodeSet)
 			' Code Added to avoid duplicate Rows exception when partial datatables are used in the fill method
 			dataSet.Merge(vwItemByItemCodeSet)
+			Return rowsAdded
 		End If
 		Return 0
 
@@ -313,7 +313,7 @@ Public Class vwItemByItemCodeDataAdapter
 	Public Overridable Function Fill(ByVal dataSet As vwItemByItemCodeDataSet) As Integer Implements IvwItemByItemCodeDataAdapter.Fill
 
 		If Not fillDataParameters Is Nothing Then
-			Fill(dataSet, fillDataParameters(0).Value.ToString())
+			Return Fill(dataSet, fillDataParameters(0).Value.ToString())
 		Else
 			Throw New ArgumentException()
 		End If
@@ -367,15 +367,17 @@ Public Class vwItemByItemCodeDataAdapter
 
 				' Paging by exclusion. The innermost TOP startRow picks the skipped ItemIDs,
 				' the middle TOP maxRows takes the next ones, and the outer query re-sorts
-				' them. This relies on ItemID being unique. With an empty Order, TOP picks
-				' rows in no defined order, so pages can overlap or miss rows.
+				' them. This relies on ItemID being unique. With an empty Order the page is
+				' sorted by ItemID, so TOP picks the same rows at every level.
+				Dim pageOrder As String = orderString
+				If pageOrder = "" Then pageOrder = " ORDER BY TM1.[ItemID]"
 				scmdbuf = "SELECT TM1.[ItemID], TM1.[ItemCode] FROM [qItem]" _
 					 & " TM1 WHERE TM1.[ItemID] IN ( SELECT TOP " & maxRows.ToString _
 					 & " TM1.[ItemID] " _
 					 & " FROM [qItem] TM1" & m_WhereString & "" & sWhereSep & "TM1.[ItemID]" _
 					 & " NOT IN ( SELECT TOP " & startRow.ToString _
 					 & " TM1.[ItemID] " _
-					 & " FROM [qItem] TM1" & m_WhereString & "" & orderString & ")" & orderString & ")" & orderString & ""
+					 & " FROM [qItem] TM1" & m_WhereString & "" & pageOrder & ")" & pageOrder & ")" & pageOrder & ""
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[ItemID], TM1.[ItemCode] FROM [qItem] TM1" & m_WhereString & "" & orderString & " "
@@ -451,8 +453,8 @@ Public Class vwItemByItemCodeDataAdapter
 	End Function
 
 	''' <summary>
-	''' Resets per-call state. When no transaction was set, it takes the one stored in the
-	''' thread's named data slot, so fills join an ambient transaction.
+	''' Resets per-call state. When no transaction was set, or the one held has ended, it takes
+	''' the one stored in the thread's named data slot, so fills join an ambient transaction.
 	''' </summary>
 	Private Sub Initialize()
 		resourceManager = Deklarit.Utils.ResourceManager.Instance
@@ -467,7 +469,7 @@ Public Class vwItemByItemCodeDataAdapter
 		m_ItemID = 0
 		m__ItemCodeIsNull = False
 		m_ItemCode = ""
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
 
