@@ -196,14 +196,15 @@ Public Class vwItemByItemCodeDataReader
 
 
 	''' <summary>
-	''' When no transaction was set, it takes the one stored in the thread's named data slot.
+	''' When no transaction was set, or the one held has ended, it takes the one stored in the
+	''' thread's named data slot.
 	''' </summary>
 	Private Sub Initialize()
 		m_Disposed = False
 		m_Closed = False
 		scmdbuf = ""
 		m_WhereString = ""
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
 
