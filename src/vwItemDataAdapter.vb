@@ -207,7 +207,6 @@ Public Class vwItemDataAdapter
 
     Public Overloads Overridable Function Fill(ByVal dataSet As vwItemDataSet, ByVal strItemCode As String, ByVal strItemDescription As String, ByVal strSupplier As String) As Integer Implements IvwItemDataAdapter.Fill
         Initialize()
-		Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
         vwItemSet = dataSet
 		Me.SetFillParameters(strItemCode, strItemDescription, strSupplier)
@@ -221,6 +220,7 @@ Public Class vwItemDataAdapter
 
         Dim rowsBefore As Integer = dataSet.qItem.Rows.Count
         Try
+			Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
             Me.executePrivate(0, -1)
         Finally
             Cleanup()
@@ -231,7 +231,6 @@ Public Class vwItemDataAdapter
 
     Public Overloads Overridable Function FillPage(ByVal dataSet As vwItemDataSet, ByVal strItemCode As String, ByVal strItemDescription As String, ByVal strSupplier As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwItemDataAdapter.FillPage
 		Initialize()
-		Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
 		vwItemSet = dataSet
 		Me.SetFillParameters(strItemCode, strItemDescription, strSupplier)
@@ -242,6 +241,7 @@ Public Class vwItemDataAdapter
 		reverseOrderString = GetOrderString(Order, False)
 
 		Try
+			Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 			Me.executePrivate(startRow, maxRows)
 		Finally
 			Cleanup()
@@ -250,8 +250,8 @@ Public Class vwItemDataAdapter
 	End Function
 
 	''' <summary>
-	''' Returns the number of rows a full Fill would produce for these filters, ignoring Filter; a
-	''' null COUNT result gives 0.
+	''' Returns the number of rows a full Fill would produce for these filters and Filter; a null
+	''' COUNT result gives 0.
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal strItemCode As String, ByVal strItemDescription As String, ByVal strSupplier As String) As Integer Implements IvwItemDataAdapter.GetRecordCount
 		Try
@@ -265,14 +265,13 @@ Public Class vwItemDataAdapter
 	Private Function GetInternalRecordCount(ByVal strItemCode As String, ByVal strItemDescription As String, ByVal strSupplier As String) As Integer
 		Me.connDefault = Me.dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
-		' This WHERE clause does not include the Filter property, so the count covers only the
-		' three text filters and the active flag.
-		Dim sWhere As String = " WHERE (T1.[ItemCode] like '%' + @strItemCode + '%') AND (T1.[ItemDescription] like '%' + @strItemDescription + '%') AND (T2.[CompanyName] like '%' + @strSupplier + '%') AND (T1.[ItemIsActive] = 1)"
+		' Filter is placed ahead of the fixed conditions, the same way as in executePrivate.
+		Dim sWhere As String = " WHERE " & Me.filterString & "  (TM1.[ItemCode] like '%' + @strItemCode + '%') AND (TM1.[ItemDescription] like '%' + @strItemDescription + '%') AND (T2.[CompanyName] like '%' + @strSupplier + '%') AND (TM1.[ItemIsActive] = 1)"
 
 		' These are the same joins as the row query. The INNER JOINs drop items that have no
 		' matching company, warranty or lead time. The LEFT JOIN keeps items with no type, and
 		' their ItemTypeName is null.
-		Me.scmdbuf = "SELECT COUNT(*) FROM (((([qItem] T1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = T1.[CompanyID]) INNER JOIN [qWarranty] T3 ON T3.[WarrantyID] = T1.[WarrantyID]) INNER JOIN [qLeadTime] T4 ON T4.[LeadTimeID] = T1.[LeadTimeID]) LEFT JOIN [qItemType] T5 ON T5.[ItemTypeID] = T1.[ItemTypeID])" + sWhere + "  "
+		Me.scmdbuf = "SELECT COUNT(*) FROM (((([qItem] TM1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = TM1.[CompanyID]) INNER JOIN [qWarranty] T3 ON T3.[WarrantyID] = TM1.[WarrantyID]) INNER JOIN [qLeadTime] T4 ON T4.[LeadTimeID] = TM1.[LeadTimeID]) LEFT JOIN [qItemType] T5 ON T5.[ItemTypeID] = TM1.[ItemTypeID])" + sWhere + "  "
 
 		Me.cmqItemSelect1 = Me.connDefault.GetCommand(Me.scmdbuf, False)
 
@@ -462,8 +461,8 @@ Public Class vwItemDataAdapter
     End Sub
 
     ''' <summary>
-    ''' Setting Filter also rebuilds filterString, which executePrivate uses and
-    ''' GetInternalRecordCount does not.
+    ''' Setting Filter also rebuilds filterString, which executePrivate and GetInternalRecordCount
+    ''' use.
     ''' </summary>
     Public Property Filter As String Implements IvwItemDataAdapter.Filter
         Get
@@ -588,10 +587,10 @@ Public Class vwItemDataAdapter
 		Me.m__ItemTypeIDIsNull = False
 		Me.m_ItemTypeID = 0
 
-		' If no transaction was assigned, any IDbTransaction stored in the calling thread's named
-		' data slot is joined. GetRecordCount does not call Initialize, so it uses only a
-		' transaction set through the property.
-		If Me.Transaction Is Nothing Then
+		' If no transaction was assigned, or the one held has ended, any IDbTransaction stored in
+		' the calling thread's named data slot is joined. GetRecordCount does not call Initialize,
+		' so it uses only a transaction set through the property.
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
