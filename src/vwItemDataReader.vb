@@ -36,6 +36,10 @@ Public Class vwItemDataReader : Implements IDisposable
 	End Sub
 
 	Private Sub init_reader()
+		' Releases what an earlier Open on this instance still holds.
+		If Not m_Disposed Then Dispose()
+		qItemSelect3 = Nothing
+		connDefault = Nothing
 		Initialize()
 		' Order strings are rebuilt on each Open, so changes to Order made after construction
 		' take effect.
@@ -210,9 +214,9 @@ End Sub
 		lV8strItem = ""
 		lV9strItem = ""
 		lV10strSup = ""
-	' An explicitly set transaction wins. Otherwise the one stored in the thread's named slot,
-	' if any, is used.
-	If Transaction Is Nothing Then
+	' An explicitly set transaction wins while it is live. Otherwise the one stored in the
+	' thread's named slot, if any, is used.
+	If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 		 Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)),IDbTransaction)
 	End If
 	End Sub
