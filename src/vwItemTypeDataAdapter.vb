@@ -44,8 +44,8 @@ Public Class vwItemTypeDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tablesAdded(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tablesAdded, dataSet.Tables.Count)
+        Dim tablesAdded(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tablesAdded, 0)
         Return tablesAdded
     End Function
 
@@ -83,9 +83,9 @@ Public Class vwItemTypeDataAdapter
             Return Fill(vwItemTypeSet)
         Else
             vwItemTypeSet = New vwItemTypeDataSet
-            Fill(vwItemTypeSet)
+            Dim rowsAdded As Integer = Fill(vwItemTypeSet)
             dataSet.Merge(vwItemTypeSet)
-            Return 0
+            Return rowsAdded
         End If
     End Function
 
@@ -106,12 +106,9 @@ Public Class vwItemTypeDataAdapter
     ' Fill a DataSet with data
     '
     Public Overridable Function Fill(ByVal dataSet As vwItemTypeDataSet) As Integer Implements IvwItemTypeDataAdapter.Fill
-        ' Loads every row that matches Filter, sorted by Order, into qItemType. It always returns
-        ' 0, not the number of rows loaded.
+        ' Loads every row that matches Filter, sorted by Order, into qItemType, and returns the
+        ' number of rows loaded.
         Initialize()
-        ' This must come after Initialize, which may pick up the thread's transaction that this
-        ' connection joins.
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwItemTypeSet = dataSet
         rowqItemType = vwItemTypeSet.qItemType.NewqItemTypeRow
@@ -121,14 +118,18 @@ Public Class vwItemTypeDataAdapter
         ' BY  TM1.[ItemTypeName]" with True and " ORDER BY  TM1.[ItemTypeName] DESC" with False.
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.qItemType.Rows.Count
         Try
+            ' This must come after Initialize, which may pick up the thread's transaction that
+            ' this connection joins.
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' fetch data
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
 
-        Return 0
+        Return dataSet.qItemType.Rows.Count - rowsBefore
     End Function
 
     '
@@ -138,7 +139,6 @@ Public Class vwItemTypeDataAdapter
         ' startRow is the number of sorted rows to skip, and maxRows caps the page. A negative
         ' maxRows loads all rows and ignores startRow.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwItemTypeSet = dataSet
         rowqItemType = vwItemTypeSet.qItemType.NewqItemTypeRow
@@ -147,6 +147,7 @@ Public Class vwItemTypeDataAdapter
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' fetch data
             executePrivate(startRow, maxRows)
         Finally
@@ -170,10 +171,10 @@ Public Class vwItemTypeDataAdapter
 
     Private Function GetInternalRecordCount() As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        Dim strFilterCount As String = ""
+        Dim strFilterCount As String = "" & filterString
 
         ' prepare command string
-        scmdbuf = "SELECT COUNT(*) FROM [qItemType]" + strFilterCount + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [qItemType] TM1" + strFilterCount + "  "
 
 
         ' execute command (parameters)
@@ -225,7 +226,10 @@ Public Class vwItemTypeDataAdapter
                 ' and with " AND " otherwise. The nested query drops the first startRow
                 ' ItemTypeIDs in sort order and takes the next maxRows. Because rows are matched
                 ' by ItemTypeID, pages are disjoint only when those values are unique. Without an
-                ' Order, SQL Server gives TOP no defined sequence, so pages may overlap.
+                ' Order, the page is sorted by ItemTypeID, so TOP picks the same rows at every
+                ' level.
+                Dim pageOrder As String = orderString
+                If pageOrder = "" Then pageOrder = " ORDER BY TM1.[ItemTypeID]"
                 iCount = GetInternalRecordCount()
                 ' Determine number of rows in this page
                 m_TopRowCount = CType(IIf(iCount >= (startRow + maxRows), maxRows, (IIf(iCount >= startRow, iCount - startRow, 0))), Integer)
@@ -245,7 +249,7 @@ Public Class vwItemTypeDataAdapter
                         , " FROM [qItemType] TM1", " WHERE TM1.[ItemTypeID] IN ( SELECT TOP ", maxRows.ToString(), " TM1.[ItemTypeID] " _
                         , " FROM [qItemType] TM1", m_WhereString, "", sWhereSep, "TM1.[ItemTypeID] NOT IN ( SELECT TOP ", startRow.ToString() _
                         , " TM1.[ItemTypeID] " _
-                        , " FROM [qItemType] TM1", m_WhereString, "", orderString, ")", orderString, ")", orderString _
+                        , " FROM [qItemType] TM1", m_WhereString, "", pageOrder, ")", pageOrder, ")", pageOrder _
                         , "")
 
             End If
@@ -494,11 +498,11 @@ Public Class vwItemTypeDataAdapter
         m__ItemTypeNameIsNull = False
         m_ItemTypeName = ""
 
-        If Not Me.Transaction Is Nothing Then
+        If Not Me.Transaction Is Nothing AndAlso Not Me.Transaction.Connection Is Nothing Then
             ' A transaction has been passed to the object...
         Else
-            ' When no transaction was set, this joins the one stored in the thread's named slot,
-            ' if any. Once found, it stays on this instance for later calls.
+            ' When no live transaction was set, this joins the one stored in the thread's named
+            ' slot, if any.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
