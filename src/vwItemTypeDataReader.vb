@@ -248,8 +248,8 @@ Public Class vwItemTypeDataReader
         m_WhereString = ""
 
         ' A transaction set explicitly takes precedence over the one stored in the thread's data
-        ' slot.
-        If Not Me.Transaction Is Nothing Then
+        ' slot while it has not ended.
+        If Not Me.Transaction Is Nothing AndAlso Not Me.Transaction.Connection Is Nothing Then
             ' A transaction has been passed to the object...
         Else
             ' This joins the transaction stored in the thread's named slot, if any.
