@@ -150,8 +150,8 @@ Public Class vwLeadTimeDataAdapter
     'Updates the schema of a DataSet according to SchemaType. 
     Public Overridable Overloads Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal _
     schemaType As System.Data.SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim newTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(newTables, dataSet.Tables.Count)
+        Dim newTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(newTables, 0)
         Return (newTables)
     End Function
 
@@ -183,9 +183,9 @@ Public Class vwLeadTimeDataAdapter
         End If
 
         vwLeadTimeSet = New vwLeadTimeDataSet()
-        Fill(vwLeadTimeSet)
+        Dim rowsAdded As Integer = Fill(vwLeadTimeSet)
         dataSet.Merge(vwLeadTimeSet)
-        Return (0)
+        Return (rowsAdded)
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, _
@@ -207,8 +207,6 @@ Public Class vwLeadTimeDataAdapter
 
         Initialize()
 
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
         vwLeadTimeSet = dataSet
         rowqLeadTime = vwLeadTimeSet.qLeadTime.NewqLeadTimeRow
 
@@ -216,12 +214,14 @@ Public Class vwLeadTimeDataAdapter
         orderString = vwLeadTimeDataAdapter.GetOrderString(Order, True)
         reverseOrderString = vwLeadTimeDataAdapter.GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.qLeadTime.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        Return (0)
+        Return (dataSet.qLeadTime.Rows.Count - rowsBefore)
 
     End Function
 
@@ -229,8 +229,6 @@ Public Class vwLeadTimeDataAdapter
     ByVal maxRows As Integer) As Integer Implements IvwLeadTimeDataAdapter.FillPage
         Initialize()
 
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
         vwLeadTimeSet = dataSet
         rowqLeadTime = vwLeadTimeSet.qLeadTime.NewqLeadTimeRow
 
@@ -238,6 +236,7 @@ Public Class vwLeadTimeDataAdapter
         orderString = vwLeadTimeDataAdapter.GetOrderString(Order, True)
         reverseOrderString = vwLeadTimeDataAdapter.GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -259,8 +258,8 @@ Public Class vwLeadTimeDataAdapter
 
     Private Function GetInternalRecordCount() As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        Dim strWhere As String = " WHERE [LeadTimeIsActive] = 1"
-        scmdbuf = "SELECT COUNT(*) FROM [qLeadTime]" + strWhere + "  "
+        Dim strWhere As String = " WHERE " + filterString + "  [LeadTimeIsActive] = 1"
+        scmdbuf = "SELECT COUNT(*) FROM [qLeadTime] TM1" + strWhere + "  "
 
         cmqLeadTimeSelect1 = connDefault.GetCommand(scmdbuf, False) 'Optimized for more efficient data return.
         cmqLeadTimeSelect1.ErrorMask = cmqLeadTimeSelect1.ErrorMask Or _
@@ -318,6 +317,10 @@ Public Class vwLeadTimeDataAdapter
                 End If
 
                 'If the first row is not the prime row, user wants data in the middle of the set -> SELECT WHERE NOT IN SELECT TOP StartRows syntax.
+                ' With Order empty the page is sorted by LeadTimeID, so TOP picks the same rows at
+                ' every level.
+                Dim pageOrder As String = orderString
+                If pageOrder = "" Then pageOrder = " ORDER BY TM1.[LeadTimeID]"
                 scmdbuf = "SELECT " + _
                 "TM1.[LeadTimeID], TM1.[LeadTimeDescription], TM1.[LeadTimeIsActive]" + _
                 " FROM [qLeadTime] TM1" + _
@@ -329,11 +332,11 @@ Public Class vwLeadTimeDataAdapter
                  sWhereSep + "TM1.[LeadTimeID] NOT IN ( SELECT TOP " + (startRow.ToString()) + "" + _
                 " TM1.[LeadTimeID] " + _
                 " FROM [qLeadTime] TM1" + m_WhereString + _
-                "" + orderString + "" + _
+                "" + pageOrder + "" + _
                 ")" + _
-                "" + orderString + "" + _
+                "" + pageOrder + "" + _
                 ")" + _
-                "" + orderString + ""
+                "" + pageOrder + ""
             End If
         Else
             scmdbuf = "SELECT " + _
@@ -470,7 +473,7 @@ Public Class vwLeadTimeDataAdapter
         m__LeadTimeIsActiveIsNull = False
         m_LeadTimeIsActive = False
 
-        If (Me.Transaction Is Nothing) Then
+        If (Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing) Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot( _
                                             DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
