@@ -43,6 +43,10 @@ Public Class vwLeadTimeDataReader
     End Sub
 
     Private Sub init_reader()
+        ' Releases what an earlier Open on this instance still holds.
+        If Not m_Disposed Then Dispose()
+        qLeadTimeSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -245,7 +249,7 @@ Public Class vwLeadTimeDataReader
         scmdbuf = ""
         m_WhereString = ""
 
-        If (Me.Transaction Is Nothing) Then
+        If (Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing) Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot( _
                                             DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
