@@ -195,21 +195,20 @@ Public Class vwLicensesDataAdapter
     End Function
 
     ''' <summary>
-    ''' Values are written only when this call creates the array. Once GetFillParameters has run,
-    ''' the stored values stay as they were, and Fill(vwLicensesDataSet) reads those stored values.
+    ''' Creates the array if needed and writes the values on every call. Fill(vwLicensesDataSet)
+    ''' reads those stored values.
     ''' </summary>
     Private Sub SetFillParameters(ByVal strKey As String, ByVal strValue As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strKey
-            fillDataParameters(1).Value = strValue
         End If
+        fillDataParameters(0).Value = strKey
+        fillDataParameters(1).Value = strValue
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As vwLicensesDataSet, ByVal strKey As String, ByVal strValue As String) As Int32 Implements IvwLicensesDataAdapter.Fill
         ' Configura el tipo de conexión y de transacción a utilizar para obtener los datos
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwLicensesSet = dataSet
 
@@ -222,22 +221,22 @@ Public Class vwLicensesDataAdapter
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Int32 = dataSet.xLicenses.Rows.Count
         ' Se asegura de que se limpia el objeto
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' Start 0 with maxRows -1 means no paging.
             executePrivate(0, - 1)
         Finally
             ' Limpieza final de todos los objetos
             Cleanup()
         End Try
-        ' Returns 0 whatever the number of rows added.
-        Return 0
+        Return dataSet.xLicenses.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwLicensesDataSet, ByVal strKey As String, ByVal strValue As String, ByVal startRow As Int32, ByVal maxRows As Int32) As Int32 Implements IvwLicensesDataAdapter.FillPage
         ' Configura el tipo de conexión y de transacción a utilizar para obtener los datos
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwLicensesSet = dataSet
 
@@ -251,6 +250,7 @@ Public Class vwLicensesDataAdapter
 
         ' Ejecuta el comando, considerando la información sobre paginación.
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startrow, maxRows)
         Finally
             ' Limpieza final de todos los objetos
@@ -275,10 +275,9 @@ Public Class vwLicensesDataAdapter
 
     Private Function GetInternalRecordCount(ByVal strKey As String, ByVal strValue As String) As Int32
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        ' This count applies only the key and value match, not Filter, so when a Filter is set it
-        ' can differ from what executePrivate selects.
-        Dim strFromWhere As String = " WHERE ([LicenseKey] like '%' + @strKey + '%') AND ([LicenseValue] like '%' + @strValue + '%')"
-        scmdbuf =  "SELECT COUNT(*) FROM [xLicenses]" + strFromWhere  + "  "
+        ' This count applies the key and value match and Filter, the same way as executePrivate.
+        Dim strFromWhere As String = " WHERE " + filterString + "  ([LicenseKey] like '%' + @strKey + '%') AND ([LicenseValue] like '%' + @strValue + '%')"
+        scmdbuf =  "SELECT COUNT(*) FROM [xLicenses] TM1" + strFromWhere  + "  "
         cmxLicensesSelect1 = connDefault.GetCommand(scmdbuf, False)
         If cmxLicensesSelect1.IDbCommand.Parameters.Count = 0 Then
             cmxLicensesSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strKey", DbType.AnsiString, 50))
@@ -315,8 +314,9 @@ Public Class vwLicensesDataAdapter
             Return Fill(vwLicensesSet)
         Else
             vwLicensesSet = New vwLicensesDataSet()
-            Fill(vwLicensesSet)
+            Dim rowsAdded As Int32 = Fill(vwLicensesSet)
             dataSet.Merge(vwLicensesSet)
+            Return rowsAdded
         End If
         Return 0
     End Function
@@ -342,7 +342,7 @@ Public Class vwLicensesDataAdapter
     End Function
     Public Overridable Function Fill(ByVal dataSet As vwLicensesDataSet) As Int32 Implements IvwLicensesDataAdapter.Fill
         If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, _
+            Return Fill(dataSet, _
             fillDataParameters(0).Value.ToString() _
             , fillDataParameters(1).Value.ToString() _
              )
@@ -368,8 +368,8 @@ Public Class vwLicensesDataAdapter
     ''' There are three query shapes. A maxRows below zero reads every match, startRow 0 uses TOP
     ''' maxRows, and anything else builds a nested page query. Example with startRow 20 and maxRows
     ''' 10: take the first 10 keys, in Order, among those not in the first 20, then read the rows
-    ''' with those keys. Pages are cut by LicenseKey values. With an empty Order the TOP subqueries
-    ''' have no ORDER BY, so page membership is left to the server.
+    ''' with those keys. Pages are cut by LicenseKey values. With an empty Order the page query
+    ''' sorts by LicenseKey.
     ''' </summary>
     Public Sub executePrivate(ByVal startRow As Int32, ByVal maxRows As Int32)
          m_WhereString =  " WHERE " + filterString  +   "  (TM1.[LicenseKey] like '%' + @strKey + '%') AND (TM1.[LicenseValue] like '%' + @strValue + '%')"
@@ -397,7 +397,9 @@ Public Class vwLicensesDataAdapter
                 If (m_TopRowCount = 0) Then
                     Return
                 End If
-                scmdbuf =  "SELECT TM1.[LicenseKey], TM1.[LicenseValue] FROM [xLicenses] TM1 WHERE TM1.[LicenseKey] IN ( SELECT TOP " + maxRows.ToString() + " TM1.[LicenseKey]  FROM [xLicenses] TM1"  + m_WhereString + "" + sWhereSep + "TM1.[LicenseKey] NOT IN ( SELECT TOP " + startRow.ToString() + " TM1.[LicenseKey]  FROM [xLicenses] TM1" + m_WhereString + "" + orderString + ")" + orderString + ")" + orderString + ""
+                Dim pageOrder As String = orderString
+                If pageOrder = "" Then pageOrder = " ORDER BY TM1.[LicenseKey]"
+                scmdbuf =  "SELECT TM1.[LicenseKey], TM1.[LicenseValue] FROM [xLicenses] TM1 WHERE TM1.[LicenseKey] IN ( SELECT TOP " + maxRows.ToString() + " TM1.[LicenseKey]  FROM [xLicenses] TM1"  + m_WhereString + "" + sWhereSep + "TM1.[LicenseKey] NOT IN ( SELECT TOP " + startRow.ToString() + " TM1.[LicenseKey]  FROM [xLicenses] TM1" + m_WhereString + "" + pageOrder + ")" + pageOrder + ")" + pageOrder + ""
             End If
         Else
             scmdbuf =  "SELECT TM1.[LicenseKey], TM1.[LicenseValue] FROM [xLicenses] TM1" + m_WhereString + "" + orderString  + " "
@@ -486,9 +488,9 @@ Public Class vwLicensesDataAdapter
         m_LicenseKey = ""
         m__LicenseValueIsNull = false
         m_LicenseValue = ""
-        ' An explicitly set Transaction wins. Otherwise the thread slot's transaction is taken and
-        ' kept for later calls.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction wins while it is live. Otherwise the thread slot's
+        ' transaction is taken.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType( Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
