@@ -70,6 +70,10 @@ Public Class vwLicensesDataReader
     End Sub
 
     Private Sub init_reader()
+        ' Releases what an earlier Open on this instance still holds.
+        If Not m_Disposed Then Dispose()
+        xLicensesSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -126,10 +130,10 @@ Public Class vwLicensesDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                xLicensesSelect3.Close()
+                If xLicensesSelect3 IsNot Nothing Then xLicensesSelect3.Close()
             Finally
                 Try
-                connDefault.Close()
+                If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -193,7 +197,7 @@ Public Class vwLicensesDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -203,9 +207,9 @@ Public Class vwLicensesDataReader
         m_WhereString = ""
         lV8strKey = ""
         lV9strValu = ""
-        If Transaction Is Nothing Then
-            ' An explicitly set Transaction wins. Otherwise the one in the thread's transaction
-            ' slot is taken and kept for later opens.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' An explicitly set Transaction wins while it is live. Otherwise the one in the
+            ' thread's transaction slot is taken.
             Transaction = CType( Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
