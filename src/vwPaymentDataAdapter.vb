@@ -176,12 +176,11 @@ Public Sub New()
     End Sub
 
     ''' <summary>
-    ''' Reads every matching row, because maxRows -1 never equals the row counter. Always returns 0,
-    ''' not the row count.
+    ''' Reads every matching row, because maxRows -1 never equals the row counter. Returns the
+    ''' number of rows added.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As vwPaymentDataSet, ByVal strPaymentDescription As String) As Integer Implements IvwPaymentDataAdapter.Fill
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.vwPaymentSet = dataSet
         SetFillParameters(strPaymentDescription)
             ' executePrivate binds this field, not the fill parameter's Value.
@@ -189,12 +188,14 @@ Public Sub New()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.qPayment.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        Return 0
+        Return dataSet.qPayment.Rows.Count - rowsBefore
     End Function
 
     ''' <summary>
@@ -202,7 +203,6 @@ Public Sub New()
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As vwPaymentDataSet, ByVal strPaymentDescription As String, startRow As Integer, maxRows As Integer) As Integer Implements IvwPaymentDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.vwPaymentSet = dataSet
         SetFillParameters(strPaymentDescription)
             AV8strPaym = strPaymentDescription
@@ -210,6 +210,7 @@ Public Sub New()
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -218,8 +219,7 @@ Public Sub New()
     End Function
 
     ''' <summary>
-    ''' The count uses the description and active conditions but not Filter, so it can differ from a
-    ''' filtered fill.
+    ''' The count uses the description and active conditions and Filter, the same way as a fill.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strPaymentDescription As String) As Integer Implements IvwPaymentDataAdapter.GetRecordCount
         Try
@@ -233,8 +233,8 @@ Private Function GetInternalRecordCount(ByVal strPaymentDescription As String) A
 
 
 connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-            Dim sWhereString As String = " WHERE ([PaymentDescription] like '%' + @strPaymentDescription + '%') AND ([PaymentIsActive] = 1)"
-scmdbuf = "SELECT COUNT(*) FROM [qPayment]" + sWhereString + "  "
+            Dim sWhereString As String = " WHERE " & filterString & "  ([PaymentDescription] like '%' + @strPaymentDescription + '%') AND ([PaymentIsActive] = 1)"
+scmdbuf = "SELECT COUNT(*) FROM [qPayment] TM1" + sWhereString + "  "
 
 cmqPaymentSelect1 = connDefault.GetCommand(scmdbuf ,False)
 
@@ -274,9 +274,9 @@ End Function
             Return Me.Fill(Me.vwPaymentSet)
         Else
             Me.vwPaymentSet = New vwPaymentDataSet()
-            Me.Fill(Me.vwPaymentSet)
+            Dim rowsAdded As Integer = Me.Fill(Me.vwPaymentSet)
             dataSet.Merge(Me.vwPaymentSet)
-            Return 0
+            Return rowsAdded
         End If
     End Function
 
@@ -300,7 +300,7 @@ End Function
 	Public Overridable Function Fill(ByVal dataSet As vwPaymentDataSet) As Integer Implements IvwPaymentDataAdapter.Fill
 
 		If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
-			Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString())  
+			Return Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString())  
 		Else
 			Throw New ArgumentException    
 		End If
@@ -476,9 +476,9 @@ lV8strPaym=""
     m__PaymentIsActiveIsNull =False
     m_PaymentIsActive =False
 
-        ' An explicitly set Transaction wins. Otherwise the transaction is taken from the thread's
-        ' named data slot.
-        If me.Transaction Is Nothing Then
+        ' An explicitly set Transaction wins while it is live. Otherwise the transaction is taken
+        ' from the thread's named data slot.
+        If me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
            Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If      
     End Sub
