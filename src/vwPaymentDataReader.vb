@@ -219,9 +219,9 @@ scmdbuf =""
 m_WhereString=""
 lV8strPaym=""
 
-        ' An explicitly set Transaction wins. Otherwise the transaction is taken from the thread's
-        ' named data slot.
-        If me.Transaction Is Nothing Then
+        ' An explicitly set Transaction wins while it is live. Otherwise the transaction is taken
+        ' from the thread's named data slot.
+        If me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
            Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If      
     End Sub
