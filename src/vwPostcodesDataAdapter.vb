@@ -204,9 +204,9 @@ Public Class vwPostcodesDataAdapter
      As DataTable() Implements IDataAdapter.FillSchema
         ' We do not collect schema information. Just add the tables that were
         ' created based upon the command at filling time.
-        Dim dataTables(dataSet.Tables.Count) As DataTable
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
 
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -244,9 +244,8 @@ Public Class vwPostcodesDataAdapter
     Private Sub SetFillParameters(ByVal strPostcodeNumber As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strPostcodeNumber
-
         End If
+        fillDataParameters(0).Value = strPostcodeNumber
     End Sub
 
     ''' <summary>
@@ -259,8 +258,6 @@ Public Class vwPostcodesDataAdapter
       Initialize()
 
 
-      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
       vwPostcodesSet = dataSet
 
       SetFillParameters(strPostcodeNumber)
@@ -271,13 +268,14 @@ Public Class vwPostcodesDataAdapter
       orderString = GetOrderString(Order, True)
       reverseOrderString = GetOrderString(Order, False)
 
+      Dim rowsBefore As Integer = dataSet.xPostcodes.Rows.Count
 	  Try
+		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		executePrivate(0, -1)
 	  Finally
 	    Cleanup() 
       End Try
-      ' Returns 0 whatever number of rows was loaded.
-      Return 0
+      Return dataSet.xPostcodes.Rows.Count - rowsBefore
     End Function
 
     ''' <summary>
@@ -290,8 +288,6 @@ Public Class vwPostcodesDataAdapter
 	  Initialize()
 
 
-      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
       vwPostcodesSet = dataSet
 
       SetFillParameters(strPostcodeNumber)
@@ -302,6 +298,7 @@ Public Class vwPostcodesDataAdapter
       reverseOrderString = GetOrderString(Order, False)
 
 	  Try
+		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		executePrivate(startRow, maxRows)
 	  Finally
 	    Cleanup() 
@@ -311,7 +308,7 @@ Public Class vwPostcodesDataAdapter
 
     ''' <summary>
     ''' Counts with the same postcode pattern as Fill, so it gives the total to page through with
-    ''' FillPage. Filter is not applied to the count.
+    ''' FillPage. Filter is applied to the count as it is to Fill.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strPostcodeNumber As String) As Integer _
      Implements IvwPostcodesDataAdapter.GetRecordCount
@@ -328,9 +325,9 @@ Public Class vwPostcodesDataAdapter
 
       connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		
-		sWhereStr = " WHERE [PostcodeNumber] like '" & "%" & "' + @strPostcodeNumber + '" & "%" & "'"
+		sWhereStr = " WHERE " & filterString & "  [PostcodeNumber] like '" & "%" & "' + @strPostcodeNumber + '" & "%" & "'"
 		'Select table [xPostcodes]
-		scmdbuf = "SELECT COUNT(*) FROM [xPostcodes]" & sWhereStr & "  "
+		scmdbuf = "SELECT COUNT(*) FROM [xPostcodes] TM1" & sWhereStr & "  "
 		cmxPostcodesSelect1 = connDefault.GetCommand(scmdbuf, False)
 		If (cmxPostcodesSelect1.IDbCommand.Parameters.Count = 0) Then
 			cmxPostcodesSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strPostcodeNumber", DbType.AnsiString, 50))
@@ -364,9 +361,9 @@ Public Class vwPostcodesDataAdapter
         Return Fill(vwPostcodesSet)
       End If
       vwPostcodesSet = New vwPostcodesDataSet
-      Fill(vwPostcodesSet)
+      Dim rowsAdded As Integer = Fill(vwPostcodesSet)
       dataSet.Merge(vwPostcodesSet)
-      Return 0
+      Return rowsAdded
     End Function
 
     ''' <summary>
@@ -394,7 +391,7 @@ Public Class vwPostcodesDataAdapter
      Implements IvwPostcodesDataAdapter.Fill
       ' Get filter parameters from the DataAdapter.
       If (Not (fillDataParameters) Is Nothing) Then
-        Fill(dataSet, fillDataParameters(0).Value.ToString)
+        Return Fill(dataSet, fillDataParameters(0).Value.ToString)
       Else
         Throw New ArgumentException
       End If
@@ -590,8 +587,9 @@ Public Class vwPostcodesDataAdapter
 		m_PostcodeID = 0
 	  m__PostcodeNumberIsNull = False
       m_PostcodeNumber = ""
-		' Falls back to the transaction in the thread's named data slot when none was set.
-		If Transaction Is Nothing Then
+		' Falls back to the transaction in the thread's named data slot when none was set or the
+		' one held has ended.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
    End Sub
