@@ -66,6 +66,10 @@ Public Class vwPostcodesDataReader
 	End Sub
 
 	Private Sub init_reader()
+		' Releases what an earlier Open on this instance still holds.
+		If Not m_Disposed Then Dispose()
+		xPostcodesSelect3 = Nothing
+		connDefault = Nothing
 		Initialize()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -274,9 +278,9 @@ Public Class vwPostcodesDataReader
 		lV8strPost = ""
 
 
-		' Falls back to the transaction in the thread's named data slot. Once set, the property
-		' keeps it for later calls.
-		If Transaction Is Nothing Then
+		' Falls back to the transaction in the thread's named data slot when none is set or the
+		' one held has ended.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
 
