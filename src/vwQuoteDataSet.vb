@@ -119,6 +119,7 @@ Public Class vwQuoteDataSet
         ' Without this call, the qQuote property on the clone would not reliably reflect the
         ' clone's own Tables collection.
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
