@@ -95,6 +95,7 @@ Public Class vwQuoteGetQuoteIDDataSet
         ' Rebinds tableqQuote to the table inside the copy, so the copy's typed property does not
         ' return the original's table.
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
