@@ -113,6 +113,7 @@ Public Class vwQuoteItemDataSet
       ' here we only update the reference to dataset custom type object
       Dim cln As vwQuoteItemDataSet = CType(MyBase.Clone(), vwQuoteItemDataSet)
       cln.InitVars()
+      cln.SchemaSerializationMode = Me.SchemaSerializationMode
       Return cln
    End Function
 
