@@ -243,7 +243,6 @@ Public Class vwQuoteDataAdapter
 	
 	Public Overridable Overloads Function Fill(ByVal dataSet As vwQuoteDataSet, ByVal strQuoteNo As String, ByVal strCustomer As String, ByVal strCustomerFirstName As String, ByVal strCustomerLastName As String, ByVal strStage As String, ByVal dtFrom As DateTime, ByVal dtTo As DateTime) As Integer Implements IvwQuoteDataAdapter.Fill
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
            vwQuoteSet = dataSet
 		SetFillParameters(strQuoteNo, strCustomer, strCustomerFirstName, strCustomerLastName, strStage, dtFrom, dtTo)
            AV8strQuot = strQuoteNo
@@ -256,13 +255,15 @@ Public Class vwQuoteDataAdapter
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
 		
+		Dim rowsBefore As Integer = dataSet.qQuote.Rows.Count
 		Try 
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(0, -1)
 		Finally 
 			Cleanup()
 		End Try
 		
-		Return 0
+		Return dataSet.qQuote.Rows.Count - rowsBefore
 	End Function
 	' Fill
 	
@@ -270,7 +271,6 @@ Public Class vwQuoteDataAdapter
 	
 	Public Overridable Overloads Function FillPage(ByVal dataSet As vwQuoteDataSet, ByVal strQuoteNo As String, ByVal strCustomer As String, ByVal strCustomerFirstName As String, ByVal strCustomerLastName As String, ByVal strStage As String, ByVal dtFrom As DateTime, ByVal dtTo As DateTime, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwQuoteDataAdapter.FillPage
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
            vwQuoteSet = dataSet
 		SetFillParameters(strQuoteNo, strCustomer, strCustomerFirstName, strCustomerLastName, strStage, dtFrom, dtTo)
            AV8strQuot = strQuoteNo
@@ -284,6 +284,7 @@ Public Class vwQuoteDataAdapter
 		reverseOrderString = GetOrderString(Order, False)
 		
 		Try 
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			executePrivate(startRow, maxRows)
 		Finally 
 			Cleanup()
@@ -307,8 +308,8 @@ Public Class vwQuoteDataAdapter
 	' Used by GetRecordCount
 	Private Function GetInternalRecordCount(ByVal strQuoteNo As String, ByVal strCustomer As String, ByVal strCustomerFirstName As String, ByVal strCustomerLastName As String, ByVal strStage As String, ByVal dtFrom As DateTime, ByVal dtTo As DateTime) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-           Dim s As String = " WHERE (T1.[QuoteNo] like '%' + @strQuoteNo + '%') AND (T7.[CompanyName] like '%' + @strCustomer + '%') AND (T6.[ContactFirstName] like '%' + @strCustomerFirstName + '%') AND (T6.[ContactLastName] like '%' + @strCustomerLastName + '%') AND (T2.[StageDescription] like '%' + @strStage + '%') AND (T1.[QuoteIsActive] = 1) AND (T1.[QuoteDateTime] >= @dtFrom and T1.[QuoteDateTime] <= @dtTo)"
-           scmdbuf = "SELECT COUNT(*) FROM (((((([qQuote] T1 INNER JOIN [qStage] T2 ON T2.[StageID] = T1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = T1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = T1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = T1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = T1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T7 ON T7.[CompanyID] = T1.[qQuoteCustomerCompanyCompanyID])" & s & "  "
+           Dim s As String = " WHERE " & filterString & "  (TM1.[QuoteNo] like '%' + @strQuoteNo + '%') AND (T7.[CompanyName] like '%' + @strCustomer + '%') AND (T6.[ContactFirstName] like '%' + @strCustomerFirstName + '%') AND (T6.[ContactLastName] like '%' + @strCustomerLastName + '%') AND (T2.[StageDescription] like '%' + @strStage + '%') AND (TM1.[QuoteIsActive] = 1) AND (TM1.[QuoteDateTime] >= @dtFrom and TM1.[QuoteDateTime] <= @dtTo)"
+           scmdbuf = "SELECT COUNT(*) FROM (((((([qQuote] TM1 INNER JOIN [qStage] T2 ON T2.[StageID] = TM1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = TM1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = TM1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = TM1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = TM1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T7 ON T7.[CompanyID] = TM1.[qQuoteCustomerCompanyCompanyID])" & s & "  "
            cmqQuoteSelect1 = connDefault.GetCommand(scmdbuf, False)
            If (cmqQuoteSelect1.IDbCommand.Parameters.Count = 0) Then
                cmqQuoteSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strQuoteNo", DbType.AnsiString, 50))
@@ -350,9 +351,9 @@ Public Class vwQuoteDataAdapter
 			Return Fill(vwQuoteSet)
 		Else 
 			vwQuoteSet = New vwQuoteDataSet
-			Fill(vwQuoteSet)
+			Dim rowsLoaded As Integer = Fill(vwQuoteSet)
 			dataSet.Merge(vwQuoteSet)
-			Return 0
+			Return rowsLoaded
 		End If
 	End Function
 	' Fill
@@ -375,7 +376,7 @@ Public Class vwQuoteDataAdapter
 	' Fill	
 	Public Overridable Overloads Function Fill(ByVal dataSet As vwQuoteDataSet) As Integer Implements IvwQuoteDataAdapter.Fill
            If Not (fillDataParameters Is Nothing) Then
-               Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString(), fillDataParameters(3).Value.ToString(), fillDataParameters(4).Value.ToString(), DateTime.Parse(fillDataParameters(5).Value.ToString()), DateTime.Parse(fillDataParameters(6).Value.ToString()))
+               Return Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString(), fillDataParameters(3).Value.ToString(), fillDataParameters(4).Value.ToString(), DateTime.Parse(fillDataParameters(5).Value.ToString()), DateTime.Parse(fillDataParameters(6).Value.ToString()))
            Else
                Throw New ArgumentException()
            End If
@@ -409,7 +410,7 @@ Public Class vwQuoteDataAdapter
                    Else
                        sWhereSep = " AND "
                    End If
-                   scmdbuf = " SELECT * FROM ( SELECT  TM1.[QuoteID], TM1.[QuoteNo], TM1.[QuoteDateTime], TM1.[QuoteEstConversionDate], TM1.[QuoteEstSuccessRate], TM1.[QuoteActConversionDate], T7.[CompanyName] AS qQuoteCustomerCompanyCompanyName, T6.[ContactFirstName] AS qCustomerContactContactFirstName, T6.[ContactLastName] AS qCustomerContactContactLastName, TM1.[QuoteDescription], T2.[StageDescription], TM1.[QuoteMessage], TM1.[QuoteColourLetterHead], TM1.[QuotePrintTermsConditions], TM1.[QuoteIsVerbal], TM1.[QuoteGST], TM1.[QuoteFreight], TM1.[QuoteProfIndemnity], TM1.[QuoteCurrencyVariation], T4.[PaymentDescription], T3.[ReferralDescription], TM1.[QuoteLostTo], TM1.[qQuoteCustomerCompanyCompanyID] AS qQuoteCustomerCompanyCompanyID, TM1.[qCustomerContactContactID] AS qCustomerContactContactID, TM1.[qEmployeeContactContactID], TM1.[QuoteIsActive], T5.[TradingNameDescription], TM1.[StageID], TM1.[ReferralID], TM1.[PaymentID], TM1.[TradingNameID], ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM   FROM (((((([qQuote] TM1 INNER JOIN [qStage] T2 ON T2.[StageID] = TM1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = TM1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = TM1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = TM1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = TM1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T7 ON T7.[CompanyID] = TM1.[qQuoteCustomerCompanyCompanyID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                   scmdbuf = " SELECT * FROM ( SELECT  TM1.[QuoteID], TM1.[QuoteNo], TM1.[QuoteDateTime], TM1.[QuoteEstConversionDate], TM1.[QuoteEstSuccessRate], TM1.[QuoteActConversionDate], T7.[CompanyName] AS qQuoteCustomerCompanyCompanyName, T6.[ContactFirstName] AS qCustomerContactContactFirstName, T6.[ContactLastName] AS qCustomerContactContactLastName, TM1.[QuoteDescription], T2.[StageDescription], TM1.[QuoteMessage], TM1.[QuoteColourLetterHead], TM1.[QuotePrintTermsConditions], TM1.[QuoteIsVerbal], TM1.[QuoteGST], TM1.[QuoteFreight], TM1.[QuoteProfIndemnity], TM1.[QuoteCurrencyVariation], T4.[PaymentDescription], T3.[ReferralDescription], TM1.[QuoteLostTo], TM1.[qQuoteCustomerCompanyCompanyID] AS qQuoteCustomerCompanyCompanyID, TM1.[qCustomerContactContactID] AS qCustomerContactContactID, TM1.[qEmployeeContactContactID], TM1.[QuoteIsActive], T5.[TradingNameDescription], TM1.[StageID], TM1.[ReferralID], TM1.[PaymentID], TM1.[TradingNameID], ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM   FROM (((((([qQuote] TM1 INNER JOIN [qStage] T2 ON T2.[StageID] = TM1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = TM1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = TM1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = TM1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = TM1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T7 ON T7.[CompanyID] = TM1.[qQuoteCustomerCompanyCompanyID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
                End If
            Else
                scmdbuf = "SELECT TM1.[QuoteID], TM1.[QuoteNo], TM1.[QuoteDateTime], TM1.[QuoteEstConversionDate], TM1.[QuoteEstSuccessRate], TM1.[QuoteActConversionDate], T7.[CompanyName] AS qQuoteCustomerCompanyCompanyName, T6.[ContactFirstName] AS qCustomerContactContactFirstName, T6.[ContactLastName] AS qCustomerContactContactLastName, TM1.[QuoteDescription], T2.[StageDescription], TM1.[QuoteMessage], TM1.[QuoteColourLetterHead], TM1.[QuotePrintTermsConditions], TM1.[QuoteIsVerbal], TM1.[QuoteGST], TM1.[QuoteFreight], TM1.[QuoteProfIndemnity], TM1.[QuoteCurrencyVariation], T4.[PaymentDescription], T3.[ReferralDescription], TM1.[QuoteLostTo], TM1.[qQuoteCustomerCompanyCompanyID] AS qQuoteCustomerCompanyCompanyID, TM1.[qCustomerContactContactID] AS qCustomerContactContactID, TM1.[qEmployeeContactContactID], TM1.[QuoteIsActive], T5.[TradingNameDescription], TM1.[StageID], TM1.[ReferralID], TM1.[PaymentID], TM1.[TradingNameID] FROM (((((([qQuote] TM1 INNER JOIN [qStage] T2 ON T2.[StageID] = TM1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = TM1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = TM1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = TM1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = TM1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T7 ON T7.[CompanyID] = TM1.[qQuoteCustomerCompanyCompanyID])" & m_WhereString & "" & orderString & " "
@@ -650,7 +651,7 @@ Public Class vwQuoteDataAdapter
            m__QuoteTotalValueIsNull = False 
            m_QuoteTotalValue = 0.0 
            m_QuoteItemTotalPrice = 0.0 
-		If (Transaction Is Nothing) Then
+		If (Transaction Is Nothing OrElse Transaction.Connection Is Nothing) Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
