@@ -59,8 +59,8 @@ Public Class vwQuoteByEmployeeContactIDDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
         Dim cloneDataTable() As DataTable
-        ReDim cloneDataTable(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(cloneDataTable, dataSet.Tables.Count)
+        ReDim cloneDataTable(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(cloneDataTable, 0)
         Return cloneDataTable
     End Function
 
@@ -100,19 +100,20 @@ Public Class vwQuoteByEmployeeContactIDDataAdapter
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As vwQuoteByEmployeeContactIDDataSet, ByVal strContactFirstName As String, ByVal dtStartDate As Date, ByVal dtEndDate As Date, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwQuoteByEmployeeContactIDDataAdapter.FillPage
         SetFillParameters(strContactFirstName, dtStartDate, dtEndDate)
-        Initialize()
+        Dim rowsBefore As Integer = dataSet.qQuote.Rows.Count
         Try
+            Initialize()
             ExecutePrivate(dataSet, startRow, maxRows)
         Finally
             Cleanup()
         End Try
-        Return 0
+        Return dataSet.qQuote.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Overloads Function GetRecordCount(ByVal strContactFirstName As String, ByVal dtStartDate As Date, ByVal dtEndDate As Date) As Integer Implements IvwQuoteByEmployeeContactIDDataAdapter.GetRecordCount
         SetFillParameters(strContactFirstName, dtStartDate, dtEndDate)
-        Initialize()
         Try
+            Initialize()
             Dim cmd As ReadWriteCommand = GetCommand("SELECT COUNT(*)" & FromJoins & " WHERE " & filterString & Criteria)
             Dim reader As IDataReader = cmd.FetchData()
             Try
@@ -136,9 +137,9 @@ Public Class vwQuoteByEmployeeContactIDDataAdapter
             Return FillPage(typedSet, startRow, maxRows)
         End If
         typedSet = New vwQuoteByEmployeeContactIDDataSet()
-        FillPage(typedSet, startRow, maxRows)
+        Dim rowsLoaded As Integer = FillPage(typedSet, startRow, maxRows)
         dataSet.Merge(typedSet)
-        Return 0
+        Return rowsLoaded
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As vwQuoteByEmployeeContactIDDataSet) As Integer Implements IvwQuoteByEmployeeContactIDDataAdapter.Fill
@@ -159,7 +160,7 @@ Public Class vwQuoteByEmployeeContactIDDataAdapter
         If (maxRows >= 0) AndAlso (startRow = 0) Then
             sql = "SELECT TOP " & maxRows.ToString() & " " & SelectColumns & FromJoins & whereString & OrderString
         ElseIf (maxRows >= 0) Then
-            sql = "SELECT * FROM ( SELECT " & SelectColumns & ", ROW_NUMBER() OVER ( " & OrderString & " ) AS DK_PAGENUM" & FromJoins & whereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+            sql = "SELECT * FROM ( SELECT " & SelectColumns & ", ROW_NUMBER() OVER ( " & OrderString & " ) AS DK_PAGENUM" & FromJoins & whereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
         Else
             sql = "SELECT " & SelectColumns & FromJoins & whereString & OrderString
         End If
