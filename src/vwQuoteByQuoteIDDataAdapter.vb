@@ -380,7 +380,7 @@ Public Class vwQuoteByQuoteIDDataAdapter
         m_TradingNameID = 0
 
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 
             Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 
@@ -417,8 +417,8 @@ Public Class vwQuoteByQuoteIDDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
 
-        Dim dataTables As DataTable() = New DataTable(dataSet.Tables.Count) {}
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
 
     End Function
@@ -455,10 +455,9 @@ Public Class vwQuoteByQuoteIDDataAdapter
 
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            'Sets parameters
-            fillDataParameters(0).Value = longQuoteID
-
         End If
+        'Sets parameters
+        fillDataParameters(0).Value = longQuoteID
 
     End Sub
 
@@ -467,8 +466,6 @@ Public Class vwQuoteByQuoteIDDataAdapter
         'Initialize private variables
         Initialize()
 
-        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-
         Me.vwQuoteByQuoteIDSet = dataSet
         SetFillParameters(longQuoteID)
 
@@ -476,13 +473,15 @@ Public Class vwQuoteByQuoteIDDataAdapter
         orderString = GetOrderString(Me.Order, True)
         reverseOrderString = GetOrderString(Me.Order, False)
 
+        Dim rowsBefore As Integer = dataSet.qQuote.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
             Me.executePrivate(0, -1)
         Finally
             Me.Cleanup()
         End Try
 
-        Return (0)
+        Return (dataSet.qQuote.Rows.Count - rowsBefore)
 
     End Function
 
@@ -491,9 +490,6 @@ Public Class vwQuoteByQuoteIDDataAdapter
         'Initialize private variables
         Initialize()
 
-        'Sets parameters
-        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-
         Me.vwQuoteByQuoteIDSet = dataSet
         SetFillParameters(longQuoteID)
 
@@ -502,6 +498,7 @@ Public Class vwQuoteByQuoteIDDataAdapter
         reverseOrderString = GetOrderString(Me.Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
             Me.executePrivate(startRow, maxRows)
         Finally
             Me.Cleanup()
@@ -529,11 +526,11 @@ Public Class vwQuoteByQuoteIDDataAdapter
 
         connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
-        whereString = " WHERE T1.[QuoteID] = @longQuoteID"
+        whereString = " WHERE " & filterString & "  TM1.[QuoteID] = @longQuoteID"
 
         'Generate the SQL string
         scmdbuf = "SELECT COUNT(*) " & _
-        "FROM ((((((([qQuote] T1 INNER JOIN [qStage] T2 ON T2.[StageID] = T1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = T1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = T1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = T1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = T1.[qEmployeeContactContactID]) INNER JOIN [xContacts] T7 ON T7.[ContactID] = T1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T8 ON T8.[CompanyID] = T1.[qQuoteCustomerCompanyCompanyID])" & whereString & "  "
+        "FROM ((((((([qQuote] TM1 INNER JOIN [qStage] T2 ON T2.[StageID] = TM1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = TM1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = TM1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = TM1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = TM1.[qEmployeeContactContactID]) INNER JOIN [xContacts] T7 ON T7.[ContactID] = TM1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T8 ON T8.[CompanyID] = TM1.[qQuoteCustomerCompanyCompanyID])" & whereString & "  "
 
         'Compile the SQL statement
         cmqQuoteSelect1 = Me.connDefault.GetCommand(Me.scmdbuf, False)
@@ -656,7 +653,7 @@ Public Class vwQuoteByQuoteIDDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  TM1.[QuoteID], TM1.[QuoteNo], TM1.[QuoteDateTime], TM1.[QuoteEstConversionDate], TM1.[QuoteEstSuccessRate], TM1.[QuoteActConversionDate], T8.[CompanyName] AS qQuoteCustomerCompanyCompanyName, T7.[ContactFirstName] AS qCustomerContactContactFirstName, T7.[ContactLastName] AS qCustomerContactContactLastName, TM1.[QuoteDescription], T2.[StageDescription], TM1.[QuoteMessage], TM1.[QuoteColourLetterHead], TM1.[QuotePrintTermsConditions], TM1.[QuoteIsVerbal], TM1.[QuoteGST], TM1.[QuoteFreight], TM1.[QuoteProfIndemnity], TM1.[QuoteCurrencyVariation], T4.[PaymentDescription], T3.[ReferralDescription], TM1.[QuoteLostTo], TM1.[qQuoteCustomerCompanyCompanyID] AS qQuoteCustomerCompanyCompanyID, TM1.[qCustomerContactContactID] AS qCustomerContactContactID, T7.[ContactEmail] AS qCustomerContactContactEmail, TM1.[qEmployeeContactContactID] AS qEmployeeContactContactID, T6.[ContactEmail] AS qEmployeeContactContactEmail, TM1.[QuoteIsActive], T5.[TradingNameDescription], TM1.[StageID], TM1.[ReferralID], TM1.[PaymentID], TM1.[TradingNameID], ROW_NUMBER() OVER  ( " + orderString + " ) AS DK_PAGENUM " _
                  + "  FROM ((((((([qQuote] TM1 INNER JOIN [qStage] T2 ON T2.[StageID] = TM1.[StageID]) INNER JOIN [qReferral] T3 ON T3.[ReferralID] = TM1.[ReferralID]) INNER JOIN [qPayment] T4 ON T4.[PaymentID] = TM1.[PaymentID]) INNER JOIN [qTradingNames] T5 ON T5.[TradingNameID] = TM1.[TradingNameID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = TM1.[qEmployeeContactContactID]) INNER JOIN [xContacts] T7 ON T7.[ContactID] = TM1.[qCustomerContactContactID]) INNER JOIN [xCompanies] T8 ON T8.[CompanyID] = TM1.[qQuoteCustomerCompanyCompanyID]) " _
                  + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                 + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                 + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 
             End If
 
@@ -820,9 +817,9 @@ Public Class vwQuoteByQuoteIDDataAdapter
         Else
 
             Me.vwQuoteByQuoteIDSet = New vwQuoteByQuoteIDDataSet()
-            Fill(Me.vwQuoteByQuoteIDSet)
+            Dim rowsLoaded As Integer = Fill(Me.vwQuoteByQuoteIDSet)
             dataSet.Merge(Me.vwQuoteByQuoteIDSet)
-            Return (0)
+            Return (rowsLoaded)
 
         End If
 
@@ -850,7 +847,7 @@ Public Class vwQuoteByQuoteIDDataAdapter
 
         If Not (fillDataParameters Is Nothing) Then
 
-            Fill(dataSet, System.Int64.Parse(fillDataParameters(0).Value.ToString))
+            Return Fill(dataSet, System.Int64.Parse(fillDataParameters(0).Value.ToString))
 
         Else
 
