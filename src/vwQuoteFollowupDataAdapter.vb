@@ -265,35 +265,36 @@ Public Class vwQuoteFollowupDataAdapter
     ''' <summary>
     ''' Initialize must run first because it may pick up the thread's transaction before the
     ''' connection is requested. The order strings are rebuilt here so that changes to Order after
-    ''' construction take effect. The return value is always 0, not the row count.
+    ''' construction take effect. The return value is the number of rows added.
     ''' </summary>
     Public Overridable Function Fill(ByVal  dataSet As vwQuoteFollowupDataSet, ByVal intQuoteID as Integer) as Integer Implements IvwQuoteFollowupDataAdapter.Fill
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.vwQuoteFollowupSet = dataSet
         SetFillParameters(intQuoteID)
         AV8intQuot  = intQuoteID 
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.qQuoteFollowup.Rows.Count
         Try 
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' A maxRows of -1 means no limit, because the row counter in executePrivate never
             ' equals it.
             executePrivate(0, -1)
         Finally 
             Cleanup()
         End Try
-        Return 0
+        Return dataSet.qQuoteFollowup.Rows.Count - rowsBefore
     End Function
 
     Public Overridable Function FillPage(ByVal  dataSet As vwQuoteFollowupDataSet, ByVal intQuoteID as Integer, ByVal startRow As Integer, ByVal maxRows As Integer) as Integer Implements IvwQuoteFollowupDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.vwQuoteFollowupSet = dataSet
         SetFillParameters(intQuoteID)
         AV8intQuot  = intQuoteID 
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try 
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows) 
         Finally 
             Cleanup()
@@ -302,8 +303,7 @@ Public Class vwQuoteFollowupDataAdapter
     End Function
 
     ''' <summary>
-    ''' The count query uses only the QuoteID condition and ignores Filter and Order. With a Filter
-    ''' set, it can be larger than the number of rows Fill returns.
+    ''' The count query applies the QuoteID condition and Filter as Fill does, and ignores Order.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal intQuoteID As Integer) as Integer Implements IvwQuoteFollowupDataAdapter.GetRecordCount
         Try
@@ -317,8 +317,8 @@ Public Class vwQuoteFollowupDataAdapter
     Private Function GetInternalRecordCount(ByVal intQuoteID as Integer) As Integer
 
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        Dim sCondition As String = " WHERE [QuoteID] = @intQuoteID"
-        scmdbuf = "SELECT COUNT(*) FROM [qQuoteFollowup]" + sCondition + "  " 
+        Dim sCondition As String = " WHERE " + filterString + "  TM1.[QuoteID] = @intQuoteID"
+        scmdbuf = "SELECT COUNT(*) FROM [qQuoteFollowup] TM1" + sCondition + "  " 
         cmqQuoteFollowupSelect1 = connDefault.GetCommand(scmdbuf, false)
             If cmqQuoteFollowupSelect1.IDbCommand.Parameters.Count = 0 Then
             cmqQuoteFollowupSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@intQuoteID", DbType.Int32))
@@ -344,15 +344,15 @@ Public Class vwQuoteFollowupDataAdapter
 
     ''' <summary>
     ''' A DataSet that is not the typed set is filled through a fresh typed set, which is then
-    ''' merged into the caller's DataSet. That path returns 0.
+    ''' merged into the caller's DataSet.
     ''' </summary>
     Public Overridable Function Fill( dataSet As  DataSet) as Integer Implements System.Data.IDataAdapter.Fill, IvwQuoteFollowupDataAdapter.Fill
         Me.vwQuoteFollowupSet = TryCast(dataSet,  vwQuoteFollowupDataSet)
         If  vwQuoteFollowupSet Is Nothing Then
             vwQuoteFollowupSet = new  vwQuoteFollowupDataSet
-            Fill(vwQuoteFollowupSet)
+            Dim rowsLoaded As Integer = Fill(vwQuoteFollowupSet)
             dataSet.Merge(vwQuoteFollowupSet)
-            Return 0
+            Return rowsLoaded
         Else
             Return Fill(vwQuoteFollowupSet)
         End If
@@ -376,7 +376,7 @@ Public Class vwQuoteFollowupDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As vwQuoteFollowupDataSet) As Integer Implements IvwQuoteFollowupDataAdapter.Fill
         If fillDataParameters Is Nothing = False Then
-            Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
+            Return Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw new ArgumentException
         End If
@@ -420,7 +420,7 @@ Public Class vwQuoteFollowupDataAdapter
                         ' ROW_NUMBER() OVER needs an ORDER BY clause, so Order must be non-empty
                         ' to page past the first page. The extra DK_PAGENUM column is never read,
                         ' because only ordinals 0 to 5 are used.
-                        scmdbuf = " SELECT * FROM ( SELECT  TM1.[QuoteFollowupID], TM1.[QuoteFollowupDate], TM1.[QuoteFollowupTime], TM1.[QuoteFollowupNote]" + "," + " TM1.[QuoteFollowupPerson]" + "," + " TM1.[QuoteID]" + ", ROW_NUMBER() OVER  ( " + orderString + " ) AS DK_PAGENUM  " + " FROM [qQuoteFollowup] TM1 " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                        scmdbuf = " SELECT * FROM ( SELECT  TM1.[QuoteFollowupID], TM1.[QuoteFollowupDate], TM1.[QuoteFollowupTime], TM1.[QuoteFollowupNote]" + "," + " TM1.[QuoteFollowupPerson]" + "," + " TM1.[QuoteID]" + ", ROW_NUMBER() OVER  ( " + orderString + " ) AS DK_PAGENUM  " + " FROM [qQuoteFollowup] TM1 " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
                         End If 
                 Else
                 scmdbuf = "SELECT TM1.[QuoteFollowupID], TM1.[QuoteFollowupDate], TM1.[QuoteFollowupTime], TM1.[QuoteFollowupNote]" + "," + " TM1.[QuoteFollowupPerson]" + "," + " TM1.[QuoteID] FROM [qQuoteFollowup] TM1" + m_WhereString + "" + orderString + " "
@@ -536,10 +536,9 @@ Public Class vwQuoteFollowupDataAdapter
         m__QuoteIDIsNull = false
         m_QuoteID = 0
 
-        ' An explicitly set Transaction takes precedence. Otherwise the transaction stored in the
-        ' thread's named data slot is adopted, and it is kept for later calls because Transaction
-        ' is no longer Nothing.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction takes precedence while it is active. Otherwise the
+        ' transaction stored in the thread's named data slot is adopted.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     
