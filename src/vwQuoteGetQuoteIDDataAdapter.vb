@@ -262,8 +262,6 @@ Public Class vwQuoteGetQuoteIDDataAdapter
     Public Overridable Function Fill(dataSet As vwQuoteGetQuoteIDDataSet, dtFrom As Date, dtTo As Date) As Integer Implements IvwQuoteGetQuoteIDDataAdapter.Fill
         Initialize()
 
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
         vwQuoteGetQuoteIDSet = dataSet
         SetFillParameters(dtFrom, dtTo)
 
@@ -277,13 +275,14 @@ Public Class vwQuoteGetQuoteIDDataAdapter
         reverseOrderString = GetOrderString(Order, false)
         ' Cleanup runs even when the query throws. executePrivate also calls it on its normal
         ' path.
+        Dim rowsBefore As Integer = dataSet.qQuote.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
-        ' Returns 0 regardless of how many rows were added.
-        Return 0
+        Return dataSet.qQuote.Rows.Count - rowsBefore
     End Function
 
     ''' <Summary>
@@ -291,8 +290,6 @@ Public Class vwQuoteGetQuoteIDDataAdapter
     ''' </Summary>
     Public Overridable Function FillPage(dataSet As vwQuoteGetQuoteIDDataSet, dtFrom As Date, dtTo As Date, startRow As Integer, maxRows As Integer) As Integer Implements IvwQuoteGetQuoteIDDataAdapter.FillPage
         Initialize()
-
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         vwQuoteGetQuoteIDSet = dataSet
         SetFillParameters(dtFrom, dtTo)
@@ -304,6 +301,7 @@ Public Class vwQuoteGetQuoteIDDataAdapter
         orderString = GetOrderString(Order, true)
         reverseOrderString = GetOrderString(Order, false)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -330,9 +328,9 @@ Public Class vwQuoteGetQuoteIDDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Dim sWhere As String
-        sWhere = " WHERE [QuoteDateTime] >= @dtFrom and [QuoteDateTime] <= @dtTo"
+        sWhere = " WHERE " & filterString & "  TM1.[QuoteDateTime] >= @dtFrom and TM1.[QuoteDateTime] <= @dtTo"
 
-        scmdbuf = "SELECT COUNT(*) FROM [qQuote]" & sWhere & "  "
+        scmdbuf = "SELECT COUNT(*) FROM [qQuote] TM1" & sWhere & "  "
 
         ' Create command if doesn't exist already
         cmqQuoteSelect1 = connDefault.GetCommand(scmdbuf, false)
@@ -382,10 +380,10 @@ Public Class vwQuoteGetQuoteIDDataAdapter
         ' if it is not (like in the web services case), create a typed dataset
         ' and merge it with the existing passed dataset
         vwQuoteGetQuoteIDSet = New vwQuoteGetQuoteIDDataSet
-        Fill(vwQuoteGetQuoteIDSet)
+        Dim rowsLoaded As Integer = Fill(vwQuoteGetQuoteIDSet)
         ' merge the filled typed dataset with the untyped (generic) dataset
         dataSet.Merge(vwQuoteGetQuoteIDSet)
-        Return 0
+        Return rowsLoaded
     End Function
 
     ''' <Summary>
@@ -412,11 +410,11 @@ Public Class vwQuoteGetQuoteIDDataAdapter
     ''' Populates a table from the database.
     ''' </Summary>
     Public Overridable Function Fill(dataSet As vwQuoteGetQuoteIDDataSet) As Integer Implements IvwQuoteGetQuoteIDDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             ' The dates come back from the stored parameter values through ToString and
-            ' Date.Parse, both under the current culture. Without a prior dated call or
-            ' GetFillParameters, fillDataParameters is Nothing and ArgumentException is thrown.
-            Fill(dataSet, Date.Parse(fillDataParameters(0).Value.ToString), Date.Parse(fillDataParameters(1).Value.ToString))
+            ' Date.Parse, both under the current culture. Without stored dates, from a prior dated
+            ' call or set through GetFillParameters, ArgumentException is thrown.
+            Return Fill(dataSet, Date.Parse(fillDataParameters(0).Value.ToString), Date.Parse(fillDataParameters(1).Value.ToString))
         Else
             Throw New ArgumentException()
         End If
@@ -427,7 +425,7 @@ Public Class vwQuoteGetQuoteIDDataAdapter
     ''' Populates a table from the database.
     ''' </Summary>
     Public Overridable Function FillPage(dataSet As vwQuoteGetQuoteIDDataSet, startRow As Integer, maxRows As Integer) As Integer Implements IvwQuoteGetQuoteIDDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             FillPage(dataSet, Date.Parse(fillDataParameters(0).Value.ToString), Date.Parse(fillDataParameters(1).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -448,8 +446,13 @@ Public Class vwQuoteGetQuoteIDDataAdapter
         ' A negative maxRows, as Fill passes with -1, means no limit. A startRow of 0 needs only
         ' TOP.
         If maxRows >= 0 Then
+            ' Pages need a defined order, so an empty Order pages by QuoteID.
+            Dim pageOrderString As String = orderString
+            If pageOrderString = "" Then
+                pageOrderString = " ORDER BY TM1.[QuoteID]"
+            End If
             If startRow = 0 Then
-                scmdbuf = "SELECT TOP " & maxRows.ToString() & "  TM1.[QuoteID], TM1.[QuoteDateTime] FROM [qQuote] TM1" & m_WhereString & "" & orderString & ""
+                scmdbuf = "SELECT TOP " & maxRows.ToString() & "  TM1.[QuoteID], TM1.[QuoteDateTime] FROM [qQuote] TM1" & m_WhereString & "" & pageOrderString & ""
             Else
                 ' m_WhereString is built above with a WHERE clause, so the NOT IN condition is
                 ' joined with AND.
@@ -473,12 +476,11 @@ Public Class vwQuoteGetQuoteIDDataAdapter
                 ' The innermost query takes the first startRow IDs, the middle one the next
                 ' maxRows IDs not among them, and the outer query reads those rows and sorts them
                 ' again. Example: startRow 20 and maxRows 10 return rows 21 to 30 in Order.
-                ' QuoteID must identify one row. With an empty Order, TOP picks rows in no defined
-                ' order, so pages can overlap or skip rows.
+                ' QuoteID must identify one row.
                 scmdbuf = "SELECT TM1.[QuoteID], TM1.[QuoteDateTime] FROM [qQuote] TM1 " & _
                           "WHERE TM1.[QuoteID] IN ( " & _
                           "SELECT TOP " & maxRows.ToString() & " TM1.[QuoteID]  FROM [qQuote] TM1" & m_WhereString & "" & sWhereSep & "TM1.[QuoteID] NOT IN ( " & _
-                          "SELECT TOP " & startRow.ToString() & " TM1.[QuoteID]  FROM [qQuote] TM1" & m_WhereString & "" & orderString & ")" & orderString & ")" & orderString & ""
+                          "SELECT TOP " & startRow.ToString() & " TM1.[QuoteID]  FROM [qQuote] TM1" & m_WhereString & "" & pageOrderString & ")" & pageOrderString & ")" & pageOrderString & ""
 
             End If
         Else
@@ -632,7 +634,7 @@ Public Class vwQuoteGetQuoteIDDataAdapter
 
     ''' <summary>
     ''' Resets per-call state so values from an earlier fill do not carry into this one. A
-    ''' transaction already assigned is kept.
+    ''' transaction already assigned is kept while it is active.
     ''' </summary>
     Private Sub Initialize()
         ' Initialize the resource managers
@@ -652,9 +654,9 @@ Public Class vwQuoteGetQuoteIDDataAdapter
 
 
         ' Initialize transaction to the current transaction associated with the thread
-        If (Transaction Is Nothing) Then
-            ' The thread-slot transaction is used only when none was assigned. Once picked up, it
-            ' stays in the field for later calls on this instance.
+        If (Transaction Is Nothing OrElse Transaction.Connection Is Nothing) Then
+            ' The thread-slot transaction is used when none was assigned or the one held has
+            ' ended.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
