@@ -208,7 +208,6 @@ Public Class vwQuoteItemDataAdapter
    ' Fill DataSet methods.
    public Overridable Function Fill(ByVal dataSet as vwQuoteItemDataSet, byval intQuoteID As integer) As Integer Implements IvwQuoteItemDataAdapter.Fill
       Initialize() 
-      Me.connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
       vwQuoteItemSet = dataSet
 
       SetFillParameters (intQuoteID)
@@ -220,18 +219,19 @@ Public Class vwQuoteItemDataAdapter
       Me.orderString = GetOrderString(Order, true)
       Me.reverseOrderString = GetOrderString(Order, false) 
 
+      Dim rowsBefore As Integer = dataSet.qQuoteItem.Rows.Count
       Try 
+         dsDefault = new Deklarit.Data.DataStore(new Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString,DeklaritTransaction.TransactionSlotName)
+         Me.connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
          executePrivate(0,-1)
       Finally
          Cleanup() 
       End Try
-      ' This always returns 0; GetRecordCount supplies the row count.
-      return 0 
+      return dataSet.qQuoteItem.Rows.Count - rowsBefore 
    End Function
 
    public Overridable Function FillPage(ByVal dataSet as vwQuoteItemDataSet, ByVal intQuoteID As integer, ByVal startRow As Integer, ByVal maxRows As Integer ) As Integer Implements IvwQuoteItemDataAdapter.FillPage
       Initialize() 
-      Me.connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
       vwQuoteItemSet = dataSet
       SetFillParameters (intQuoteID)
 
@@ -240,6 +240,8 @@ Public Class vwQuoteItemDataAdapter
       Me.reverseOrderString = GetOrderString(Order, false)
       
       Try 
+         dsDefault = new Deklarit.Data.DataStore(new Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString,DeklaritTransaction.TransactionSlotName)
+         Me.connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
          executePrivate(startRow,maxRows)
       Finally
          Cleanup() 
@@ -257,12 +259,12 @@ Public Class vwQuoteItemDataAdapter
    End Function
 
    Private Function GetInternalRecordCount(ByVal intQuoteID As integer) As Integer 
+      dsDefault = new Deklarit.Data.DataStore(new Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString,DeklaritTransaction.TransactionSlotName)
       Me.connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
       Dim whereString as String
-      whereString = " WHERE T1.[QuoteID] = @intQuoteID"
-      ' The count applies only the quote condition and ignores Filter, so it can be larger than
-      ' the number of rows a filtered fill returns.
-      scmdbuf = ((("SELECT " + "COUNT(*)") + (" FROM (([qQuoteItem] T1 INNER JOIN [qItem] T2 ON T2.[ItemID] = T1.[ItemID]) INNER JOIN [qWarranty] T3 ON T3.[WarrantyID] = T2.[WarrantyID])" + whereString)) + "  ")
+      whereString = " WHERE " + filterString + "  TM1.[QuoteID] = @intQuoteID"
+      ' The count applies the quote condition and Filter, as a fill does.
+      scmdbuf = ((("SELECT " + "COUNT(*)") + (" FROM (([qQuoteItem] TM1 INNER JOIN [qItem] T2 ON T2.[ItemID] = TM1.[ItemID]) INNER JOIN [qWarranty] T3 ON T3.[WarrantyID] = T2.[WarrantyID])" + whereString)) + "  ")
       Me.cmqQuoteItemSelect1  = Me.connDefault.GetCommand(scmdbuf,false )
 
       If Me.cmqQuoteItemSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -291,9 +293,9 @@ Public Class vwQuoteItemDataAdapter
          return Fill(vwQuoteItemSet)
       End If
       vwQuoteItemSet = new vwQuoteItemDataSet()
-      Me.Fill(vwQuoteItemSet)
+      Dim rowsLoaded As Integer = Me.Fill(vwQuoteItemSet)
       dataSet.Merge(vwQuoteItemSet) 
-      return 0 
+      return rowsLoaded 
    End Function
 
    public Overridable Function FillPage(ByVal dataSet as System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer ) As Integer Implements IvwQuoteItemDataAdapter.FillPage
@@ -312,7 +314,7 @@ Public Class vwQuoteItemDataAdapter
       If Not Me.fillDataParameters Is Nothing Then
          ' fillDataParameters(0).Value must already hold an integer. GetFillParameters alone
          ' creates the parameter without a value, and Integer.Parse then fails.
-         Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
+         return Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString))
       Else
          Throw New ArgumentException
       End If
@@ -498,7 +500,7 @@ Public Class vwQuoteItemDataAdapter
       ' When no transaction was assigned, the one stored in the thread's named slot is used, so
       ' fills on that thread join its ambient transaction. A value assigned through Transaction
       ' takes precedence.
-      If Me.Transaction Is Nothing Then
+      If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
          Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)) 
       End If
    End Sub
