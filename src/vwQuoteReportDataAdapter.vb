@@ -46,7 +46,7 @@ Public Class vwQuoteReportDataAdapter
     ''' Indexed by the Attribute enum values, so both must keep the same order. The aliases TM1 and
     ''' T2 to T9 are those of the row queries in executePrivate. Order strings built from this array
     ''' are pasted into those queries, so renaming an alias or join there breaks ordering. The count
-    ''' query names the quote item table T1 and never takes an order string.
+    ''' query uses the same aliases and never takes an order string.
     ''' </summary>
     Private Shared attributeNames() As String = New String() {"T3.[QuoteNo]", "T3.[QuoteDateTime]", "T3.[QuoteMessage]", "TM1.[QuoteItemID]", "T2.[ItemCode]", "TM1.[QuoteItemDescription]", "TM1.[QuoteItemQty]", "TM1.[QuoteItemPrice]", "T4.[CompanyName]", "T6.[ContactFirstName]", "T6.[ContactLastName]", "T6.[ContactEmail]", "T6.[ContactPhone1]", "T6.[ContactFax]", "T7.[ContactFirstName]", "T7.[ContactLastName]", "T5.[PaymentDescription]", "T3.[QuoteFreight]", "T9.[QuoteSectionDesc]", "TM1.[QuoteSectionID]", "TM1.[qLeadLeadTimeID]", "T8.[LeadTimeDescription]"}
 
@@ -122,7 +122,7 @@ Public Class vwQuoteReportDataAdapter
     ' Definition of FillSchema method
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
         dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
@@ -152,11 +152,8 @@ Public Class vwQuoteReportDataAdapter
     Private Sub SetFillParameters(ByVal intQuoteID As System.Int64)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = intQuoteID
-
-        Else
-            Return
         End If
+        fillDataParameters(0).Value = intQuoteID
     End Sub
 
 #End Region
@@ -186,7 +183,6 @@ Public Class vwQuoteReportDataAdapter
         ' Initialize runs first because it may take Transaction from the thread slot, and the
         ' connection is then requested for that transaction.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         ' The caller's dataset is filled in place: rows are appended to its qQuoteItem table, and
         ' rows already there are left as they are.
@@ -202,14 +198,15 @@ Public Class vwQuoteReportDataAdapter
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.qQuoteItem.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             Me.executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
 
-        ' Returns 0 whatever the number of rows added; GetRecordCount gives the count.
-        Return 0
+        Return dataSet.qQuoteItem.Rows.Count - rowsBefore
     End Function
 
     ''' <summary>
@@ -223,7 +220,6 @@ Public Class vwQuoteReportDataAdapter
         ByVal maxRows As Integer) As Integer Implements IvwQuoteReportDataAdapter.FillPage
 
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Me.vwQuoteReportSet = dataSet
 
@@ -235,6 +231,7 @@ Public Class vwQuoteReportDataAdapter
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             Me.executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -262,16 +259,14 @@ Public Class vwQuoteReportDataAdapter
         ByVal intQuoteID As System.Int64) As Integer
 
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        ' This local hides the filterString field, so the count covers every line of the quote and
-        ' does not apply Filter, while the row queries do.
-        Dim filterString As String
-        filterString = " WHERE T1.[QuoteID] = @intQuoteID"
+        Dim whereString As String
+        whereString = " WHERE " & filterString & "  TM1.[QuoteID] = @intQuoteID"
 
-        ' Uses the same joins as the row queries, so without a filter the count matches the rows a
-        ' fill returns. The INNER joins drop any line whose item, quote, company, payment or
+        ' Uses the same joins and Filter as the row queries, so the count matches the rows a fill
+        ' returns. The INNER joins drop any line whose item, quote, company, payment or
         ' either contact is missing. Lead time and section are LEFT joins, so a line without them
         ' is kept with those columns null.
-        Me.scmdbuf = "SELECT COUNT(*) " & "FROM (((((((([qQuoteItem] T1 INNER JOIN [qItem] T2 ON T2.[ItemID] = T1.[ItemID]) INNER JOIN [qQuote] T3 ON T3.[QuoteID] = T1.[QuoteID]) INNER JOIN [xCompanies] T4 ON T4.[CompanyID] = T3.[qQuoteCustomerCompanyCompanyID]) INNER JOIN [qPayment] T5 ON T5.[PaymentID] = T3.[PaymentID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = T3.[qCustomerContactContactID]) INNER JOIN [xContacts] T7 ON T7.[ContactID] = T3.[qEmployeeContactContactID]) LEFT JOIN [qLeadTime] T8 ON T8.[LeadTimeID] = T1.[qLeadLeadTimeID]) LEFT JOIN [qQuoteSection] T9 ON T9.[QuoteSectionID] = T1.[QuoteSectionID])" & filterString & "  "
+        Me.scmdbuf = "SELECT COUNT(*) " & "FROM (((((((([qQuoteItem] TM1 INNER JOIN [qItem] T2 ON T2.[ItemID] = TM1.[ItemID]) INNER JOIN [qQuote] T3 ON T3.[QuoteID] = TM1.[QuoteID]) INNER JOIN [xCompanies] T4 ON T4.[CompanyID] = T3.[qQuoteCustomerCompanyCompanyID]) INNER JOIN [qPayment] T5 ON T5.[PaymentID] = T3.[PaymentID]) INNER JOIN [xContacts] T6 ON T6.[ContactID] = T3.[qCustomerContactContactID]) INNER JOIN [xContacts] T7 ON T7.[ContactID] = T3.[qEmployeeContactContactID]) LEFT JOIN [qLeadTime] T8 ON T8.[LeadTimeID] = TM1.[qLeadLeadTimeID]) LEFT JOIN [qQuoteSection] T9 ON T9.[QuoteSectionID] = TM1.[QuoteSectionID])" & whereString & "  "
 
         cmqQuoteItemSelect1 = connDefault.GetCommand(Me.scmdbuf, False)
         ' The parameter is added only when the command has none, so a command that already holds
@@ -308,9 +303,9 @@ Public Class vwQuoteReportDataAdapter
             Return Fill(vwQuoteReportSet)
         Else
             vwQuoteReportSet = New vwQuoteReportDataSet()
-            Fill(vwQuoteReportSet)
+            Dim rowsLoaded As Integer = Fill(vwQuoteReportSet)
             dataSet.Merge(vwQuoteReportSet)
-            Return 0
+            Return rowsLoaded
         End If
     End Function
 
@@ -337,7 +332,7 @@ Public Class vwQuoteReportDataAdapter
             ' Needs the parameter array built by an earlier call with a quote id, such as Fill,
             ' FillPage or GetRecordCount; until then this throws ArgumentException. The id is read
             ' back through its text form with Long.Parse.
-            Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
+            Return Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New ArgumentException
         End If
@@ -466,7 +461,7 @@ Public Class vwQuoteReportDataAdapter
                   " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND "
                 ' The upper bound is inclusive. For startRow 20 and maxRows 10 the page is
                 ' DK_PAGENUM 21 through 30, which is ten rows.
-                scmdbuf = scmdbuf & (startRow + maxRows).ToString()
+                scmdbuf = scmdbuf & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT T3.[QuoteNo], T3.[QuoteDateTime], T3.[QuoteMessage], TM1.[QuoteItemID], T2.[ItemCode], TM1.[QuoteItemDescription], TM1.[QuoteItemQty], TM1.[QuoteItemPrice], T4.[CompanyName] AS qQuoteCustomerCompanyCompanyName, T6.[ContactFirstName] AS qCustomerContactContactFirstName, T6.[ContactLastName] AS qCustomerContactContactLastName, T6.[ContactEmail] AS qCustomerContactContactEmail, T6.[ContactPhone1] AS qCustomerContactContactPhone1, T6.[ContactFax] AS qCustomerContactContactFax, T7.[ContactFirstName] AS qEmployeeContactContactFirstName, T7.[ContactLastName] AS qEmployeeContactContactLastName, T5.[PaymentDescription], T3.[QuoteFreight], T9.[QuoteSectionDesc], TM1.[QuoteSectionID], TM1.[qLeadLeadTimeID] AS qLeadLeadTimeID, T8.[LeadTimeDescription] AS qLeadLeadTimeDescription, TM1.[ItemID], T3.[qQuoteCustomerCompanyCompanyID] AS qQuoteCustomerCompanyCompanyID, T3.[PaymentID], T3.[qCustomerContactContactID] AS qCustomerContactContactID, T3.[qEmployeeContactContactID] AS qEmployeeContactContactID, TM1.[QuoteID]" & _
@@ -777,9 +772,9 @@ Public Class vwQuoteReportDataAdapter
         m_QuoteID = 0
         m_QuoteItemTotalPrice = 0
 
-        ' An explicitly set Transaction takes priority. Otherwise the transaction stored in the
-        ' thread's named data slot is used, which may be Nothing.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction takes priority while it is active. Otherwise the transaction
+        ' stored in the thread's named data slot is used, which may be Nothing.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
