@@ -216,15 +216,14 @@ Public Class vwReferralDataAdapter
         )
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strReferralDescription
-
         End If
+        fillDataParameters(0).Value = strReferralDescription
 
     End Sub
 
     ''' <summary>
-    ''' Loads every matching row, because maxRows -1 turns off paging. Returns 0, not the number
-    ''' of rows loaded.
+    ''' Loads every matching row, because maxRows -1 turns off paging. Returns the number of rows
+    ''' loaded.
     ''' </summary>
     Public Function Fill(ByVal dataSet As vwReferralDataSet _
         , ByVal strReferralDescription As String _
@@ -232,7 +231,6 @@ Public Class vwReferralDataAdapter
         Implements IvwReferralDataAdapter.Fill
 
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwReferralSet = dataSet
         SetFillParameters(strReferralDescription)
         AV8strRefe = strReferralDescription
@@ -241,13 +239,15 @@ Public Class vwReferralDataAdapter
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
 
+        Dim rowsBefore As Integer = dataSet.qReferral.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Me.Cleanup()
         End Try
 
-        Return 0
+        Return dataSet.qReferral.Rows.Count - rowsBefore
 
     End Function
 
@@ -262,13 +262,13 @@ Public Class vwReferralDataAdapter
 
 
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwReferralSet = dataSet
         SetFillParameters(strReferralDescription)
         AV8strRefe = strReferralDescription
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
             executePrivate(startRow, maxRows)
 
@@ -280,8 +280,7 @@ Public Class vwReferralDataAdapter
     End Function
 
     ''' <summary>
-    ''' Uses the same two conditions as Fill, but Filter and Order play no part, so the count
-    ''' can differ from the rows Fill loads when a Filter is set.
+    ''' Uses the same two conditions and Filter as Fill; Order plays no part.
     ''' </summary>
     Public Function GetRecordCount( _
         ByVal strReferralDescription As String _
@@ -308,7 +307,7 @@ Public Class vwReferralDataAdapter
         scmdbuf = "SELECT COUNT(*) "
         ' The search text is wrapped in wildcards, so a description matches when it contains
         ' the text anywhere.
-        scmdbuf = scmdbuf & "FROM [qReferral]" & " WHERE ([ReferralDescription] like '%' + @strReferralDescription + '%') AND ([ReferralIsActive] = 1)"
+        scmdbuf = scmdbuf & "FROM [qReferral] TM1" & " WHERE " & filterString & "  (TM1.[ReferralDescription] like '%' + @strReferralDescription + '%') AND (TM1.[ReferralIsActive] = 1)"
         scmdbuf = scmdbuf & "  "
         cmqReferralSelect1 = connDefault.GetCommand(scmdbuf, False)
 
@@ -355,9 +354,9 @@ Public Class vwReferralDataAdapter
             Return Me.Fill(vwReferralSet)
         Else
             vwReferralSet = New vwReferralDataSet()
-            Me.Fill(vwReferralSet)
+            Dim rowsLoaded As Integer = Me.Fill(vwReferralSet)
             dataSet.Merge(vwReferralSet)
-            Return 0
+            Return rowsLoaded
         End If
 
     End Function
@@ -387,7 +386,7 @@ Public Class vwReferralDataAdapter
 
 
         If Not fillDataParameters Is Nothing Then
-            Call Me.Fill(dataSet _
+            Return Me.Fill(dataSet _
                 , fillDataParameters(0).Value.ToString())
 
         Else
@@ -420,8 +419,7 @@ Public Class vwReferralDataAdapter
     ''' </summary>
     Public Sub executePrivate _
         (ByVal startRow As Integer, ByVal maxRows As Integer)
-        ' Filter text comes before the fixed conditions, which match those of the count query
-        ' but are qualified with the TM1 alias.
+        ' Filter text comes before the fixed conditions, which match those of the count query.
         m_WhereString = " WHERE " & filterString & "  (TM1.[ReferralDescription] like '%' + @strReferralDescription + '%') AND (TM1.[ReferralIsActive] = 1)"
 
         Dim iCounter As Integer
@@ -443,7 +441,7 @@ Public Class vwReferralDataAdapter
                 scmdbuf = " SELECT * FROM ( "
                 scmdbuf = scmdbuf & "SELECT  TM1.[ReferralID], TM1.[ReferralDescription], TM1.[ReferralIsActive], ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM  " _
                     & " FROM [qReferral] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[ReferralID], TM1.[ReferralDescription], TM1.[ReferralIsActive] "
@@ -550,9 +548,9 @@ Public Class vwReferralDataAdapter
         m__ReferralIsActiveIsNull = False
         m_ReferralIsActive = False
 
-        ' With no explicit transaction, the one stored in the thread's named data slot is
-        ' used, so the read joins that transaction.
-        If Transaction Is Nothing Then
+        ' With no explicit transaction, or one that has ended, the one stored in the thread's
+        ' named data slot is used, so the read joins that transaction.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
