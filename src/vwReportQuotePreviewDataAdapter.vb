@@ -58,9 +58,8 @@ Public Class vwReportQuotePreviewDataAdapter
     End Class
 
 	''' <summary>
-	''' These expressions use the TM1 and T2 to T9 aliases of the select queries in executePrivate.
-	''' They are valid only inside those statements, and not in the count query, which names the
-	''' item table T1.
+	''' These expressions use the TM1 and T2 to T9 aliases of the select queries in executePrivate,
+	''' which the count query shares.
 	''' </summary>
 	Private Shared attributeNames As String() = New String() {
 		"TM1.[QuoteID]", 
@@ -311,7 +310,6 @@ Public Class vwReportQuotePreviewDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As vwReportQuotePreviewDataSet, ByVal intQuoteID As Integer) As Integer Implements IvwReportQuotePreviewDataAdapter.Fill
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwReportQuotePreviewSet = dataSet
         SetFillParameters(intQuoteID)
         AV8intQuot = intQuoteID
@@ -322,15 +320,16 @@ Public Class vwReportQuotePreviewDataAdapter
 
         ' Cleanup runs in Finally so the data store is disposed even when the query or row loading
         ' throws.
+        Dim rowsBefore As Integer = dataSet.qQuoteItem.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' Start row 0 and maxRows -1 select the unpaged query and read every row.
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
 
-        ' Always returns 0, not the number of rows loaded. GetRecordCount supplies a count.
-        Return 0
+        Return dataSet.qQuoteItem.Rows.Count - rowsBefore
     End Function
 
     ''' <summary>
@@ -339,7 +338,6 @@ Public Class vwReportQuotePreviewDataAdapter
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As vwReportQuotePreviewDataSet, ByVal intQuoteID As Integer, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwReportQuotePreviewDataAdapter.FillPage
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwReportQuotePreviewSet = dataSet
         SetFillParameters(intQuoteID)
         AV8intQuot = intQuoteID
@@ -347,6 +345,7 @@ Public Class vwReportQuotePreviewDataAdapter
         reverseOrderString = GetOrderString(Order, false)
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -368,23 +367,24 @@ Public Class vwReportQuotePreviewDataAdapter
     End Function
 
 	''' <summary>
-	''' Counts the joined item rows of one quote using the same inner and left joins as the select.
+	''' Counts the joined item rows of one quote using the same inner and left joins and Filter as
+	''' the select.
 	''' Items whose item, quote, company, payment or contacts are missing are not counted, while a
 	''' missing lead time or section does not exclude a row.
 	''' </summary>
 	Private Function GetInternalRecordCount(ByVal intQuoteID As Integer) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-        Dim WhereString As String = " WHERE T1.[QuoteID] = @intQuoteID"
-        scmdbuf = "SELECT COUNT(*) FROM (((((((([qQuoteItem] T1 " + _
-         "INNER JOIN [qItem] T2 ON T2.[ItemID] = T1.[ItemID]) " + _
-         "INNER JOIN [qQuote] T3 ON T3.[QuoteID] = T1.[QuoteID]) " + _
+        Dim WhereString As String = " WHERE " + filterString + "  TM1.[QuoteID] = @intQuoteID"
+        scmdbuf = "SELECT COUNT(*) FROM (((((((([qQuoteItem] TM1 " + _
+         "INNER JOIN [qItem] T2 ON T2.[ItemID] = TM1.[ItemID]) " + _
+         "INNER JOIN [qQuote] T3 ON T3.[QuoteID] = TM1.[QuoteID]) " + _
          "INNER JOIN [xCompanies] T4 ON T4.[CompanyID] = T3.[qQuoteCustomerCompanyCompanyID]) " + _
          "INNER JOIN [qPayment] T5 ON T5.[PaymentID] = T3.[PaymentID]) " + _
          "INNER JOIN [xContacts] T6 ON T6.[ContactID] = T3.[qCustomerContactContactID]) " + _
          "INNER JOIN [xContacts] T7 ON T7.[ContactID] = T3.[qEmployeeContactContactID]) " + _
-         "LEFT JOIN [qLeadTime] T8 ON T8.[LeadTimeID] = T1.[qLeadLeadTimeID]) " + _
-         "LEFT JOIN [qQuoteSection] T9 ON T9.[QuoteSectionID] = T1.[QuoteSectionID])" + WhereString + "  "
+         "LEFT JOIN [qLeadTime] T8 ON T8.[LeadTimeID] = TM1.[qLeadLeadTimeID]) " + _
+         "LEFT JOIN [qQuoteSection] T9 ON T9.[QuoteSectionID] = TM1.[QuoteSectionID])" + WhereString + "  "
 
         cmqQuoteItemSelect1 = connDefault.GetCommand(scmdbuf, False)
         ' The parameter is added only when the command has none, so a command handed back with its
@@ -418,9 +418,9 @@ Public Class vwReportQuotePreviewDataAdapter
 			Return Fill(vwReportQuotePreviewSet)
 		End If
 		vwReportQuotePreviewSet = New vwReportQuotePreviewDataSet()
-		Fill(vwReportQuotePreviewSet)
+		Dim rowsLoaded As Integer = Fill(vwReportQuotePreviewSet)
 		dataSet.Merge(vwReportQuotePreviewSet)
-		Return 0
+		Return rowsLoaded
 	End Function
 
 	''' <summary>
@@ -443,7 +443,7 @@ Public Class vwReportQuotePreviewDataAdapter
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As vwReportQuotePreviewDataSet) As Integer Implements IvwReportQuotePreviewDataAdapter.Fill
         If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString()))
+            Return Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Throw New ArgumentException()
         End If
@@ -532,7 +532,7 @@ Public Class vwReportQuotePreviewDataAdapter
                 m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND "
             ' Example: startRow 20 and maxRows 10 give DK_PAGENUM BETWEEN 21 AND 30, which are the
             ' 21st to 30th rows in the given order.
-            scmdbuf = scmdbuf + (startRow + maxRows).ToString()
+            scmdbuf = scmdbuf + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
         End If
 
         Else
@@ -792,9 +792,10 @@ Public Class vwReportQuotePreviewDataAdapter
         m_QuoteID = 0
         m_QuoteItemTotalPrice = 0
 
-        ' When no transaction was assigned, the one stored in the thread's named data slot is
-        ' used, so a fill joins a transaction opened earlier on the same thread.
-        If Me.Transaction Is Nothing Then
+        ' When no transaction was assigned, or the one held has ended, the one stored in the
+        ' thread's named data slot is used, so a fill joins a transaction opened earlier on the
+        ' same thread.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
     End Sub
