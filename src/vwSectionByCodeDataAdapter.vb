@@ -204,11 +204,10 @@ Public Class vwSectionByCodeDataAdapter
     End Sub
 
     ''' <summary>
-    ''' Always returns 0, not the number of rows loaded. A maxRows of -1 loads every matching row.
+    ''' Returns the number of rows loaded. A maxRows of -1 loads every matching row.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As vwSectionByCodeDataSet, ByVal strSectionCode As String) As Integer Implements IvwSectionByCodeDataAdapter.Fill
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwSectionByCodeSet = dataSet
         SetFillParameters(strSectionCode)
         ' This must follow Initialize, which resets AV8strSect to an empty string.
@@ -216,13 +215,15 @@ Public Class vwSectionByCodeDataAdapter
         ' Rebuilt here so that changes made to Order after construction take effect.
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.qQuoteSection.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(0, -1)
         Finally
             Cleanup()
         End Try
 
-        Return 0
+        Return dataSet.qQuoteSection.Rows.Count - rowsBefore
     End Function
 
     ''' <summary>
@@ -232,13 +233,13 @@ Public Class vwSectionByCodeDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As vwSectionByCodeDataSet, ByVal strSectionCode As String, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwSectionByCodeDataAdapter.FillPage
 
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         vwSectionByCodeSet = dataSet
         SetFillParameters(strSectionCode)
         AV8strSect = strSectionCode
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Cleanup()
@@ -247,7 +248,7 @@ Public Class vwSectionByCodeDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts matching rows for the code only; Filter is not applied to this count.
+    ''' Counts matching rows for the code, with Filter applied as Fill applies it.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strSectionCode As String) As Integer Implements IvwSectionByCodeDataAdapter.GetRecordCount
         Try
@@ -261,9 +262,9 @@ Public Class vwSectionByCodeDataAdapter
     Private Function GetInternalRecordCount(ByVal strSectionCode As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim sWhereString As String
-        sWhereString = " WHERE [QuoteSectionCode] = @strSectionCode"
+        sWhereString = " WHERE " & filterString & "  TM1.[QuoteSectionCode] = @strSectionCode"
 
-        scmdbuf = "SELECT COUNT(*) FROM [qQuoteSection]" + sWhereString + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [qQuoteSection] TM1" + sWhereString + "  "
         cmqQuoteSectionSelect1 = connDefault.GetCommand(scmdbuf, False)
 
         ' The parameter is added only when the command has none, so SetParameter(0, ...) always
@@ -301,9 +302,9 @@ Public Class vwSectionByCodeDataAdapter
         End If
 
         vwSectionByCodeSet = New vwSectionByCodeDataSet
-        Me.Fill(vwSectionByCodeSet)
+        Dim rowsLoaded As Integer = Me.Fill(vwSectionByCodeSet)
         dataSet.Merge(vwSectionByCodeSet)
-        Return 0
+        Return rowsLoaded
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwSectionByCodeDataAdapter.FillPage
@@ -328,7 +329,7 @@ Public Class vwSectionByCodeDataAdapter
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As vwSectionByCodeDataSet) As Integer Implements IvwSectionByCodeDataAdapter.Fill
         If (Not (Me.fillDataParameters) Is Nothing ) Then
-            Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString())
+            Return Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString())
         Else
             Throw New ArgumentException
         End If
@@ -362,8 +363,13 @@ Public Class vwSectionByCodeDataAdapter
         m_WhereString = " WHERE " & filterString & "  TM1.[QuoteSectionCode] = @strSectionCode"
 
         If maxRows >= 0 Then
+            ' Pages need a defined order, so an empty Order pages by QuoteSectionID.
+            Dim pageOrderString As String = orderString
+            If pageOrderString = "" Then
+                pageOrderString = " ORDER BY TM1.[QuoteSectionID]"
+            End If
             If startRow = 0 Then
-                scmdbuf = "SELECT TOP " + maxRows.ToString() + "  TM1.[QuoteSectionID], " & "TM1.[QuoteSectionCode], " & "TM1.[QuoteSectionDesc], " & "TM1.[QuoteSectionSubTotal]" & " FROM [qQuoteSection] TM1" + m_WhereString + "" + orderString + ""
+                scmdbuf = "SELECT TOP " + maxRows.ToString() + "  TM1.[QuoteSectionID], " & "TM1.[QuoteSectionCode], " & "TM1.[QuoteSectionDesc], " & "TM1.[QuoteSectionSubTotal]" & " FROM [qQuoteSection] TM1" + m_WhereString + "" + pageOrderString + ""
             Else
                 If m_WhereString.TrimEnd(" ") = "".TrimEnd(" ") Then
                     sWhereSep = " WHERE "
@@ -384,9 +390,8 @@ Public Class vwSectionByCodeDataAdapter
 
                 ' Example with startRow 20 and maxRows 10. The innermost query takes the first 20
                 ' IDs. The middle query takes the next 10 IDs not among those. The outer query
-                ' loads the full rows for those IDs and sorts them again. With an empty Order, SQL
-                ' Server gives TOP no defined order, so pages are stable only when Order is set.
-                scmdbuf = "SELECT TM1.[QuoteSectionID], " & "TM1.[QuoteSectionCode], " & "TM1.[QuoteSectionDesc], " & "TM1.[QuoteSectionSubTotal]" & " FROM [qQuoteSection] TM1" & " WHERE TM1.[QuoteSectionID] IN ( " & "SELECT TOP " + maxRows.ToString + " TM1.[QuoteSectionID] " & " FROM [qQuoteSection] TM1" + m_WhereString + "" + sWhereSep + "TM1.[QuoteSectionID] NOT IN ( " & "SELECT TOP " + startRow.ToString + " TM1.[QuoteSectionID] " & " FROM [qQuoteSection] TM1" + m_WhereString + "" + orderString + ")" & orderString & ")" & orderString + ""
+                ' loads the full rows for those IDs and sorts them again.
+                scmdbuf = "SELECT TM1.[QuoteSectionID], " & "TM1.[QuoteSectionCode], " & "TM1.[QuoteSectionDesc], " & "TM1.[QuoteSectionSubTotal]" & " FROM [qQuoteSection] TM1" & " WHERE TM1.[QuoteSectionID] IN ( " & "SELECT TOP " + maxRows.ToString + " TM1.[QuoteSectionID] " & " FROM [qQuoteSection] TM1" + m_WhereString + "" + sWhereSep + "TM1.[QuoteSectionID] NOT IN ( " & "SELECT TOP " + startRow.ToString + " TM1.[QuoteSectionID] " & " FROM [qQuoteSection] TM1" + m_WhereString + "" + pageOrderString + ")" & pageOrderString & ")" & pageOrderString + ""
 
             End If
         Else
@@ -515,9 +520,9 @@ Public Class vwSectionByCodeDataAdapter
         Me.m__QuoteSectionSubTotalIsNull = False
         Me.m_QuoteSectionSubTotal = 0
 
-        If Me.Transaction Is Nothing Then
-            ' When no transaction was set, the one stored in the thread's named data slot is used;
-            ' it may still be Nothing.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+            ' When no transaction was set, or the one held has ended, the one stored in the thread's
+            ' named data slot is used; it may still be Nothing.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
