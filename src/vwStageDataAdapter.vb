@@ -166,8 +166,8 @@ Public Class vwStageDataAdapter
 		End Get
 	End Property
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim tables As DataTable() = New DataTable(dataSet.Tables.Count) {}
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 	Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update
@@ -199,10 +199,10 @@ Public Class vwStageDataAdapter
 	Private Sub SetFillParameters(ByVal strStageDescription As String)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-
-			' Define the parameter value.
-			fillDataParameters(0).Value = strStageDescription
 		End If
+
+		' Define the parameter value.
+		fillDataParameters(0).Value = strStageDescription
 	End Sub
 
 	' Dataset typed strongly. Fill the relevant dataset from the database. This function return the number of add records.
@@ -212,9 +212,6 @@ Public Class vwStageDataAdapter
 	) As Integer Implements IvwStageDataAdapter.Fill
 		' Initialize the variables.
 		Initialize()
-		' The connection is taken after Initialize, because Initialize may pick up the
-		' transaction from the thread slot that is passed in here.
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		' Define the current dataset.
 		vwStageSet = dataSet
@@ -233,7 +230,11 @@ Public Class vwStageDataAdapter
 		reverseOrderString = GetOrderString(Order, False)
 
 		' Execute the main code
+		Dim rowsBefore As Integer = dataSet.qStage.Rows.Count
 		Try
+			' The connection is taken after Initialize, because Initialize may pick up the
+			' transaction from the thread slot that is passed in here.
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			' maxRows -1 means no paging: every matching row is loaded.
 			executePrivate(0, -1)
 		Finally
@@ -241,8 +242,7 @@ Public Class vwStageDataAdapter
 			Cleanup()
 		End Try
 
-		' Returns 0 whatever the number of rows loaded; use GetRecordCount for a count.
-		Return 0
+		Return dataSet.qStage.Rows.Count - rowsBefore
 	End Function
 
 	' Dataset typed strongly. Fill the relevant dataset from the database. This function return the record count.
@@ -254,7 +254,6 @@ Public Class vwStageDataAdapter
 	) As Integer Implements IvwStageDataAdapter.FillPage
 		' Initialize the variables.
 		Initialize()
-		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		' Define the current dataset.
 		vwStageSet = dataSet
@@ -271,6 +270,7 @@ Public Class vwStageDataAdapter
 
 		' Execute the main code
 		Try
+			connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 			' startRow is zero based and maxRows is the page size; a negative maxRows loads
 			' all rows.
 			executePrivate(startRow, maxRows)
@@ -301,9 +301,9 @@ Public Class vwStageDataAdapter
 	Private Function GetInternalRecordCount(ByVal strStageDescription As String) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-		' Counts only active stages whose description contains the search text.
-		Dim whereString As String = " WHERE ([StageDescription] like '%' + @strStageDescription + '%') AND ([StageIsActive] = 1)"
-		scmdbuf = "SELECT COUNT(*) FROM [qStage]" + whereString + "  "
+		' Counts only active stages whose description contains the search text and that pass Filter.
+		Dim whereString As String = " WHERE " & filterString & "  (TM1.[StageDescription] like '%' + @strStageDescription + '%') AND (TM1.[StageIsActive] = 1)"
+		scmdbuf = "SELECT COUNT(*) FROM [qStage] TM1" + whereString + "  "
 
 		' Use base class helper to create the Command object to create SqlCommand.
 		cmqStageSelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -348,10 +348,10 @@ Public Class vwStageDataAdapter
 
 		' Give an explicit default value for parameters.
 		Me.vwStageSet = New vwStageDataSet()
-		Me.Fill(vwStageSet)
+		Dim rowsLoaded As Integer = Me.Fill(vwStageSet)
 		dataSet.Merge(Me.vwStageSet)
 
-		Return 0
+		Return rowsLoaded
 	End Function
 
 	' Dataset generic. Fill the relevant dataset from the database. This function return the record count.
@@ -379,7 +379,7 @@ Public Class vwStageDataAdapter
 		' Define the current parameters.
 		If Not (Me.fillDataParameters Is Nothing) Then
 			' If parameters have been already defined, reuse them.
-			Fill(dataSet, fillDataParameters(0).Value.ToString())
+			Return Fill(dataSet, fillDataParameters(0).Value.ToString())
 		Else
 			' Thrown when no earlier call has created the fill parameters.
 			Throw New ArgumentException()
@@ -432,7 +432,7 @@ Public Class vwStageDataAdapter
 				scmdbuf = " SELECT * FROM ( SELECT  TM1.[StageID], TM1.[StageDescription], " & _
 						  "TM1.[StageIsActive], ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM   " & _
 						  "FROM [qStage] TM1 " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM " & _
-						  "BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+						  "BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			' Create the right SQL string
@@ -566,9 +566,9 @@ Public Class vwStageDataAdapter
 		m__StageIsActiveIsNull = False
 		m_StageIsActive = False
 
-		' An explicitly set Transaction wins. Only when none is set is the thread's named slot
-		' read, and the value found then stays on this instance for later calls.
-		If Me.Transaction Is Nothing Then
+		' An explicitly set Transaction wins while it is active. When none is set, or the one held
+		' has ended, the thread's named slot is read.
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
