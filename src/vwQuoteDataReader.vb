@@ -141,11 +141,11 @@ Implements IDisposable
         If Not Me.m_Disposed Then
             m_Disposed = True
             Try
-                qQuoteSelect3.Close()
+                If Me.qQuoteSelect3 IsNot Nothing Then qQuoteSelect3.Close()
 
             Finally
                 Try
-                    connDefault.Close()
+                    If Me.connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Me.Cleanup()
                 End Try
@@ -222,7 +222,7 @@ Implements IDisposable
     End Function
 
     Protected Sub Cleanup()
-        Me.dsDefault.Dispose()
+        If Me.dsDefault IsNot Nothing Then Me.dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -239,8 +239,9 @@ Implements IDisposable
         Me.lV11strCus = ""
         Me.lV12strSta = ""
 
-        ' The thread's transaction slot is used only when no transaction was assigned explicitly.
-        If Me.Transaction Is Nothing Then
+        ' The thread's transaction slot is used when no transaction was assigned explicitly, or
+        ' the one held has ended.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
     End Sub
