@@ -286,9 +286,9 @@ Public Class vwQuoteByQuoteIDDataReader
         m_Closed = False
         scmdbuf = ""
         m_WhereString = ""
-        ' A transaction set explicitly takes precedence; otherwise the one stored in the thread's
-        ' named data slot is joined, if any.
-        If Me.Transaction Is Nothing Then
+        ' A transaction set explicitly takes precedence while it is active; otherwise the one
+        ' stored in the thread's named data slot is joined, if any.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
