@@ -114,6 +114,8 @@ Public Class vwQuoteFollowupDataReader
     ''' current Order.
     ''' </summary>
     Public Overloads Function Open(ByVal  intQuoteID As Integer) as IDataReader
+        ' Releases the reader, connection and store of an earlier Open first.
+        Dispose()
         init_reader()
         m_Closed = false
         
@@ -252,9 +254,9 @@ Public Class vwQuoteFollowupDataReader
     scmdbuf = ""
     m_WhereString = ""
 
-        ' An explicitly set Transaction takes precedence. Otherwise the thread's slot transaction
-        ' is adopted and kept for later Opens.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction takes precedence while it is active. Otherwise the
+        ' thread's slot transaction is adopted.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     
