@@ -325,9 +325,9 @@ Public Class vwQuoteGetQuoteIDDataReader
         m_WhereString = ""
 
         ' Initialize transaction to the current transaction associated with the thread
-        If (Transaction Is Nothing) Then
-            ' The thread-slot transaction is used only when none was assigned. Once picked up, it
-            ' stays in the field for later calls on this instance.
+        If (Transaction Is Nothing OrElse Transaction.Connection Is Nothing) Then
+            ' The thread-slot transaction is used when none was assigned or the one held has
+            ' ended.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
