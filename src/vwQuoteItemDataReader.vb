@@ -269,9 +269,9 @@ Public Class vwQuoteItemDataReader
 		m_Closed = False
 		scmdbuf = ""
 		m_WhereString = ""
-        If Not Me.Transaction Is Nothing Then Exit Sub
-        ' A Transaction set by the caller wins, and only without one is the transaction taken from
-        ' the thread's named DeKlarit slot.
+        If Not Me.Transaction Is Nothing AndAlso Not Me.Transaction.Connection Is Nothing Then Exit Sub
+        ' A Transaction set by the caller wins while it is active, and only without one is the
+        ' transaction taken from the thread's named DeKlarit slot.
         Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))  'Deklarit Transaction Support
     End Sub
 End Class
