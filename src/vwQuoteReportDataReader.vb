@@ -231,9 +231,9 @@ Public Class vwQuoteReportDataReader
 		m_Closed = False
 		scmdbuf = ""
 		m_WhereString = ""
-		If Me.Transaction Is Nothing Then
-			' This falls back to the transaction stored in the named thread slot only when none
-			' was set explicitly.
+		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+			' This falls back to the transaction stored in the named thread slot when none was
+			' set explicitly or the one held has ended.
 			Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
 	End Sub
