@@ -199,9 +199,9 @@ Public Class vwReportQuotePreviewDataReader
         m_WhereString = ""
 
         ' use thread transaction
-        If Transaction Is Nothing Then
-            ' The thread's transaction slot is read only when no transaction was set explicitly.
-            ' Once assigned, it stays for later Opens.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' The thread's transaction slot is read when no transaction was set explicitly or the
+            ' one held has ended.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
