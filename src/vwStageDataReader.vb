@@ -56,6 +56,8 @@ Public Class vwStageDataReader
 
 	' init_reader: initialize the _reader variables
 	Private Sub init_reader()
+		' Release the reader, connection and store of an earlier Open.
+		Dispose()
 		' Initialize the variables.
 		Initialize()
 
