@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>
 ''' Read-only adapter over qUserContact joined to xContacts, loading rows into
-''' vwUserContactDataSet. Fill and FillPage always return 0, not the number of rows loaded.
+''' vwUserContactDataSet. Fill returns the number of rows loaded; FillPage returns 0.
 ''' </summary>
 Public Class vwUserContactDataAdapter
     Implements System.Data.IDataAdapter, IvwUserContactDataAdapter
@@ -148,8 +148,8 @@ Public Class vwUserContactDataAdapter
 
 
     Public Overridable Function [FillSchema](ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim dt(dataSet.Tables.Count) As System.Data.DataTable
-        dataSet.Tables.CopyTo(dt, dataSet.Tables.Count)
+        Dim dt(dataSet.Tables.Count - 1) As System.Data.DataTable
+        dataSet.Tables.CopyTo(dt, 0)
 
         Return dt
     End Function
@@ -214,11 +214,11 @@ Public Class vwUserContactDataAdapter
         Else
             vwUserContactSet = New vwUserContactDataSet()
 
-            Me.Fill(vwUserContactSet)
+            Dim rowsLoaded As Integer = Me.Fill(vwUserContactSet)
 
             dataSet.Merge(vwUserContactSet)
 
-            Return 0
+            Return rowsLoaded
         End If
     End Function
 
@@ -244,13 +244,14 @@ Public Class vwUserContactDataAdapter
         ' Initialize must run first. It may take the transaction from the thread slot, and
         ' GetReadWriteConnection needs that transaction.
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
         vwUserContactSet = dataSet
         rowqUserContact = vwUserContactSet.qUserContact.NewqUserContactRow
         ' Rebuilt on every fill so that changes to Order made after construction take effect.
         orderString = vwUserContactDataAdapter.GetOrderString(Order, True)
         reverseOrderString = vwUserContactDataAdapter.GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.qUserContact.Rows.Count
         Try
+            connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
             ' A maxRows of -1 selects the unpaged query, and the read loop never stops on a
             ' row count.
             executePrivate(0, -1)
@@ -258,7 +259,7 @@ Public Class vwUserContactDataAdapter
             ' Runs even when the query throws, so the data store is disposed either way.
             Me.Cleanup()
         End Try
-        Return 0
+        Return dataSet.qUserContact.Rows.Count - rowsBefore
 
     End Function
 
@@ -269,12 +270,12 @@ Public Class vwUserContactDataAdapter
     Public Overridable Overloads Function FillPage(ByVal dataSet As vwUserContactDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwUserContactDataAdapter.FillPage
 
         Initialize()
-        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
         vwUserContactSet = dataSet
         rowqUserContact = vwUserContactSet.qUserContact.NewqUserContactRow
         orderString = vwUserContactDataAdapter.GetOrderString(Order, True)
         reverseOrderString = vwUserContactDataAdapter.GetOrderString(Order, False)
         Try
+            connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
             executePrivate(startRow, maxRows)
         Finally
             Me.Cleanup()
@@ -292,7 +293,8 @@ Public Class vwUserContactDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts the rows of the join. The caller disposes the data store afterwards.
+    ''' Counts the rows of the join that pass Filter, as the fills do. The caller disposes the
+    ''' data store afterwards.
     ''' </summary>
     Private Function GetInternalRecordCount() As Integer
         Dim otherTablesStr As String
@@ -302,7 +304,7 @@ Public Class vwUserContactDataAdapter
 
         otherTablesStr = ""
 
-        scmdbuf = "SELECT COUNT(*) FROM ([qUserContact] T1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = T1.[ContactID])" + otherTablesStr + "  "
+        scmdbuf = "SELECT COUNT(*) FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" + filterString + otherTablesStr + "  "
 
         'Create the command.
         cmqUserContactSelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -335,9 +337,14 @@ Public Class vwUserContactDataAdapter
 
         'If a number of rows is specified, retrieve only those from a certain position.
         If maxRows >= 0 Then
+            ' Paging needs a fixed order, so an empty Order pages by UserContactID.
+            Dim pageOrderString As String = orderString
+            If pageOrderString = "" Then
+                pageOrderString = " ORDER BY TM1.[UserContactID]"
+            End If
 
             If startRow = 0 Then  'No count needed to get the first rows.
-                scmdbuf = "SELECT TOP " + maxRows.ToString + "  TM1.[UserContactID], TM1.[ContactID], T2.[ContactFirstName], T2.[ContactLastName] FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & m_WhereString & "" & orderString + ""
+                scmdbuf = "SELECT TOP " + maxRows.ToString + "  TM1.[UserContactID], TM1.[ContactID], T2.[ContactFirstName], T2.[ContactLastName] FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & m_WhereString & "" & pageOrderString + ""
             Else 'Need to compute and filter field list.
                 ' With no filter the NOT IN test has to open the WHERE clause. With a filter
                 ' it is joined to it with AND.
@@ -359,9 +366,9 @@ Public Class vwUserContactDataAdapter
                 ' The innermost query takes the first startRow keys in sort order, and the
                 ' middle one takes the next maxRows keys not among them. The outer query
                 ' fetches those rows and sorts them again. UserContactID must be unique for
-                ' this to work. Pages only line up when Order gives a stable sort, since
-                ' without ORDER BY SQL Server picks the TOP rows in no defined order.
-                scmdbuf = "SELECT TM1.[UserContactID], TM1.[ContactID], T2.[ContactFirstName], T2.[ContactLastName] FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID]) WHERE TM1.[UserContactID] IN ( SELECT TOP " + maxRows.ToString + " TM1.[UserContactID]  FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & m_WhereString & "" & sWhereSep & "TM1.[UserContactID] NOT IN ( SELECT TOP " + startRow.ToString + " TM1.[UserContactID]  FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & m_WhereString & "" & orderString + ")" + orderString + ")" + orderString + ""
+                ' this to work. Pages only line up when the sort is stable; with an empty
+                ' Order they are sorted by UserContactID.
+                scmdbuf = "SELECT TM1.[UserContactID], TM1.[ContactID], T2.[ContactFirstName], T2.[ContactLastName] FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID]) WHERE TM1.[UserContactID] IN ( SELECT TOP " + maxRows.ToString + " TM1.[UserContactID]  FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & m_WhereString & "" & sWhereSep & "TM1.[UserContactID] NOT IN ( SELECT TOP " + startRow.ToString + " TM1.[UserContactID]  FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & m_WhereString & "" & pageOrderString + ")" + pageOrderString + ")" + pageOrderString + ""
             End If
         Else
             scmdbuf = "SELECT TM1.[UserContactID], TM1.[ContactID], T2.[ContactFirstName], T2.[ContactLastName] FROM ([qUserContact] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & m_WhereString & "" & orderString + " "
@@ -444,7 +451,8 @@ Public Class vwUserContactDataAdapter
     End Property
 
     ''' <summary>
-    ''' Starts empty, so queries carry no ORDER BY until the caller adds OrderAttribute items.
+    ''' Starts empty, so unpaged queries carry no ORDER BY until the caller adds OrderAttribute
+    ''' items.
     ''' </summary>
     Private Sub Init_order_Qusercontact()
         Order = New ArrayList
@@ -484,9 +492,9 @@ Public Class vwUserContactDataAdapter
         m__ContactLastNameIsNull = False
         m_ContactLastName = ""
 
-        If Me.Transaction Is Nothing Then
-            ' Once taken from the slot, the transaction stays in the property, so later fills
-            ' on this adapter keep using it even if the slot changes.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+            ' Taken from the slot when none is set or the one held has ended, so later fills
+            ' do not run on a finished transaction.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
