@@ -66,6 +66,7 @@ Public Class vwUserContactDataReader
     End Property
 
     Public Function Open() As System.Data.IDataReader
+        Dispose()
         init_reader()
         m_Closed = False
 
@@ -93,17 +94,17 @@ Public Class vwUserContactDataReader
 
     ''' <summary>
     ''' m_Disposed is set first, so a second call does nothing. The nested Finally blocks close
-    ''' the connection and dispose the data store even if closing the reader throws. Open must
-    ''' have run first, because the reader and connection come from it.
+    ''' the connection and dispose the data store even if closing the reader throws. Whatever
+    ''' Open did not create is skipped.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                qUserContactSelect3.Close()
+                If qUserContactSelect3 IsNot Nothing Then qUserContactSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Me.Cleanup()
                 End Try
@@ -204,7 +205,7 @@ Public Class vwUserContactDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -214,9 +215,8 @@ Public Class vwUserContactDataReader
         scmdbuf = ""
         m_WhereString = ""
 
-        ' Once taken from the thread slot, the transaction stays in the property for later
-        ' Opens.
-        If Me.Transaction Is Nothing Then
+        ' Taken from the thread slot when none is set or the one held has ended.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
