@@ -246,8 +246,8 @@ Implements IDataAdapter, IvwUsersDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As System.Data.DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As System.Data.DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -277,11 +277,10 @@ Implements IDataAdapter, IvwUsersDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 
-        ' The count query applies neither the Filter property nor Order. When Filter is set, the
-        ' count can differ from the rows a fill returns.
-        Dim whereSearchString As String = " WHERE (T1.[UserName] like '%' + @strName + '%') AND (T2.[PrivilegeDescription] like '%' + @strDescription + '%') AND (T1.[UserIsActive] = @blnIsActive)"
+        ' The count query applies the Filter property as a fill does, but not Order.
+        Dim whereSearchString As String = " WHERE " + filterString + "  (TM1.[UserName] like '%' + @strName + '%') AND (T2.[PrivilegeDescription] like '%' + @strDescription + '%') AND (TM1.[UserIsActive] = @blnIsActive)"
 
-        scmdbuf = "SELECT COUNT(*) FROM ([xUsers] T1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = T1.[PrivilegeID])" + whereSearchString + "  "
+        scmdbuf = "SELECT COUNT(*) FROM ([xUsers] TM1 INNER JOIN [xPrivileges] T2 ON T2.[PrivilegeID] = TM1.[PrivilegeID])" + whereSearchString + "  "
 
         ' Create preparedCommand
         cmxUsersSelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -332,9 +331,9 @@ Implements IDataAdapter, IvwUsersDataAdapter
             Return Fill(vwUsersSet)
         Else
             vwUsersSet = New vwUsersDataSet
-            Fill(vwUsersSet)
+            Dim rowsLoaded As Integer = Fill(vwUsersSet)
             dataSet.Merge(vwUsersSet)
-            Return 0
+            Return rowsLoaded
         End If
     End Function
 
@@ -353,21 +352,20 @@ Implements IDataAdapter, IvwUsersDataAdapter
 
     ''' <summary>
     ''' Reuses the parameters from the last Fill, FillPage or GetRecordCount, or values set through
-    ''' GetFillParameters. Each needs a Value, and the third must parse as True or False. With no
-    ''' parameters yet this throws ArgumentException.
+    ''' GetFillParameters. The third must parse as True or False. With no parameters or values yet
+    ''' this throws ArgumentException.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As vwUsersDataSet) As Integer Implements IvwUsersDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
-            Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), Boolean.Parse(fillDataParameters(2).Value.ToString()))
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
+            Return Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), Boolean.Parse(fillDataParameters(2).Value.ToString()))
         Else
             Throw New ArgumentException()
         End If
-        ' Always returns 0, not the number of rows added.
         Return 0
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As vwUsersDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwUsersDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString(), Boolean.Parse(fillDataParameters(2).Value.ToString()), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -555,7 +553,7 @@ Implements IDataAdapter, IvwUsersDataAdapter
 
     ''' <summary>
     ''' Resets the per-call state before each fill. The transaction from the current thread's named
-    ''' data slot is used only when no Transaction was set explicitly.
+    ''' data slot is used when no Transaction was set explicitly, or when the one held has ended.
     ''' </summary>
     Private Sub Initialize()
         resourceManager = Deklarit.Utils.ResourceManager.Instance
@@ -594,7 +592,7 @@ Implements IDataAdapter, IvwUsersDataAdapter
         m_UserIsActive = False
 
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
@@ -612,9 +610,6 @@ Implements IDataAdapter, IvwUsersDataAdapter
         ' slot is the one the connection uses.
         Initialize()
 
-        ' get connection
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-
         ' set table
         vwUsersSet = dataSet
 
@@ -631,8 +626,12 @@ Implements IDataAdapter, IvwUsersDataAdapter
 
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
+        Dim rowsBefore As Integer = dataSet.xUsers.Rows.Count
 
         Try
+
+            ' get connection
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
             ' Start row 0 with maxRows -1 selects every matching row.
             executePrivate(0, -1)
@@ -645,7 +644,7 @@ Implements IDataAdapter, IvwUsersDataAdapter
         End Try
 
 
-        Return 0
+        Return dataSet.xUsers.Rows.Count - rowsBefore
     End Function
 
 #End Region
@@ -657,9 +656,6 @@ Implements IDataAdapter, IvwUsersDataAdapter
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As vwUsersDataSet, ByVal strName As String, ByVal strDescription As String, ByVal blnIsActive As Boolean, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IvwUsersDataAdapter.FillPage
         Initialize()
-
-        ' get connection
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         ' set table
         vwUsersSet = dataSet
@@ -679,6 +675,9 @@ Implements IDataAdapter, IvwUsersDataAdapter
         reverseOrderString = GetOrderString(Order, False)
 
         Try
+
+            ' get connection
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
             executePrivate(startRow, maxRows)
 
