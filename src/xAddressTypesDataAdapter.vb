@@ -137,8 +137,8 @@ Public Class xAddressTypesDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -198,7 +198,6 @@ Public Class xAddressTypesDataAdapter
 
     Public Overridable Function FillByAddressTypeID(ByVal dataSet As xAddressTypesDataSet, ByVal addressTypeID As Long) As Boolean Implements IxAddressTypesDataAdapter.FillByAddressTypeID
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
         ' XAddressTypesSet is an typed data set to hold information
         ' created inside XAddressTypesDataAdapter
@@ -209,6 +208,7 @@ Public Class xAddressTypesDataAdapter
         rowxAddressTypes.AddressTypeID = addressTypeID
 
         Try
+            connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
             LoadByAddressTypeID(0, -1)
             dataSet.AcceptChanges()
 
@@ -248,13 +248,13 @@ Public Class xAddressTypesDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As xAddressTypesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAddressTypesDataAdapter.FillPage
 
         InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
 
         ' XAddressTypesSet is an typed data set to hold information
         ' created inside XAddressTypesDataAdapter
 
         xAddressTypesSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
             ' Important, first call to create a new row before loading
             LoadChildXaddresstypes(startRow, maxRows)
             dataSet.AcceptChanges()
@@ -361,9 +361,9 @@ Public Class xAddressTypesDataAdapter
 
                 Next
 
-                ' Commit changes
-                dataSet.AcceptChanges()
+                ' Commit changes, then accept them, so a failed commit leaves them pending
                 connDefault.Commit()
+                dataSet.AcceptChanges()
 
             Catch ex As Exception
                 ' Roll back the partial changes and throw the exception
@@ -374,6 +374,7 @@ Public Class xAddressTypesDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -1092,9 +1093,10 @@ changed:
         IsModified = 0
         m_WhereString = ""
 
-        If Me.Transaction Is Nothing Then
-            ' With no transaction set, the adapter joins the one stored in the thread's named
-            ' data slot. This is the same slot name that is passed to the DataStore.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+            ' With no transaction set, or one that has ended, the adapter joins the one stored in
+            ' the thread's named data slot. This is the same slot name that is passed to the
+            ' DataStore.
             Me.Transaction = CType(Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
 
