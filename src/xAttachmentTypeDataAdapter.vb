@@ -129,8 +129,8 @@ Public Class xAttachmentTypeDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim ds(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(ds, dataSet.Tables.Count)
+        Dim ds(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(ds, 0)
         Return ds
     End Function
 
@@ -173,13 +173,13 @@ Public Class xAttachmentTypeDataAdapter
 
     Public Overridable Function FillByAttachmentTypeID(ByVal dataSet As xAttachmentTypeDataSet, ByVal attachmentTypeID As Int64) As Boolean Implements IxAttachmentTypeDataAdapter.FillByAttachmentTypeID
         Me.InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAttachmentTypeSet = dataSet
         ' The new row is not added here. It only carries the key into the scan, which fills it and
         ' adds it if the key exists.
         rowxAttachmentType = xAttachmentTypeSet.xAttachmentType.NewxAttachmentTypeRow
         rowxAttachmentType.AttachmentTypeID = attachmentTypeID
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             ' Starting at row 0 with no limit, this reads every row with this key.
             Me.LoadByAttachmentTypeID(0, -1)
             dataSet.AcceptChanges()
@@ -207,9 +207,9 @@ Public Class xAttachmentTypeDataAdapter
     End Function
     Public Overridable Function FillPage(ByVal dataSet As xAttachmentTypeDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxAttachmentTypeDataAdapter.FillPage
         Me.InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xAttachmentTypeSet = dataSet
         Try
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
             Me.LoadChildXattachmenttype(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -285,9 +285,10 @@ Public Class xAttachmentTypeDataAdapter
 
                     End If
                 Next
-                ' AcceptChanges runs only after every row has been written without an exception.
-                dataSet.AcceptChanges()
+                ' AcceptChanges runs only after every row has been written and committed without an
+                ' exception.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -295,6 +296,7 @@ Public Class xAttachmentTypeDataAdapter
                 Me.Cleanup()
             End Try
         Else
+            Me.Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -605,9 +607,9 @@ Public Class xAttachmentTypeDataAdapter
         m__AttachmentTypeDescriptionOriginal = New Object
         IsModified = 0
         m_WhereString = ""
-        ' When no transaction was set on the adapter, the one stored in the thread's named data
-        ' slot is joined, if there is one.
-        If Me.Transaction Is Nothing Then
+        ' When no transaction was set on the adapter, or the one set has ended, the one stored in
+        ' the thread's named data slot is joined, if there is one.
+        If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
             Me.Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
     End Sub
