@@ -155,6 +155,7 @@ Public Class xCompaniesDataAdapter
 		ByVal dataSet As xCompaniesDataSet, _
 		ByVal companyID As Int64) As Boolean Implements IxCompaniesDataAdapter.FillByCompanyID
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xCompaniesSet = dataSet
 
@@ -164,7 +165,6 @@ Public Class xCompaniesDataAdapter
 		rowxCompanies = xCompaniesSet.xCompanies.NewxCompaniesRow()
 		rowxCompanies.CompanyID = companyID
 
-		Try
 			LoadByCompanyID(0, -1)
 
 			dataSet.AcceptChanges()
@@ -189,13 +189,13 @@ Public Class xCompaniesDataAdapter
 		ByVal dataSet As xCompaniesDataSet, _
 		ByVal companyTypeID As Int64) As Integer Implements IxCompaniesDataAdapter.FillByCompanyTypeID
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xCompaniesSet = dataSet
 
 		rowxCompanies = xCompaniesSet.xCompanies.NewxCompaniesRow()
 		rowxCompanies.CompanyTypeID = companyTypeID
 
-		Try
 			LoadByCompanyTypeID(0, -1)
 
 			dataSet.AcceptChanges()
@@ -218,13 +218,13 @@ Public Class xCompaniesDataAdapter
 		ByVal startRow As Integer, _
 		ByVal maxRows As Integer) As Integer Implements IxCompaniesDataAdapter.FillPageByCompanyTypeID
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		xCompaniesSet = dataSet
 
 		rowxCompanies = xCompaniesSet.xCompanies.NewxCompaniesRow()
 		rowxCompanies.CompanyTypeID = companyTypeID
-		Try
 			LoadByCompanyTypeID(startRow, maxRows)
 
 			dataSet.AcceptChanges()
@@ -307,10 +307,10 @@ Public Class xCompaniesDataAdapter
 		ByVal maxRows As Integer) As Integer Implements IxCompaniesDataAdapter.FillPage
 
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xCompaniesSet = dataSet
 
-		Try
 			LoadChildXcompanies(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -373,10 +373,11 @@ Public Class xCompaniesDataAdapter
 	Public Overridable Overloads Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update, IxCompaniesDataAdapter.Update
 		Dim row As xCompaniesDataSet.xCompaniesRow
 
-		InitializeMembers()
 		' A data set that is not an xCompaniesDataSet makes CType throw InvalidCastException.
 		' Passing Nothing reaches the ArgumentException below.
-		xCompaniesSet = CType(dataSet, xCompaniesDataSet)
+		Dim updateSet As xCompaniesDataSet = CType(dataSet, xCompaniesDataSet)
+		InitializeMembers()
+		xCompaniesSet = updateSet
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		If Not xCompaniesSet Is Nothing Then
 			Try
@@ -400,8 +401,10 @@ Public Class xCompaniesDataAdapter
 						End If
 					End If
 				Next
-				dataSet.AcceptChanges()
+				' Row states are accepted only after the commit, so a failed commit leaves
+				' them pending.
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch e As Exception
 				connDefault.Rollback()
 				Throw e
@@ -409,6 +412,7 @@ Public Class xCompaniesDataAdapter
 				Cleanup()
 			End Try
 		Else
+			Cleanup()
 			Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 
@@ -1070,9 +1074,9 @@ Public Class xCompaniesDataAdapter
 		_Condition = False
 		IsModified = 0
 		m_WhereString = ""
-		' When no transaction was assigned, the transaction stored in the thread's named data
-		' slot is used. Work on that thread then joins it.
-		If Transaction Is Nothing Then
+		' When no transaction was assigned, or the one held has ended, the transaction stored in
+		' the thread's named data slot is used. Work on that thread then joins it.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 
 		End If
