@@ -23,10 +23,13 @@ Public Class xCompaniesDataReader
     End Sub
 
     ''' <summary>
-    ''' Every query or delete builds a fresh DataStore and clears the disposed flag, so Dispose must
-    ''' follow each call to release it.
+    ''' Every query or delete first releases what an earlier call still holds, then builds a fresh
+    ''' DataStore and clears the disposed flag, so Dispose must follow each call to release it.
     ''' </summary>
     Private Sub init_reader()
+        If Not m_Disposed AndAlso Not dsDefault Is Nothing Then Dispose()
+        xCompaniesSelect6 = Nothing
+        connDefault = Nothing
         Initialize()
         dsDefault = CType(New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", WeldaTra.Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName), DataStore)
         m_Disposed = False
