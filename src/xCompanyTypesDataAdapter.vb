@@ -115,8 +115,8 @@ Public Class xCompanyTypesDataAdapter
 
   Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-    Dim dataTables() As DataTable = New DataTable(dataSet.Tables.Count) {}
-    dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+    Dim dataTables() As DataTable = New DataTable(dataSet.Tables.Count - 1) {}
+    dataSet.Tables.CopyTo(dataTables, 0)
     Return dataTables
   End Function
 
@@ -178,6 +178,7 @@ Public Class xCompanyTypesDataAdapter
           ) As Boolean Implements IxCompanyTypesDataAdapter.FillByCompanyTypeID
 
     InitializeMembers()
+    Try
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     xCompanyTypesSet = dataSet
     ' This detached row only carries the key for the query parameter. It reaches the table only if
@@ -185,7 +186,6 @@ Public Class xCompanyTypesDataAdapter
     rowxCompanyTypes = xCompanyTypesSet.xCompanyTypes.NewxCompanyTypesRow()
     rowxCompanyTypes.CompanyTypeID = companyTypeID
 
-    Try
       LoadByCompanyTypeID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -217,9 +217,9 @@ Public Class xCompanyTypesDataAdapter
           ByVal maxRows As Integer _
           ) As Integer Implements IxCompanyTypesDataAdapter.FillPage
     InitializeMembers()
+    Try
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     xCompanyTypesSet = dataSet
-    Try
       LoadChildXcompanytypes(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -274,9 +274,10 @@ Public Class xCompanyTypesDataAdapter
   End Function
 
   Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update, IxCompanyTypesDataAdapter.Update
+    Dim updateSet As xCompanyTypesDataSet = DirectCast(dataSet, xCompanyTypesDataSet)
     InitializeMembers()
 
-    xCompanyTypesSet = DirectCast(dataSet, xCompanyTypesDataSet)
+    xCompanyTypesSet = updateSet
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
     If Not xCompanyTypesSet Is Nothing Then
@@ -301,10 +302,10 @@ Public Class xCompanyTypesDataAdapter
 
         Next
 
-        ' AcceptChanges runs only after every row has been written without error. A failed update
-        ' leaves the dataset's pending changes in place.
-        dataSet.AcceptChanges()
+        ' AcceptChanges runs only after every row has been written and committed. A failed update
+        ' or commit leaves the dataset's pending changes in place.
         connDefault.Commit()
+        dataSet.AcceptChanges()
       Catch e As Exception
         connDefault.Rollback()
         Throw e
@@ -312,6 +313,7 @@ Public Class xCompanyTypesDataAdapter
         Cleanup()
       End Try
     Else
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
 
@@ -889,9 +891,9 @@ Public Class xCompanyTypesDataAdapter
     IsModified = 0
     m_WhereString = ""
 
-    ' When no transaction was assigned, any transaction stored in the thread's named data slot is
-    ' joined. Work done on that thread then shares one transaction.
-    If (Transaction Is Nothing) Then
+    ' When no transaction was assigned, or the one held has ended, any transaction stored in the
+    ' thread's named data slot is joined. Work done on that thread then shares one transaction.
+    If (Transaction Is Nothing OrElse Transaction.Connection Is Nothing) Then
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
     End If
 
