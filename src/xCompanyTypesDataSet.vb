@@ -85,6 +85,7 @@ Public Class xCompanyTypesDataSet
         ' The clone is a new instance, so its field is rebound to the clone's own table rather
         ' than left empty.
         dataSet.InitVars()
+        dataSet.SchemaSerializationMode = Me.SchemaSerializationMode
         Return dataSet
     End Function
 
