@@ -88,8 +88,8 @@ Public Class xConfigurationsDataAdapter
         End Get
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim dta(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dta, dataSet.Tables.Count)
+        Dim dta(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dta, 0)
         Return dta
     End Function
     Public Overridable Function Fill(ByVal dataSet As xConfigurationsDataSet, ByVal dataRecord As IDataRecord) As Integer
@@ -130,13 +130,13 @@ Public Class xConfigurationsDataAdapter
     End Function
     Public Overridable Function FillByConfigurationKey(ByVal dataSet As xConfigurationsDataSet, ByVal configurationKey As String) As Boolean Implements IxConfigurationsDataAdapter.FillByConfigurationKey
         Me.InitializeMembers()
+        Try
         Me.connDefault = Me.dsDefault.GetReadWriteConnection(Transaction)
         Me.xConfigurationsSet = dataSet
         ' This row is never added as it stands; it only carries the key into the scan. The
         ' fetched values overwrite it before it is added to the table.
         rowxConfigurations = Me.xConfigurationsSet.xConfigurations.NewxConfigurationsRow
         rowxConfigurations.ConfigurationKey = configurationKey
-        Try
             Me.LoadByConfigurationKey(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -161,9 +161,9 @@ Public Class xConfigurationsDataAdapter
     End Function
     Public Overridable Function FillPage(ByVal dataSet As xConfigurationsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxConfigurationsDataAdapter.FillPage
         Me.InitializeMembers()
+        Try
         Me.connDefault = Me.dsDefault.GetReadWriteConnection(Transaction)
         Me.xConfigurationsSet = dataSet
-        Try
             Me.LoadChildXconfigurations(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -211,8 +211,9 @@ Public Class xConfigurationsDataAdapter
         Return Me.fillDataParameters
     End Function
     Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update, IxConfigurationsDataAdapter.Update
+        Dim updateSet As xConfigurationsDataSet = CType(dataSet, xConfigurationsDataSet)
         InitializeMembers()
-        Me.xConfigurationsSet = CType(dataSet, xConfigurationsDataSet)
+        Me.xConfigurationsSet = updateSet
         Me.connDefault = dsDefault.GetReadWriteConnection(Transaction)
         If Not Me.xConfigurationsSet Is Nothing Then
             Try
@@ -235,8 +236,10 @@ Public Class xConfigurationsDataAdapter
                         End If
                     End If
                 Next
-                dataSet.AcceptChanges()
+                ' Row states are accepted only after the commit, so a failed commit leaves
+                ' them pending.
                 Me.connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch te As System.Exception
                 Me.connDefault.Rollback()
                 Throw te
@@ -244,6 +247,7 @@ Public Class xConfigurationsDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -576,9 +580,10 @@ Public Class xConfigurationsDataAdapter
         m__ConfigurationPCOriginal = New Object
         IsModified = 0
         m_WhereString = ""
-        ' When no transaction was assigned, the one stored in the thread's named data slot is
-        ' used, so work started elsewhere on the same thread joins that transaction.
-        If Transaction Is Nothing Then Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+        ' When no transaction was assigned, or the one held has ended, the one stored in the
+        ' thread's named data slot is used, so work started elsewhere on the same thread joins
+        ' that transaction.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
     End Sub
 
     ''' <summary>
