@@ -218,6 +218,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillByContactID(ByVal dataSet As xContactsDataSet, ByVal contactID As Int64) As Boolean Implements IxContactsDataAdapter.FillByContactID
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -233,7 +234,6 @@ Public Class xContactsDataAdapter
         rowxContacts.ContactID = contactID
 
         ' Perform the load of the data.
-        Try
             ' AcceptChanges below marks every row of the data set Unchanged, including edits made
             ' before this call that were not yet saved.
             LoadByContactID(0, -1)
@@ -255,6 +255,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillByCompanyID(ByVal dataSet As xContactsDataSet, ByVal companyID As Int64) As Integer Implements IxContactsDataAdapter.FillByCompanyID
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -270,7 +271,6 @@ Public Class xContactsDataAdapter
         rowxContacts.CompanyID = companyID
 
         ' Perform the load of the data.
-        Try
             LoadByCompanyID(0, -1)
 
             ' Accept the changes.
@@ -288,6 +288,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillPageByCompanyID(ByVal dataSet As xContactsDataSet, ByVal companyID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxContactsDataAdapter.FillPageByCompanyID
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -301,7 +302,6 @@ Public Class xContactsDataAdapter
         rowxContacts.CompanyID = companyID
 
         ' Perform the load of the data.
-        Try
             LoadByCompanyID(startRow, maxRows)
 
             ' Accept the changes.
@@ -363,6 +363,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillBySalutationID(ByVal dataSet As xContactsDataSet, ByVal salutationID As Int64) As Integer Implements IxContactsDataAdapter.FillBySalutationID
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -376,7 +377,6 @@ Public Class xContactsDataAdapter
         rowxContacts.SalutationID = salutationID
 
         ' Perform the load of the data.
-        Try
             LoadBySalutationID(0, -1)
 
             ' Accept the changes.
@@ -393,6 +393,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillPageBySalutationID(ByVal dataSet As xContactsDataSet, ByVal salutationID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxContactsDataAdapter.FillPageBySalutationID
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -406,7 +407,6 @@ Public Class xContactsDataAdapter
         rowxContacts.SalutationID = salutationID
 
         ' Perform the load of the data.
-        Try
             LoadBySalutationID(startRow, maxRows)
 
             ' Accept the changes.
@@ -463,6 +463,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillByDepartmentID(ByVal dataSet As xContactsDataSet, ByVal departmentID As Int64) As Integer Implements IxContactsDataAdapter.FillByDepartmentID
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -476,7 +477,6 @@ Public Class xContactsDataAdapter
         rowxContacts.DepartmentID = departmentID
 
         ' Perform the load of the data.
-        Try
             LoadByDepartmentID(0, -1)
 
             ' Accept the changes.
@@ -493,6 +493,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillPageByDepartmentID(ByVal dataSet As xContactsDataSet, ByVal departmentID As Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxContactsDataAdapter.FillPageByDepartmentID
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -506,7 +507,6 @@ Public Class xContactsDataAdapter
         rowxContacts.DepartmentID = departmentID
 
         ' Perform the load of the data.
-        Try
             LoadByDepartmentID(startRow, maxRows)
 
             ' Accept the changes.
@@ -588,6 +588,7 @@ Public Class xContactsDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As xContactsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxContactsDataAdapter.FillPage
         ' Initialize.
         InitializeMembers()
+        Try
 
         ' The datastore provides a connection that is not bound to the transaction scope. It is ReadWrite
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -596,7 +597,6 @@ Public Class xContactsDataAdapter
         xContactsSet = dataSet
 
         ' Perform the load of the data.
-        Try
             LoadChildXcontacts(startRow, maxRows)
             ' Accept the changes.
             dataSet.AcceptChanges()
@@ -659,12 +659,13 @@ Public Class xContactsDataAdapter
     ''' the result is always 0, not a row count.
     ''' </summary>
     Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update, IxContactsDataAdapter.Update
-        ' Do the global environmental initialization.
-        InitializeMembers()
-
         ' CType throws InvalidCastException for a DataSet of any other type; only Nothing reaches
         ' the ArgumentException below.
-        xContactsSet = CType(dataSet, xContactsDataSet)
+        Dim updateSet As xContactsDataSet = CType(dataSet, xContactsDataSet)
+
+        ' Do the global environmental initialization.
+        InitializeMembers()
+        xContactsSet = updateSet
 
         ' Create a connection.
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -691,11 +692,12 @@ Public Class xContactsDataAdapter
                         End If
                     End If
                 Next
-                ' Runs only after every row was written; it drops deleted rows from the table and
-                ' turns added and modified rows Unchanged, so a second Update call writes nothing.
-                dataSet.AcceptChanges()
                 ' Commit the transaction on dsDefault.
                 connDefault.Commit()
+                ' Runs only after every row was written and committed; it drops deleted rows from
+                ' the table and turns added and modified rows Unchanged, so a second Update call
+                ' writes nothing.
+                dataSet.AcceptChanges()
             Catch e As Exception
                 ' A problem occurred. Rollback the transaction.
                 connDefault.Rollback()
@@ -706,6 +708,7 @@ Public Class xContactsDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -1811,10 +1814,10 @@ Public Class xContactsDataAdapter
         ' Redefine the environment
         IsModified = 0
         m_WhereString = ""
-        ' Only an unset Transaction is filled from the named thread data slot, and it stays
-        ' Nothing when the slot holds nothing; once captured it is kept on this instance for every
-        ' later call, since nothing here clears it.
-        If Transaction Is Nothing Then
+        ' An unset or ended Transaction is filled from the named thread data slot, and it stays
+        ' Nothing when the slot holds nothing; a running one is kept on this instance for later
+        ' calls.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             ' Acquire the transaction slot
             Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
