@@ -148,6 +148,7 @@ Public Class xCountriesDataAdapter
 	Public Overridable Overloads Function FillByCountryID(dataSet As xCountriesDataSet, countryID As Long ) As Boolean Implements IxCountriesDataAdapter.FillByCountryID
 		InitializeMembers()
 
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xCountriesSet = dataset
 		' This detached row only carries the key into ScanByCountryID and is never added to
@@ -155,7 +156,6 @@ Public Class xCountriesDataAdapter
 		rowxCountries = xCountriesSet.xCountries.NewxCountriesRow()
 		rowxCountries.CountryID = countryID
 
-		Try
 			LoadByCountryID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -188,10 +188,10 @@ Public Class xCountriesDataAdapter
 
 	Public Overridable Function FillPage(dataset As xCountriesDataSet, startRow As Integer, maxRows As Integer) As Integer Implements IxCountriesDataAdapter.FillPage
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xCountriesSet = dataset
 
-		Try
 			LoadChildXcountries(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -241,8 +241,9 @@ Public Class xCountriesDataAdapter
 	End Function
 	
 	Public Overridable Function Update(dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Update, IxCountriesDataAdapter.Update
+		Dim updateSet As xCountriesDataSet = dataSet
 		InitializeMembers()
-		xCountriesSet = dataSet
+		xCountriesSet = updateSet
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		If Not xCountriesSet Is Nothing Then
@@ -270,11 +271,11 @@ Public Class xCountriesDataAdapter
 					End If
 				Next
 				
-				' Reached only when every row succeeded. On a failure the catch rolls back and
-				' the rows keep their pending state for a retry.
-				dataSet.AcceptChanges()
-					
 				connDefault.Commit()
+					
+				' Reached only when every row succeeded and the commit went through. On a
+				' failure the catch rolls back and the rows keep their pending state for a retry.
+				dataSet.AcceptChanges()
 			Catch ex As Exception
 				connDefault.Rollback()
 
@@ -283,6 +284,7 @@ Public Class xCountriesDataAdapter
 				Cleanup()
 			End Try
 		Else
+			Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 
@@ -854,9 +856,9 @@ Gx_mode = sMode9
 			IsModified = 0
 			m_WhereString = ""
 
-		If transaction is Nothing then
-			' With no transaction set, the ambient one is taken from the thread's named data
-			' slot, if one was stored there.
+		If transaction is Nothing OrElse transaction.Connection Is Nothing then
+			' With no transaction set, or once the one set has ended, the ambient one is taken
+			' from the thread's named data slot, if one was stored there.
 			transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
