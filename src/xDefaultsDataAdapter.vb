@@ -226,6 +226,7 @@ Public Class xDefaultsDataAdapter
 
 		InitializeMembers()
 
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xDefaultsSet = dataSet
 
@@ -235,7 +236,6 @@ Public Class xDefaultsDataAdapter
 
 		rowxDefaults.DefaultID = defaultID
 
-		Try
 			LoadByDefaultID(0, -1)
 
 			dataSet.AcceptChanges()
@@ -270,10 +270,10 @@ Public Class xDefaultsDataAdapter
 	Overridable Function FillPage(ByVal dataSet As WeldaTra.xDefaultsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxDefaultsDataAdapter.FillPage
 		InitializeMembers()
 
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xDefaultsSet = dataSet
 
-		Try
 			LoadChildXdefaults(startRow, maxRows)
 
 			dataSet.AcceptChanges()
@@ -363,9 +363,11 @@ Public Class xDefaultsDataAdapter
 					End If
 				Next
 
-				dataSet.AcceptChanges()
-
 				connDefault.Commit()
+
+				' Row states are accepted only after the commit, so a failed commit leaves them
+				' pending.
+				dataSet.AcceptChanges()
 			Catch e As Exception
 				' Any failure in any row undoes every statement of this call and passes the
 				' exception on.
@@ -843,9 +845,9 @@ Public Class xDefaultsDataAdapter
 
 		m_WhereString = ""
 
-		If (Me.Transaction Is Nothing) Then
-			' When no transaction was assigned, one stored in the thread's named slot is used. The
-			' DataStore above is given the same slot name.
+		If (Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing) Then
+			' When no transaction was assigned, or the one held has ended, one stored in the
+			' thread's named slot is used. The DataStore above is given the same slot name.
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
