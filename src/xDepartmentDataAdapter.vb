@@ -161,7 +161,7 @@ Public Class xDepartmentDataAdapter
     
     ''' <summary>
     ''' When this is left empty, Initialize fills it from the transaction stored in the thread's
-    ''' named data slot. Once set, it stays for later calls.
+    ''' named data slot. Once set, it stays for later calls until it has ended.
     ''' </summary>
     Public Property Transaction() As IDbTransaction 
         Get
@@ -277,11 +277,11 @@ Public Class xDepartmentDataAdapter
     
     Public Overridable Function FillByDepartmentID(ByVal dataSet As xDepartmentDataSet , ByVal departmentID As Long) as Boolean Implements IxDepartmentDataAdapter.FillByDepartmentID
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xDepartmentSet = dataSet
         rowxDepartment = xDepartmentSet.xDepartment.NewxDepartmentRow()
         rowxDepartment.DepartmentID = departmentID
-        Try
             LoadByDepartmentID(0,- 1)
             dataSet.AcceptChanges()
             
@@ -329,9 +329,9 @@ Public Class xDepartmentDataAdapter
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As xDepartmentDataSet , ByVal startRow as Integer, ByVal maxRows as Integer) as Integer Implements IxDepartmentDataAdapter.FillPage
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xDepartmentSet = dataSet
-        Try
             
             LoadChildXdepartment (startRow, maxRows)
             dataSet.AcceptChanges()
@@ -405,12 +405,13 @@ Public Class xDepartmentDataAdapter
     
     ''' <summary>
     ''' All changed rows are saved in one transaction. Any exception rolls every row back and is
-    ''' rethrown, and AcceptChanges runs only after every row succeeded.
+    ''' rethrown, and AcceptChanges runs only after every row succeeded and the commit went through.
     ''' </summary>
     Public Overridable Function Update(ByVal dataSet As DataSet ) as Integer Implements IDataAdapter.Update, IxDepartmentDataAdapter.Update
+        Dim updateSet As xDepartmentDataSet = CType(dataSet, xDepartmentDataSet)
         InitializeMembers()
         
-        xDepartmentSet = CType(dataSet, xDepartmentDataSet)
+        xDepartmentSet = updateSet
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         If Not xDepartmentSet Is Nothing  Then  
             Try
@@ -435,8 +436,8 @@ Public Class xDepartmentDataAdapter
                     
                 Next
                 
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
                 
             Catch OriginalException as Exception
                 connDefault.Rollback()
@@ -446,7 +447,8 @@ Public Class xDepartmentDataAdapter
             End Try  
             
         Else
-            ' A null dataset is rejected here, after the store and connection were already set up.
+            ' A null dataset is rejected here; the store and connection already set up are released.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         
@@ -945,7 +947,7 @@ Public Class xDepartmentDataAdapter
         IsModified = 0
         
         m_WhereString = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             ' Picks up a transaction another component stored in this thread's named slot, so
             ' reads and writes join it.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)),System.Data.IDbTransaction)
