@@ -45,6 +45,10 @@ Public Class xDepartmentDataReader
     End Sub
 
     Private Sub init_reader()
+        ' An earlier Open not yet closed is released first.
+        If Not m_Disposed AndAlso Not dsDefault Is Nothing Then Dispose()
+        xDepartmentSelect5 = Nothing
+        connDefault = Nothing
         Initialize()
 
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -143,9 +147,9 @@ Public Class xDepartmentDataReader
         m_Closed = False
         scmdbuf = ""
 
-        If Transaction Is Nothing Then
-            ' Picks up a transaction already stored in this thread's slot when none was set,
-            ' so the reader joins it.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+            ' Picks up a transaction already stored in this thread's slot when none was set, or
+            ' the one set has ended, so the reader joins it.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
