@@ -34,6 +34,10 @@ Public Class xErrorLoggingDataReader
     End Sub
 
     Private Sub init_reader()
+        ' An earlier Open not yet closed is released first.
+        If Not m_Disposed AndAlso dsDefault IsNot Nothing Then Dispose()
+        xErrorLoggingSelect5 = Nothing
+        connDefault = Nothing
         Initialize()
 
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -128,9 +132,9 @@ Public Class xErrorLoggingDataReader
         m_Closed = False
         scmdbuf = ""
 
-        ' An explicitly assigned Transaction wins. Otherwise the one stored in the thread's named
-        ' slot is joined, if any.
-        If Transaction Is Nothing Then _
+        ' An explicitly assigned Transaction wins while it runs. Otherwise, or once it has ended,
+        ' the one stored in the thread's named slot is joined, if any.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then _
                                         Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 
     End Sub
