@@ -155,6 +155,7 @@ Public Class xLicenseServerDataAdapter
   Public Overridable Function FillByLicenseServerKey(ByVal dataSet As xLicenseServerDataSet, _
                           ByVal licenseServerKey as String) As Boolean Implements IxLicenseServerDataAdapter.FillByLicenseServerKey
     InitializeMembers()
+    Try
     'Connect to Default Database
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     ' Connect to Tables
@@ -164,7 +165,6 @@ Public Class xLicenseServerDataAdapter
     rowxLicenseServer = xLicenseServerSet.xLicenseServer.NewxLicenseServerRow 
     rowxLicenseServer.LicenseServerKey = licenseServerKey
     
-    Try
       LoadByLicenseServerKey(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -202,11 +202,11 @@ Public Class xLicenseServerDataAdapter
                           ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxLicenseServerDataAdapter.FillPage
     ' Populates a new xLicenseServerDataSet with data
     InitializeMembers()
+    Try
     'Connect to Default Database
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
     ' Connect to Tables
     xLicenseServerSet = dataSet
-    Try
       LoadChildXlicenseserver(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -313,6 +313,7 @@ Public Class xLicenseServerDataAdapter
     Else
       ' Only a Nothing argument gets here, because other DataSet types already failed the CType
       ' above.
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -759,10 +760,10 @@ Public Class xLicenseServerDataAdapter
     IsModified = 0
     m_WhereString = ""
 
-    ' When no transaction was assigned, the one stored in the thread's named data slot for
-    ' DeklaritTransaction is used. The adapter then takes part in a transaction opened elsewhere
-    ' on the same thread.
-    If Transaction Is Nothing Then
+    ' When no transaction was assigned, or the one held has ended, the one stored in the thread's
+    ' named data slot for DeklaritTransaction is used. The adapter then takes part in a
+    ' transaction opened elsewhere on the same thread.
+    If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
     End If
   End Sub
