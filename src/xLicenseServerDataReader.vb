@@ -149,9 +149,9 @@ Implements IDisposable
 
 		scmdbuf = ""
 
-		If Transaction Is Nothing Then
-			' An explicitly set Transaction wins; otherwise the one stored in the thread's named
-			' data slot is joined, which may be Nothing.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+			' An explicitly set Transaction that has not ended wins; otherwise the one stored in the
+			' thread's named data slot is joined, which may be Nothing.
 			Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
 		End If
 
