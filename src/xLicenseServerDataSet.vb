@@ -84,6 +84,7 @@ Public Class xLicenseServerDataSet
     Public Overrides Function Clone() As DataSet
         Dim cln As xLicenseServerDataSet = CType(MyBase.Clone, xLicenseServerDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
 
@@ -396,7 +397,7 @@ Public Class xLicenseServerDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "xLicenseServerDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
