@@ -137,6 +137,7 @@ Public Class xLicensesDataAdapter
 
       InitializeMembers()
 
+      Try
       connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       xLicensesSet = dataSet
 
@@ -146,7 +147,6 @@ Public Class xLicensesDataAdapter
 
       rowxLicenses.LicenseKey = licenseKey
 
-      Try
 
          LoadByLicenseKey(0, -1)
          dataSet.AcceptChanges()
@@ -190,9 +190,9 @@ Public Class xLicensesDataAdapter
       ' not the number of rows loaded.
       InitializeMembers()
 
+      Try
       connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
       xLicensesSet = dataSet
-      Try
          LoadChildXlicenses(startRow, maxRows)
          dataSet.AcceptChanges()
       Finally
@@ -291,13 +291,13 @@ Public Class xLicensesDataAdapter
 
             Next
 
-            ' Row states are accepted only after every row has been written. An exception thrown
-            ' earlier, including one thrown by an event handler, rolls back the whole transaction
-            ' and leaves the row states as they were.
-            dataSet.AcceptChanges()
-
             ' Committing
             connDefault.Commit()
+
+            ' Row states are accepted only after every row has been written and committed. An
+            ' exception thrown earlier, including one thrown by an event handler or by the commit,
+            ' rolls back the whole transaction and leaves the row states as they were.
+            dataSet.AcceptChanges()
 
          Catch e As Exception
             ' Rollback transaction
@@ -309,6 +309,7 @@ Public Class xLicensesDataAdapter
             Me.Cleanup()
          End Try
       Else
+         Me.Cleanup()
          Throw New ArgumentException(resourceManager.GetString("nulldset"))
       End If
 
@@ -876,10 +877,10 @@ Public Class xLicensesDataAdapter
       IsModified = 0
       m_WhereString = ""
 
-      ' An explicitly assigned Transaction takes precedence. Otherwise the transaction stored in
-      ' the DeKlarit thread slot is picked up, so work on the same thread joins it. Once assigned,
-      ' it stays for later calls on this instance.
-      If Transaction Is Nothing Then
+      ' An explicitly assigned Transaction takes precedence while it has not ended. Otherwise the
+      ' transaction stored in the DeKlarit thread slot is picked up, so work on the same thread
+      ' joins it.
+      If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 
          Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
 
