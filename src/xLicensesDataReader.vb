@@ -23,6 +23,9 @@ Public Class xLicensesDataReader
 	Private xLicensesSelect5 As System.Data.IDataReader
 
     Private Sub init_reader()
+		If dsDefault IsNot Nothing Then
+			Dispose()
+		End If
 		Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler(), 
             "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -83,7 +86,9 @@ Public Class xLicensesDataReader
             ' The connection is closed and the data store disposed even if closing the reader
             ' throws.
             Try
-                connDefault.Close()
+                If connDefault IsNot Nothing Then
+                    connDefault.Close()
+                End If
             Finally
                 Cleanup()
             End Try
@@ -95,15 +100,17 @@ Public Class xLicensesDataReader
     End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then
+			dsDefault.Dispose()
+		End If
 	End Sub
 
 	Private Sub Initialize()
 		m_Disposed = False
 		m_Closed = False
 		scmdbuf = ""
-        ' A transaction the caller set explicitly wins; otherwise the one stored in the thread's
-        ' named slot is joined.
-        If (Transaction Is Nothing) Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+        ' A transaction the caller set explicitly wins while it has not ended; otherwise the one
+        ' stored in the thread's named slot is joined.
+        If (Transaction Is Nothing OrElse Transaction.Connection Is Nothing) Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
 	End Sub
 End Class
