@@ -26,7 +26,7 @@ Public Class xPostcodesDataAdapter
 
 	''' <summary>
 	''' A transaction assigned here is kept across calls; InitializeMembers only fills it in when it
-	''' is Nothing.
+	''' is Nothing or has ended.
 	''' </summary>
 	Public Property Transaction() As System.Data.IDbTransaction
 		Get
@@ -120,13 +120,13 @@ Public Class xPostcodesDataAdapter
     ' Fills the table based on the information sent in the key fields
     Public Overridable Overloads Function FillByPostcodeID(ByVal dataSet As xPostcodesDataSet, ByVal postcodeID As Long) As Boolean Implements IxPostcodesDataAdapter.FillByPostcodeID
         InitializeMembers()
+        Try
         Me.connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xPostcodesSet = dataSet
         ' The detached row carries the key into ScanByPostcodeID's parameter. If the key is found,
         ' this same row is filled and added to the table; otherwise it is never added.
         Me.rowxPostcodes = xPostcodesSet.xPostcodes.NewxPostcodesRow
         Me.rowxPostcodes.PostcodeID = postcodeID
-        Try
             LoadByPostcodeID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -156,9 +156,9 @@ Public Class xPostcodesDataAdapter
     ' Fills the table with all the records in the database for the periods defined by the startRow and maxRows parameters
     Public Overridable Overloads Function FillPage(ByVal dataSet As xPostcodesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxPostcodesDataAdapter.FillPage
         Me.InitializeMembers()
+        Try
         Me.connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xPostcodesSet = dataSet
-        Try
             Me.LoadChildXpostcodes(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -757,10 +757,10 @@ Public Class xPostcodesDataAdapter
         Me.m__PostcodeNumberOriginal = New Object
         Me.IsModified = 0
         Me.m_WhereString = ""
-        ' When no transaction was assigned, the one stored in the thread's named data slot is
-        ' used. This lets adapters on the same thread join one transaction, and the value stays
-        ' Nothing if the slot is empty.
-        If (Transaction Is Nothing) Then
+        ' When no transaction was assigned, or the one held has ended, the one stored in the
+        ' thread's named data slot is used. This lets adapters on the same thread join one
+        ' transaction, and the value stays Nothing if the slot is empty.
+        If (Transaction Is Nothing OrElse Transaction.Connection Is Nothing) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
