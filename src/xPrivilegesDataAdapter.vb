@@ -121,13 +121,13 @@ Public Class xPrivilegesDataAdapter
 
     Overloads Public Overridable Function FillByPrivilegeID(ByVal dataSet As xPrivilegesDataSet, ByVal privilegeID As Long) As Boolean Implements IxPrivilegesDataAdapter.FillByPrivilegeID
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.xPrivilegesSet = dataSet
         ' A row carrying only the key feeds @PrivilegeID in ScanByPrivilegeID. It enters the
         ' table only if the database returns a match.
         rowxPrivileges = xPrivilegesSet.xPrivileges.NewxPrivilegesRow()
         rowxPrivileges.PrivilegeID = privilegeID
-        Try
             LoadByPrivilegeID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -156,9 +156,9 @@ Public Class xPrivilegesDataAdapter
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As xPrivilegesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxPrivilegesDataAdapter.FillPage
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Me.xPrivilegesSet = dataSet
-        Try
             LoadChildXprivileges(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -218,7 +218,7 @@ Public Class xPrivilegesDataAdapter
         End If
         Try
             ' Any exception rolls back every row written so far and is rethrown. AcceptChanges is
-            ' reached only after every row has succeeded.
+            ' reached only after every row has succeeded and the commit has gone through.
             connDefault.BeginTransaction()
             For Each row As xPrivilegesDataSet.xPrivilegesRow In xPrivilegesSet.xPrivileges
                 rowxPrivileges = row
@@ -233,8 +233,8 @@ Public Class xPrivilegesDataAdapter
                     End If
                 End If
             Next
-            dataSet.AcceptChanges()
             connDefault.Commit()
+            dataSet.AcceptChanges()
         Catch
             connDefault.Rollback()
             Throw
@@ -586,9 +586,9 @@ Public Class xPrivilegesDataAdapter
         resourceManagerTables = New System.Resources.ResourceManager("Tables", System.Reflection.Assembly.GetExecutingAssembly())
         RcdFound3 = 0
         _Gxremove = False
-        ' When no transaction is running yet, the one stored in the thread's named data slot is
-        ' joined.
-        If daCurrentTransaction Is Nothing Then
+        ' When no transaction is running yet, or the one held has ended, the one stored in the
+        ' thread's named data slot is joined.
+        If daCurrentTransaction Is Nothing OrElse daCurrentTransaction.Connection Is Nothing Then
             daCurrentTransaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
