@@ -153,13 +153,13 @@ Public Class xSalutationDataAdapter
 
 	Public Overridable Function FillBySalutationID(ByVal dataSet As xSalutationDataSet, ByVal salutationID As Long) As Boolean Implements IxSalutationDataAdapter.FillBySalutationID
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xSalutationSet = dataSet
 		' The new row only carries the key into the query. It joins the table only if a record is
 		' read.
 		rowxSalutation = xSalutationSet.xSalutation.NewxSalutationRow()
 		rowxSalutation.SalutationID = salutationID
-		Try
 			LoadBySalutationID(0, -1)
 			dataSet.AcceptChanges()
 		Finally
@@ -191,9 +191,9 @@ Public Class xSalutationDataAdapter
 
 	Public Overridable Function FillPage(ByVal dataSet As xSalutationDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxSalutationDataAdapter.FillPage
 		InitializeMembers()
+		Try
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		xSalutationSet = dataSet
-		Try
 			LoadChildXsalutation(startRow, maxRows)
 			dataSet.AcceptChanges()
 		Finally
@@ -271,8 +271,8 @@ Public Class xSalutationDataAdapter
 					End If
 				Next
 
-				dataSet.AcceptChanges()
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -636,9 +636,9 @@ Public Class xSalutationDataAdapter
 		m__SalutationNameOriginal = New Object()
 		IsModified = 0
 		m_WhereString = ""
-		' With no explicit transaction, the adapter uses the one stored in the thread's named data
-		' slot.
-		If Transaction Is Nothing Then
+		' With no explicit transaction, or when the one held has ended, the adapter uses the one
+		' stored in the thread's named data slot.
+		If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If
 	End Sub
