@@ -224,6 +224,7 @@ Public Class xSalutationDataSet
         Dim cln As xSalutationDataSet = CType(MyBase.Clone, xSalutationDataSet)
 
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
 
         Return cln
     End Function
