@@ -158,6 +158,7 @@ Public Class xStatesDataAdapter
     ''' </summary>
     Public Overridable Overloads Function FillByStateID(ByVal dataSet As xStatesDataSet, ByVal stateID As Long) As Boolean Implements IxStatesDataAdapter.FillByStateID
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xStatesSet = dataSet
         ' This row is not added to the table yet. It only carries StateID into the query
@@ -165,7 +166,6 @@ Public Class xStatesDataAdapter
         rowxStates = xStatesSet.xStates.NewxStatesRow()
         rowxStates.StateID = stateID
 
-        Try
             LoadByStateID(0, -1)
             dataSet.AcceptChanges()
 
@@ -202,9 +202,9 @@ Public Class xStatesDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As xStatesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxStatesDataAdapter.FillPage
 
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xStatesSet = dataSet
-        Try
             LoadChildXstates(startRow, maxRows)
             dataSet.AcceptChanges()
 
@@ -296,8 +296,8 @@ Public Class xStatesDataAdapter
                         End If
                     End If
                 Next
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -309,6 +309,7 @@ Public Class xStatesDataAdapter
 
         ' Reached only when dataSet is Nothing; a DataSet of another type already fails in the
         ' CType above.
+        Cleanup()
         Throw New ArgumentException(m_resourceManager.GetString("nulldset"))
     End Function
 
@@ -635,10 +636,10 @@ Public Class xStatesDataAdapter
         m_WhereString = ""
 
 
-        ' When no transaction was set, the one stored in the named thread slot is taken, so
-        ' this adapter joins a transaction begun elsewhere on the same thread. Once taken, it
-        ' stays on this instance for later calls.
-        If Transaction Is Nothing Then
+        ' When no transaction was set, or the one held has ended, the one stored in the named
+        ' thread slot is taken, so this adapter joins a transaction begun elsewhere on the same
+        ' thread.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
