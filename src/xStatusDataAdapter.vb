@@ -916,9 +916,9 @@ Private Sub Initialize()
 	m__StatusNameOriginal = New Object
 	IsModified = 0
 	m_WhereString = ""
-				If Transaction Is Nothing Then
-		' When no transaction was set, the one stored in the thread's named data slot is
-		' joined. Commands then run inside the caller's ambient transaction.
+				If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
+		' When no transaction was set, or the one held has ended, the one stored in the thread's
+		' named data slot is joined. Commands then run inside the caller's ambient transaction.
 		Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 	End If
 End Sub
