@@ -22,6 +22,9 @@ Public Class xStatusDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If dsDefault IsNot Nothing Then
+			Dispose()
+		End If
 		Initialize()
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
@@ -102,10 +105,10 @@ Public Class xStatusDataReader
 			m_Disposed = False
 			m_Closed = False
 			scmdbuf = ""
-			If Me.Transaction Is Nothing Then  
-				' When no transaction was set, one stored in the thread's named data slot is
-				' adopted, so a reader opened on that thread joins the transaction already
-				' running there.
+			If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+				' When no transaction was set, or the one held has ended, one stored in the
+				' thread's named data slot is adopted, so a reader opened on that thread joins the
+				' transaction already running there.
 				Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
 			End If 
 	End Sub
