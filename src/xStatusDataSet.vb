@@ -79,6 +79,7 @@ Public Class xStatusDataSet
     Public Overrides Function Clone() As DataSet
         Dim cln As xStatusDataSet = CType(MyBase.Clone, xStatusDataSet)
         cln.InitVars()
+        cln.SchemaSerializationMode = Me.SchemaSerializationMode
         Return cln
     End Function
     ''' <summary>
