@@ -123,13 +123,13 @@ Public Class xSuburbsDataAdapter
 
         ' Fill xSuburbs(...)
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xSuburbsSet = dataSet
         ' This detached row only carries the key, which ScanBySuburbID reads as @SuburbID. It is
         ' never added to the table itself.
         rowxSuburbs = xSuburbsSet.xSuburbs.NewxSuburbsRow
         rowxSuburbs.SuburbID = suburbID
-        Try
             LoadBySuburbID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -167,9 +167,9 @@ Public Class xSuburbsDataAdapter
 
         ' Fill xSuburbs(...)
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xSuburbsSet = dataSet
-        Try
             LoadChildXsuburbs(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -306,10 +306,10 @@ Public Class xSuburbsDataAdapter
                     End If
 
                 End Try
-                ' Accept the changes
-                dataSet.AcceptChanges()
                 ' Commit transaction
                 connDefault.Commit()
+                ' Accept the changes
+                dataSet.AcceptChanges()
             Catch e As System.Exception
                 ' Rollback any active transaction and end the session
                 connDefault.Rollback()
@@ -914,9 +914,9 @@ Public Class xSuburbsDataAdapter
         m_WhereString = ""
 
 
-        ' An explicitly set transaction wins. Otherwise the transaction stored in the thread's
-        ' named data slot is used, if any.
-        If Transaction Is Nothing Then
+        ' An explicitly set transaction wins while it has not ended. Otherwise the transaction
+        ' stored in the thread's named data slot is used, if any.
+        If Transaction Is Nothing OrElse Transaction.Connection Is Nothing Then
             Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
         End If
 
