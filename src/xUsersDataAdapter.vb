@@ -93,11 +93,11 @@ Private fillDataParameters As DbParameter()
     ''' <return>Returns True if data were found; otherwise, False.</return>
     Public Overridable Function FillByUserID(ByVal dataSet As xUsersDataSet, ByVal userID As Long) As Boolean Implements IxUsersDataAdapter.FillByUserID
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xUsersSet = dataSet
         rowxUsers = xUsersSet.xUsers.NewxUsersRow
         rowxUsers.UserID = userID
-        Try
             LoadByUserID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -112,11 +112,11 @@ Private fillDataParameters As DbParameter()
     
     Public Overridable Function FillByPrivilegeID(ByVal dataSet As xUsersDataSet, ByVal privilegeID As Long) As Integer Implements IxUsersDataAdapter.FillByPrivilegeID
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xUsersSet = dataSet
         rowxUsers = xUsersSet.xUsers.NewxUsersRow
         rowxUsers.PrivilegeID = privilegeID
-        Try
             LoadByPrivilegeID(0, -1)
             dataSet.AcceptChanges()
         Finally
@@ -130,11 +130,11 @@ Private fillDataParameters As DbParameter()
     Public Overridable Function FillPageByPrivilegeID(ByVal dataSet As xUsersDataSet, ByVal privilegeID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxUsersDataAdapter.FillPageByPrivilegeID
         
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xUsersSet = dataSet
         rowxUsers = xUsersSet.xUsers.NewxUsersRow
         rowxUsers.PrivilegeID = privilegeID
-        Try
             LoadByPrivilegeID(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -190,9 +190,9 @@ Private fillDataParameters As DbParameter()
 
     Public Overridable Function FillPage(ByVal dataSet As xUsersDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IxUsersDataAdapter.FillPage
         InitializeMembers()
+        Try
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         xUsersSet = dataSet
-        Try
             LoadChildXusers(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -267,8 +267,8 @@ Private fillDataParameters As DbParameter()
                         End If
                     End If
                 Next
-                dataSet.AcceptChanges
                 connDefault.Commit
+                dataSet.AcceptChanges
             Catch e As Exception
                 connDefault.Rollback
                 Throw e
@@ -276,6 +276,7 @@ Private fillDataParameters As DbParameter()
                 Cleanup
             End Try
         Else
+            Cleanup
             Throw new ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -746,7 +747,7 @@ Private fillDataParameters As DbParameter()
         m__PrivilegeIDOriginal = New Object
         IsModified = 0
         m_WhereString = ""
-        If (Transaction Is Nothing ) THEN 
+        If (Transaction Is Nothing OrElse Transaction.Connection Is Nothing) THEN 
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)),System.Data.IDbTransaction)
         End If
         
