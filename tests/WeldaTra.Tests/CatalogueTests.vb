@@ -356,6 +356,11 @@ Public Class CatalogueTests
         Assert.True(record.Read())
         Assert.Equal("COD", record.GetString(1))
         reader.Close()
+        ' The overloads without a description reuse the latest one given, and Fill counts its rows.
+        adapter.Fill(New vwPaymentDataSet(), "COD")
+        view = New vwPaymentDataSet()
+        Assert.Equal(1, adapter.Fill(view))
+        Assert.Equal("COD", view.qPayment(0).PaymentDescription)
     End Sub
 
     <Fact>

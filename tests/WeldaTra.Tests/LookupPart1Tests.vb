@@ -652,6 +652,8 @@ Public Class LookupPart1Tests
         Dim departmentSet As New vwDepartmentDataSet()
         departments.Fill(departmentSet, "", "Sales")
         Assert.Equal(New String() {"Sales Admin"}, Names(departmentSet.xDepartment, "DepartmentName"))
+        ' The count sees the same rows as the fill.
+        Assert.Equal(1, departments.GetRecordCount("", "Sales"))
 
         Dim types As New vwAddressTypesDataAdapter() With {.Filter = "TM1.[AddressTypeShow] = 1"}
         Dim typeSet As New vwAddressTypesDataSet()

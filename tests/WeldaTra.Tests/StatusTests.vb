@@ -60,4 +60,23 @@ Public Class StatusTests
             Assert.IsType(Of SqliteException)(If(ex.InnerException, ex))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SchemaAndReadersHandleEmptyAndRepeatedUse()
+        TestDatabase.Create()
+        Dim ds As New xStatusDataSet()
+        Dim tables As DataTable() = New xStatusDataAdapter().FillSchema(ds, SchemaType.Source)
+        Assert.Equal(New DataTable() {ds.xStatus}, tables)
+        ' A reader never opened closes quietly, as a Using block that failed early does.
+        Call New xStatusDataReader().Dispose()
+        ds.xStatus.AddxStatusRow("Open")
+        Call New xStatusDataAdapter().Update(ds)
+        Dim reader As New xStatusDataReader()
+        Dim first As IDataReader = reader.Open()
+        Dim second As IDataReader = reader.Open()
+        Assert.True(first.IsClosed)
+        Assert.True(second.Read())
+        reader.Dispose()
+        Assert.True(second.IsClosed)
+    End Sub
 End Class

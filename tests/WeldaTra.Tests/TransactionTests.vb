@@ -48,6 +48,13 @@ Public Class TransactionTests
         transaction.Rollback()
         ' The ended transaction is no transaction: the adapter works on a connection of its own.
         Assert.Equal(0, adapter.GetRecordCount())
+        ' The next thread transaction is joined again: its rollback takes the adapter's write back.
+        Using BusinessFrameworkContext.Instance.GetDeklaritTransaction()
+            ds = New xStatusDataSet()
+            ds.xStatus.AddxStatusRow("Second")
+            adapter.Update(ds)
+        End Using
+        Assert.Equal(0, adapter.GetRecordCount())
     End Sub
 
     <Fact>

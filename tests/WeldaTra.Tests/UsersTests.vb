@@ -40,7 +40,7 @@ Public Class UsersTests
             row.LogUser = "ann"
             ds.xErrorLogging.AddxErrorLoggingRow(row)
         Next
-        adapter.Update(ds)
+        Assert.Equal(2, adapter.Update(ds))
         Dim secondId As Long = ds.xErrorLogging(1).LogId
         Assert.True(secondId > ds.xErrorLogging(0).LogId)
 
