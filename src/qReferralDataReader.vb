@@ -98,11 +98,11 @@ Public Class qReferralDataReader
 				)
 								' Adds @ReferralID only when the command has no parameters yet, so
 								' parameter 0 always exists for SetParameter.
-								If CType(cmqReferralSelect5, ReadWriteCommand).IDbCommand.Parameters.Count = 0 Then
-									CType(cmqReferralSelect5, ReadWriteCommand).IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ReferralID", System.Data.DbType.Int64))
+								If cmqReferralSelect5.IDbCommand.Parameters.Count = 0 Then
+									cmqReferralSelect5.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ReferralID", System.Data.DbType.Int64))
 								End If
 
-				CType(cmqReferralSelect5, ReadWriteCommand).SetParameter(0,referralID)
+				cmqReferralSelect5.SetParameter(0,referralID)
 				qReferralSelect5 = cmqReferralSelect5.ExecuteReader(CType(IIf(daCurrentTransaction Is Nothing,Configuration.ReaderCommandBehavior,System.Data.CommandBehavior.Default), System.Data.CommandBehavior))
 
 				Return qReferralSelect5

@@ -74,7 +74,7 @@ Public Class qWarrantyDataReader
 			cmqWarrantySelect5.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@WarrantyID", System.Data.DbType.Int64))
 
 		End If
-		cmqWarrantySelect5.SetParameter(0, CType(warrantyID, Long))
+		cmqWarrantySelect5.SetParameter(0, warrantyID)
 
 
 		qWarrantySelect5 = cmqWarrantySelect5.ExecuteReader(CType(IIf(Me.daCurrentTransaction Is Nothing, Configuration.ReaderCommandBehavior, CommandBehavior.Default), CommandBehavior))

@@ -422,8 +422,8 @@ end if
                     rowxSalutation = vwSaluteSet.xSalutation.NewxSalutationRow()
                     ' A null database value is stored as DBNull rather than the 0 or "" left
                     ' in the buffers.
-                    rowxSalutation("SalutationID") = IIf(m__SalutationIDIsNull, CType(DBNull.Value, Object), m_SalutationID)
-                    rowxSalutation("SalutationName") = IIf(m__SalutationNameIsNull, CType(DBNull.Value, Object), CType(m_SalutationName, String))
+                    rowxSalutation("SalutationID") = IIf(m__SalutationIDIsNull, DBNull.Value, m_SalutationID)
+                    rowxSalutation("SalutationName") = IIf(m__SalutationNameIsNull, DBNull.Value, m_SalutationName)
 
                     AddRowXsalutation()
             i = i + 1

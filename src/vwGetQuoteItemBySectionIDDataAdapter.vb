@@ -564,17 +564,17 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
 
       ' A set null flag from the reader becomes DBNull in the row. Otherwise the value read is
       ' stored.
-      rowqQuoteItem("QuoteItemID") = IIf(m__QuoteItemIDIsNull, DBNull.Value, CType(m_QuoteItemID, Int64))
-      rowqQuoteItem("ItemCode") = IIf(m__ItemCodeIsNull, DBNull.Value, CType(m_ItemCode, String))
-      rowqQuoteItem("QuoteItemDescription") = IIf(m__QuoteItemDescriptionIsNull, DBNull.Value, CType(m_QuoteItemDescription, String))
-      rowqQuoteItem("QuoteItemPrice") = IIf(m__QuoteItemPriceIsNull, DBNull.Value, CType(m_QuoteItemPrice, Decimal))
-      rowqQuoteItem("QuoteItemQty") = IIf(m__QuoteItemQtyIsNull, DBNull.Value, CType(m_QuoteItemQty, Int32))
-      rowqQuoteItem("ItemID") = IIf(m__ItemIDIsNull, DBNull.Value, CType(m_ItemID, Int64))
-      rowqQuoteItem("QuoteID") = IIf(m__QuoteIDIsNull, DBNull.Value, CType(m_QuoteID, Int64))
+      rowqQuoteItem("QuoteItemID") = IIf(m__QuoteItemIDIsNull, DBNull.Value, m_QuoteItemID)
+      rowqQuoteItem("ItemCode") = IIf(m__ItemCodeIsNull, DBNull.Value, m_ItemCode)
+      rowqQuoteItem("QuoteItemDescription") = IIf(m__QuoteItemDescriptionIsNull, DBNull.Value, m_QuoteItemDescription)
+      rowqQuoteItem("QuoteItemPrice") = IIf(m__QuoteItemPriceIsNull, DBNull.Value, m_QuoteItemPrice)
+      rowqQuoteItem("QuoteItemQty") = IIf(m__QuoteItemQtyIsNull, DBNull.Value, m_QuoteItemQty)
+      rowqQuoteItem("ItemID") = IIf(m__ItemIDIsNull, DBNull.Value, m_ItemID)
+      rowqQuoteItem("QuoteID") = IIf(m__QuoteIDIsNull, DBNull.Value, m_QuoteID)
       rowqQuoteItem.QuoteItemTotalPrice = m_QuoteItemTotalPrice
-      rowqQuoteItem("QuoteSectionID") = IIf(m__QuoteSectionIDIsNull, DBNull.Value, CType(m_QuoteSectionID, Int64))
-      rowqQuoteItem("WarrantyDescription") = IIf(m__WarrantyDescriptionIsNull, DBNull.Value, CType(m_WarrantyDescription, String))
-      rowqQuoteItem("LeadTimeID") = IIf(m__LeadTimeIDIsNull, DBNull.Value, CType(m_LeadTimeID, Int64))
+      rowqQuoteItem("QuoteSectionID") = IIf(m__QuoteSectionIDIsNull, DBNull.Value, m_QuoteSectionID)
+      rowqQuoteItem("WarrantyDescription") = IIf(m__WarrantyDescriptionIsNull, DBNull.Value, m_WarrantyDescription)
+      rowqQuoteItem("LeadTimeID") = IIf(m__LeadTimeIDIsNull, DBNull.Value, m_LeadTimeID)
 
       AddRowQquoteitem()
 

@@ -404,7 +404,7 @@ Public Class vwWarrantyDataSet
             sequence.Items.Add(any2)
             Dim attribute1 As XmlSchemaAttribute = New XmlSchemaAttribute()
             attribute1.Name = "namespace"
-            attribute1.FixedValue = CType(answerDataSet, vwWarrantyDataSet).Namespace
+            attribute1.FixedValue = answerDataSet.Namespace
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
