@@ -104,7 +104,7 @@ Public Class vwConfigurationsDataAdapter
 	Public Shared Function GetOrderString(ByVal ListOrder As System.Collections.ArrayList, ByVal AscendingOrder As Boolean) as String
 		Dim RetSql As String
 		Dim Separator as String
-		Dim attBean As OrderAttribute
+		Dim orderAttribute As OrderAttribute
 
 		RetSql = ""
 		Separator = ""
@@ -112,11 +112,11 @@ Public Class vwConfigurationsDataAdapter
 		If ListOrder.Count > 0 Then
 			Separator = " ORDER BY "
 		End If
-		For Each attBean in ListOrder
-			If attBean.OrderAttributeAscending = AscendingOrder Then
-				RetSql = RetSql  & Separator  & " " & attBean.OrderAttributeString
+		For Each orderAttribute in ListOrder
+			If orderAttribute.OrderAttributeAscending = AscendingOrder Then
+				RetSql = RetSql  & Separator  & " " & orderAttribute.OrderAttributeString
 			Else
-				RetSql = RetSql  & Separator  & " " & attBean.OrderAttributeString & " DESC"
+				RetSql = RetSql  & Separator  & " " & orderAttribute.OrderAttributeString & " DESC"
 			End If
 			Separator = ", "
 		Next

@@ -1024,22 +1024,22 @@ Public Class xAddressesDataAdapter
     ''' the generic ForeignKeyNotFoundException.
     ''' </summary>
     Private Sub CheckIntegrityErrorsXaddresses()
-        Dim cgpTmp1, cgpTmp2, cgpTmp3, cgpTmp4, cgpTmp5 As Deklarit.Data.ReadWriteCommand
+        Dim cmdAddressTypeCheck, cmdSuburbCheck, cmdStateCheck, cmdPostcodeCheck, cmdCountryOrCompanyCheck As Deklarit.Data.ReadWriteCommand
         Dim resultSetxAddressTypes, resultSetxSuburbs, resultSetxStates, resultSetxPostcodes, resultSetxCountries, resultSetxCompanies As IDataReader
         Dim error_message As Object()
         Dim fkError As Int32
 
         ' xAddresses -> xAddressTypes
-        cgpTmp1 = connDefault.GetCommand("SELECT [AddressTypeID] FROM [xAddressTypes] WITH (NOLOCK) WHERE [AddressTypeID] = @AddressTypeID ", False)
+        cmdAddressTypeCheck = connDefault.GetCommand("SELECT [AddressTypeID] FROM [xAddressTypes] WITH (NOLOCK) WHERE [AddressTypeID] = @AddressTypeID ", False)
 
-        If cgpTmp1.IDbCommand.Parameters.Count = 0 Then
-            cgpTmp1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@AddressTypeID", System.Data.DbType.Int64))
+        If cmdAddressTypeCheck.IDbCommand.Parameters.Count = 0 Then
+            cmdAddressTypeCheck.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@AddressTypeID", System.Data.DbType.Int64))
         End If
-        cgpTmp1.SetParameter(0, rowxAddresses("AddressTypeID"))
+        cmdAddressTypeCheck.SetParameter(0, rowxAddresses("AddressTypeID"))
 
-        resultSetxAddressTypes = cgpTmp1.FetchData()
+        resultSetxAddressTypes = cmdAddressTypeCheck.FetchData()
         ' HasMoreRows False means no row with that key exists, which is the missing reference.
-        fkError = CInt(IIf(Not cgpTmp1.HasMoreRows, 1, 0))
+        fkError = CInt(IIf(Not cmdAddressTypeCheck.HasMoreRows, 1, 0))
         resultSetxAddressTypes.Close()
 
         If (fkError <> 0) Then
@@ -1048,15 +1048,15 @@ Public Class xAddressesDataAdapter
         End If
 
         ' xAddresses -> xSuburbs
-        cgpTmp2 = connDefault.GetCommand("SELECT [SuburbID] FROM [xSuburbs] WITH (NOLOCK) WHERE [SuburbID] = @SuburbID ", False)
+        cmdSuburbCheck = connDefault.GetCommand("SELECT [SuburbID] FROM [xSuburbs] WITH (NOLOCK) WHERE [SuburbID] = @SuburbID ", False)
 
-        If cgpTmp2.IDbCommand.Parameters.Count = 0 Then
-            cgpTmp2.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@SuburbID", System.Data.DbType.Int64))
+        If cmdSuburbCheck.IDbCommand.Parameters.Count = 0 Then
+            cmdSuburbCheck.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@SuburbID", System.Data.DbType.Int64))
         End If
-        cgpTmp2.SetParameter(0, rowxAddresses("SuburbID"))
+        cmdSuburbCheck.SetParameter(0, rowxAddresses("SuburbID"))
 
-        resultSetxSuburbs = cgpTmp2.FetchData()
-        fkError = CInt(IIf(Not cgpTmp2.HasMoreRows, 1, 0))
+        resultSetxSuburbs = cmdSuburbCheck.FetchData()
+        fkError = CInt(IIf(Not cmdSuburbCheck.HasMoreRows, 1, 0))
         resultSetxSuburbs.Close()
 
         If (fkError <> 0) Then
@@ -1065,15 +1065,15 @@ Public Class xAddressesDataAdapter
         End If
 
         ' xAddresses -> xStates
-        cgpTmp3 = connDefault.GetCommand("SELECT [StateID] FROM [xStates] WITH (NOLOCK) WHERE [StateID] = @StateID ", False)
+        cmdStateCheck = connDefault.GetCommand("SELECT [StateID] FROM [xStates] WITH (NOLOCK) WHERE [StateID] = @StateID ", False)
 
-        If cgpTmp3.IDbCommand.Parameters.Count = 0 Then
-            cgpTmp3.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@StateID", System.Data.DbType.Int64))
+        If cmdStateCheck.IDbCommand.Parameters.Count = 0 Then
+            cmdStateCheck.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@StateID", System.Data.DbType.Int64))
         End If
-        cgpTmp3.SetParameter(0, rowxAddresses("StateID"))
+        cmdStateCheck.SetParameter(0, rowxAddresses("StateID"))
 
-        resultSetxStates = cgpTmp3.FetchData()
-        fkError = CInt(IIf(Not cgpTmp3.HasMoreRows, 1, 0))
+        resultSetxStates = cmdStateCheck.FetchData()
+        fkError = CInt(IIf(Not cmdStateCheck.HasMoreRows, 1, 0))
         resultSetxStates.Close()
 
         If (fkError <> 0) Then
@@ -1082,15 +1082,15 @@ Public Class xAddressesDataAdapter
         End If
 
         ' xAddresses -> xPostcodes
-        cgpTmp4 = connDefault.GetCommand("SELECT [PostcodeID] FROM [xPostcodes] WITH (NOLOCK) WHERE [PostcodeID] = @PostcodeID ", False)
+        cmdPostcodeCheck = connDefault.GetCommand("SELECT [PostcodeID] FROM [xPostcodes] WITH (NOLOCK) WHERE [PostcodeID] = @PostcodeID ", False)
 
-        If cgpTmp4.IDbCommand.Parameters.Count = 0 Then
-            cgpTmp4.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@PostcodeID", System.Data.DbType.Int64))
+        If cmdPostcodeCheck.IDbCommand.Parameters.Count = 0 Then
+            cmdPostcodeCheck.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@PostcodeID", System.Data.DbType.Int64))
         End If
-        cgpTmp4.SetParameter(0, rowxAddresses("PostcodeID"))
+        cmdPostcodeCheck.SetParameter(0, rowxAddresses("PostcodeID"))
 
-        resultSetxPostcodes = cgpTmp4.FetchData()
-        fkError = CInt(IIf(Not cgpTmp4.HasMoreRows, 1, 0))
+        resultSetxPostcodes = cmdPostcodeCheck.FetchData()
+        fkError = CInt(IIf(Not cmdPostcodeCheck.HasMoreRows, 1, 0))
         resultSetxPostcodes.Close()
 
         If (fkError <> 0) Then
@@ -1099,15 +1099,15 @@ Public Class xAddressesDataAdapter
         End If
 
         ' xAddresses -> xCountries
-        cgpTmp5 = connDefault.GetCommand("SELECT [CountryID] FROM [xCountries] WITH (NOLOCK) WHERE [CountryID] = @CountryID ", False)
+        cmdCountryOrCompanyCheck = connDefault.GetCommand("SELECT [CountryID] FROM [xCountries] WITH (NOLOCK) WHERE [CountryID] = @CountryID ", False)
 
-        If cgpTmp5.IDbCommand.Parameters.Count = 0 Then
-            cgpTmp5.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CountryID", System.Data.DbType.Int64))
+        If cmdCountryOrCompanyCheck.IDbCommand.Parameters.Count = 0 Then
+            cmdCountryOrCompanyCheck.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CountryID", System.Data.DbType.Int64))
         End If
-        cgpTmp5.SetParameter(0, rowxAddresses("CountryID"))
+        cmdCountryOrCompanyCheck.SetParameter(0, rowxAddresses("CountryID"))
 
-        resultSetxCountries = cgpTmp5.FetchData()
-        fkError = CInt(IIf(Not cgpTmp5.HasMoreRows, 1, 0))
+        resultSetxCountries = cmdCountryOrCompanyCheck.FetchData()
+        fkError = CInt(IIf(Not cmdCountryOrCompanyCheck.HasMoreRows, 1, 0))
         resultSetxCountries.Close()
 
         If (fkError <> 0) Then
@@ -1116,15 +1116,15 @@ Public Class xAddressesDataAdapter
         End If
 
         ' xAddresses -> xCompanies
-        cgpTmp5 = connDefault.GetCommand("SELECT [CompanyID] FROM [xCompanies] WITH (NOLOCK) WHERE [CompanyID] = @CompanyID ", False)
+        cmdCountryOrCompanyCheck = connDefault.GetCommand("SELECT [CompanyID] FROM [xCompanies] WITH (NOLOCK) WHERE [CompanyID] = @CompanyID ", False)
 
-        If cgpTmp5.IDbCommand.Parameters.Count = 0 Then
-            cgpTmp5.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CompanyID", System.Data.DbType.Int64))
+        If cmdCountryOrCompanyCheck.IDbCommand.Parameters.Count = 0 Then
+            cmdCountryOrCompanyCheck.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CompanyID", System.Data.DbType.Int64))
         End If
-        cgpTmp5.SetParameter(0, rowxAddresses("CompanyID"))
+        cmdCountryOrCompanyCheck.SetParameter(0, rowxAddresses("CompanyID"))
 
-        resultSetxCompanies = cgpTmp5.FetchData()
-        fkError = CInt(IIf(Not cgpTmp5.HasMoreRows, 1, 0))
+        resultSetxCompanies = cmdCountryOrCompanyCheck.FetchData()
+        fkError = CInt(IIf(Not cmdCountryOrCompanyCheck.HasMoreRows, 1, 0))
         resultSetxCompanies.Close()
 
         If (fkError <> 0) Then

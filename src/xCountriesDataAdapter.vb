@@ -491,14 +491,14 @@ Gx_mode = sMode9
 		
 			' TOP 1 is enough because only the existence of an address using this country
 			' matters.
-			Dim cmxCheckMAXORDINAL As ReadWriteCommand = connDefault.GetCommand("SELECT TOP 1 [AddressID] FROM [xAddresses] WITH (NOLOCK) WHERE [CountryID] = @CountryID ", False)
+			Dim cmxAddressesOfCountry As ReadWriteCommand = connDefault.GetCommand("SELECT TOP 1 [AddressID] FROM [xAddresses] WITH (NOLOCK) WHERE [CountryID] = @CountryID ", False)
 
-			If cmxCheckMAXORDINAL.IDbCommand.Parameters.Count = 0
-					cmxCheckMAXORDINAL.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CountryID", DbType.Int64))
+			If cmxAddressesOfCountry.IDbCommand.Parameters.Count = 0
+					cmxAddressesOfCountry.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CountryID", DbType.Int64))
 			End If
-			cmxCheckMAXORDINAL.SetParameter(0, rowxCountries("CountryID"))
-			Dim xAddressesDR As IDataReader = cmxCheckMAXORDINAL.FetchData()
-			If cmxCheckMAXORDINAL.HasMoreRows Then
+			cmxAddressesOfCountry.SetParameter(0, rowxCountries("CountryID"))
+			Dim xAddressesDR As IDataReader = cmxAddressesOfCountry.FetchData()
+			If cmxAddressesOfCountry.HasMoreRows Then
 					xAddressesDR.Close()
 
 					Throw New xAddressesInvalidDeleteException( _
