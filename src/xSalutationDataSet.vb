@@ -27,6 +27,8 @@ Private xSalutationSelect5 As IDataReader
     End Sub
 
     Private Sub init_reader()
+        ' A second Open first releases what the earlier one holds.
+        If Me.dsDefault IsNot Nothing Then Dispose()
         Initialize()
 
         dsDefault = New Deklarit.Data.DataStore( _
@@ -108,7 +110,7 @@ End Function
             ' The connection is closed even when closing the reader throws. Cleanup then runs
             ' even when closing the connection throws.
             Try
-                Me.connDefault.Close()
+                If Me.connDefault IsNot Nothing Then Me.connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -122,7 +124,7 @@ End Function
 
     Protected Sub Cleanup()
 
-        Me.dsDefault.Dispose()
+        If Me.dsDefault IsNot Nothing Then Me.dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -132,9 +134,9 @@ End Function
         Me.m_Closed = False
         Me.scmdbuf = ""
 
-    If Me.Transaction Is Nothing Then
-        ' Only a transaction not already set is taken from the thread's named data slot. It is
-        ' never cleared afterwards, so every later Open on this reader reuses it.
+    If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
+        ' A transaction not set, or one that has ended, is taken from the thread's named data
+        ' slot.
         Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
     End If
     End Sub
