@@ -134,10 +134,10 @@ Public Class qItemDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As qItemDataSet) As Integer Implements IqItemDataAdapter.Fill
 
-        ' Once GetFillParameters has been called, this overload loads only the item whose
+        ' Once the parameter from GetFillParameters has a Value, this overload loads only the item whose
         ' ItemID is in the parameter's Value, not the whole table. The text of that value must
         ' parse as Int64, and an unknown ID raises qItemNotFoundException.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Me.Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try

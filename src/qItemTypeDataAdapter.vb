@@ -125,11 +125,11 @@ Public Class qItemTypeDataAdapter
     End Function
 
     ''' <summary>
-    ''' After GetFillParameters, the first parameter's Value selects a single key and must parse as
-    ''' Int64. Without those parameters, every row is loaded.
+    ''' After GetFillParameters, a first parameter's Value selects a single key and must parse as
+    ''' Int64. Without those parameters or that Value, every row is loaded.
     ''' </summary>
     Public Overloads Overridable Function [Fill](ByVal dataSet As qItemTypeDataSet) As Integer Implements IqItemTypeDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             [Fill](dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try

@@ -95,8 +95,8 @@ Public Class qLeadTimeDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As qLeadTimeDataSet) As Integer Implements IqLeadTimeDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
-            ' Set once GetFillParameters has been called. From then on this overload loads
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            ' Once GetFillParameters has been called and its Value set, this overload loads
             ' only the row whose key is in the parameter's Value, which must hold a number.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
             ' Nothing converts to 0 for the Integer result.

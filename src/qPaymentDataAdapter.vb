@@ -164,8 +164,8 @@ Public Class qPaymentDataAdapter
     ''' <param name="dataSet"></param>
     ''' <returns></returns>
     Public Overridable Function Fill(ByVal dataSet As qPaymentDataSet) As Integer Implements IqPaymentDataAdapter.Fill
-        If (Not (Me.fillDataParameters) Is Nothing) Then
-            ' Once GetFillParameters has been called, this Fill loads only the payment whose
+        If (Not (Me.fillDataParameters) Is Nothing) AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
+            ' Once the parameter from GetFillParameters has a Value, this Fill loads only the payment whose
             ' PaymentID is the first parameter's value, and it throws qPaymentNotFoundException if
             ' that payment is absent.
             Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString()))

@@ -238,10 +238,10 @@ Private sMode36 As StatementType
     ''' <summary>
     ''' With fill parameters set through GetFillParameters, this loads only the quote whose key is
     ''' in parameter 0 and throws if it is absent. Its Value must parse as a whole number. Without
-    ''' fill parameters, it loads every quote the joins return.
+    ''' fill parameters or with parameter 0 unset, it loads every quote the joins return.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As qQuoteDataSet) As Integer Implements IqQuoteDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString()))
 		Else
 			Try

@@ -137,7 +137,7 @@ Public Class qQuoteFollowupDataAdapter
 	''' only the note with that ID. The value must convert to text that parses as an Int64.
 	''' </summary>
 	Public Overridable Function Fill(dataSet As qQuoteFollowupDataSet) As Int32 Implements IqQuoteFollowupDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 			Exit Function
 		End If

@@ -247,10 +247,10 @@ Implements IDataAdapter
   ''' <param name="dataSet">A strongly-typed qQuoteItemDataSet.</param>
   ''' <returns>Always 0.</returns>
   Public Overridable Function Fill(ByVal dataSet As qQuoteItemDataSet) As Integer Implements IqQuoteItemDataAdapter.Fill
-    If Not (fillDataParameters Is Nothing) Then
-      ' Once GetFillParameters has been called, this overload fills the single row whose
+    If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
+      ' Once the parameter from GetFillParameters has a value, this overload fills the single row whose
       ' QuoteItemID is in the first parameter. It throws qQuoteItemNotFoundException if the row
-      ' is absent, and fails if the parameter has no value.
+      ' is absent. Without that value, every row is loaded.
       Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
     Else
       Try

@@ -141,9 +141,9 @@ Public Class qQuoteSectionDataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As qQuoteSectionDataSet) As Integer Implements IqQuoteSectionDataAdapter.Fill
 
 
-        If Not fillDataParameters Is Nothing Then
-            ' GetFillParameters must have been called and the parameter's Value set to a key. A
-            ' Value of Nothing or a non-numeric value fails here.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            ' When GetFillParameters has been called and the parameter's Value set to a key, only
+            ' that row is loaded. A non-numeric value fails here.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             ' For fill all we go down one level

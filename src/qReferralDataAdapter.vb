@@ -172,10 +172,10 @@ Public Class qReferralDataAdapter
     ''' </summary>
     ''' <param name="dataSet">The DataSet to fill with data.</param>
     Public Overridable Function Fill(ByVal dataSet As qReferralDataSet) As Integer Implements IqReferralDataAdapter.Fill
-        ' Once GetFillParameters has been called, Fill loads only the single row whose key is in
-        ' the first parameter. That parameter's Value must be set to something that parses as a
+        ' Once the parameter from GetFillParameters has a Value, Fill loads only the single row whose key is in
+        ' the first parameter. That parameter's Value must be something that parses as a
         ' Long.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try

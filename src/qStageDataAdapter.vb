@@ -163,9 +163,9 @@ Public Overridable Overloads Function Fill(ByVal dataSet As qStageDataSet, ByVal
 End Function
 
 Public Overridable Overloads Function Fill(ByVal dataSet As qStageDataSet) As Integer Implements IqStageDataAdapter.Fill
-    ' Once GetFillParameters has been called, this Fill loads only the stage whose number is in
-    ' that parameter's Value. The Value must be set, because it is parsed as a Long.
-    If Not fillDataParameters Is Nothing Then
+    ' Once the parameter from GetFillParameters has a Value, this Fill loads only the stage whose number is in
+    ' that parameter's Value. The Value is parsed as a Long.
+    If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
         Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
     Else
         Try

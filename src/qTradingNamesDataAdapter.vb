@@ -188,9 +188,9 @@ Public Class qTradingNamesDataAdapter
     ' Return:
     '********************************
     Public Overridable Overloads Function Fill(ByVal dataSet As qTradingNamesDataSet) As Integer Implements IqTradingNamesDataAdapter.Fill
-        ' After GetFillParameters, this loads only the record whose TradingNameID the caller put
-        ' in the first parameter's Value. A missing or non-numeric Value throws.
-        If Not (fillDataParameters Is Nothing) Then
+        ' Once the caller has put a TradingNameID in the Value of the first parameter from
+        ' GetFillParameters, this loads only that record. A non-numeric Value throws.
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try

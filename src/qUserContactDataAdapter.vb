@@ -97,10 +97,10 @@ Public Class qUserContactDataAdapter
 	End Function
 
 	Public Overridable Function Fill(ByVal dataSet As qUserContactDataSet) As Integer Implements IqUserContactDataAdapter.Fill
-           ' Once GetFillParameters has been called, this overload loads only the row whose
-           ' UserContactID is in that parameter. Its Value must then be set to text that parses
+           ' Once the parameter from GetFillParameters has a Value, this overload loads only the row whose
+           ' UserContactID is in that parameter. Its Value must be text that parses
            ' as a Long.
-           If Not fillDataParameters Is Nothing Then
+           If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
                Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
            Else
                Try

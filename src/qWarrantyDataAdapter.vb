@@ -163,9 +163,9 @@ End Function
 ''' <returns>The number of rows successfully added to or refreshed in the System.Data.DataSet. This does 
 ''' not include rows affected by statements that do not return rows.</returns>
 Public Overridable Overloads Function Fill(dataSet As qWarrantyDataSet) As Integer Implements IqWarrantyDataAdapter.Fill
-    If Not fillDataParameters Is Nothing Then
-        ' After GetFillParameters, Fill loads only the record whose key is in the first
-        ' parameter's Value. That Value must be set to a number before calling.
+    If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+        ' Once the first parameter from GetFillParameters has a Value, Fill loads only the record
+        ' whose key it holds. That Value must be a number.
         Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
     Else
         Try

@@ -170,10 +170,10 @@ Public Class xAddressTypesDataAdapter
     ''' Fills the xAddressTypesDataSet via the DataAdapter.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As xAddressTypesDataSet) As Integer Implements IxAddressTypesDataAdapter.Fill
-        If Not (Me.fillDataParameters Is Nothing) Then
-            ' Once GetFillParameters has been called, Fill loads only the key in parameter 0.
-            ' Its Value must be set to text that parses as a Long, otherwise Long.Parse or
-            ' ToString throws.
+        If Not (Me.fillDataParameters Is Nothing) AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
+            ' Once parameter 0 from GetFillParameters has a Value, Fill loads only that key.
+            ' Its Value must be text that parses as a Long, otherwise Long.Parse
+            ' throws.
             Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString))
         Else
             Try

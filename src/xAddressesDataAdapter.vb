@@ -403,10 +403,10 @@ Public Class xAddressesDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As xAddressesDataSet) As Integer Implements IxAddressesDataAdapter.Fill
-        ' fillDataParameters is set only by GetFillParameters. Once it exists, Fill loads the
-        ' single address whose AddressID is in its first parameter. That Value must be
-        ' assigned first, because it goes through ToString and Int64.Parse.
-        If Not fillDataParameters Is Nothing Then
+        ' fillDataParameters is set only by GetFillParameters. Once its Value is set, Fill loads the
+        ' single address whose AddressID is in its first parameter. That Value must
+        ' parse as Int64.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try

@@ -148,10 +148,10 @@ Public Class xAttachmentDataAdapter
 	End Function 'Fill 
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As xAttachmentDataSet) As Integer Implements IxAttachmentDataAdapter.Fill
-		' Once GetFillParameters has been called, this overload loads by the parameter's value,
-		' taken as AttachmentID. The value must be set, because it is converted to text and parsed
+		' Once the parameter from GetFillParameters has a value, this overload loads by it,
+		' taken as AttachmentID. The value is converted to text and parsed
 		' as a Long.
-		If Not (Me.fillDataParameters Is Nothing) Then
+		If Not (Me.fillDataParameters Is Nothing) AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 		Else
 			Try

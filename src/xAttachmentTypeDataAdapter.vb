@@ -152,9 +152,9 @@ Public Class xAttachmentTypeDataAdapter
         Return 0
     End Function
     Public Overridable Function Fill(ByVal dataSet As xAttachmentTypeDataSet) As Integer Implements IxAttachmentTypeDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             ' Once a caller has set the value of the parameter from GetFillParameters, Fill loads
-            ' only that ID. The value must be non-null and parse as an Int64.
+            ' only that ID. The value must parse as an Int64.
             Me.Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try

@@ -123,10 +123,10 @@ Public Class xCompaniesDataAdapter
 	''' <remarks>Data set is filled by executing the FillData data adapter parameter if provided,
 	'''   otherwise a new select command is generated and executed on the database server</remarks>
 	Public Overridable Overloads Function Fill(ByVal dataSet As xCompaniesDataSet) As Integer Implements IxCompaniesDataAdapter.Fill
-		' Once GetFillParameters has created the parameter, this overload loads only the
-		' company whose ID is in that parameter's Value. Value must be set to text that parses
+		' Once the parameter from GetFillParameters has a Value, this overload loads only the
+		' company whose ID is in that parameter's Value. Value must be text that parses
 		' as Int64. An ID that does not exist throws xCompaniesNotFoundException.
-		If Not (fillDataParameters Is Nothing) Then
+		If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, CType(Int64.Parse(fillDataParameters(0).Value.ToString()), System.Int64))
 		Else
 			Try

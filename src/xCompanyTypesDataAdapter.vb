@@ -153,10 +153,10 @@ Public Class xCompanyTypesDataAdapter
           ByVal dataSet As xCompanyTypesDataSet _
           ) As Integer Implements IxCompanyTypesDataAdapter.Fill
 
-    ' Once GetFillParameters has been called, the parameterless Fill loads only the record whose
-    ' ID is in the first parameter. Its Value must be set and must parse as a Long, or this
+    ' Once the parameter from GetFillParameters has a Value, the parameterless Fill loads only the record whose
+    ' ID is in the first parameter. Its Value must parse as a Long, or this
     ' throws.
-    If Not fillDataParameters Is Nothing Then
+    If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
       Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
     Else
 

@@ -109,9 +109,9 @@ Public Class xConfigurationsDataAdapter
         Return 0
     End Function
     Public Overridable Function Fill(ByVal dataSet As xConfigurationsDataSet) As Integer Implements IxConfigurationsDataAdapter.Fill
-        ' Once GetFillParameters has been called, Fill loads only the key held in the first
+        ' Once the parameter from GetFillParameters has a Value, Fill loads only the key held in the first
         ' parameter's Value instead of the whole table.
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             Me.Fill(dataSet, fillDataParameters(0).Value.ToString)
         Else
             Try

@@ -183,12 +183,12 @@ Public Class xContactsDataAdapter
     End Function
 
     ''' <summary>
-    ''' Once GetFillParameters has been called, this overload loads only the contact whose id is in
-    ''' that parameter's Value, which must be set and parse as Int64; otherwise all contacts are
+    ''' Once GetFillParameters has been called and its Value set, this overload loads only the contact whose id is in
+    ''' that parameter's Value, which must parse as Int64; otherwise all contacts are
     ''' loaded. The result is always 0.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As xContactsDataSet) As Integer Implements IxContactsDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try

@@ -119,9 +119,9 @@ Public Class xCountriesDataAdapter
 	End Function
 
 	Public Overridable Overloads Function Fill(dataSet As xCountriesDataSet) As Integer Implements IxCountriesDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
-			' After GetFillParameters, parameter 0 must have a Value set before Fill. A
-			' Nothing value throws on ToString, and non-numeric text fails Long.Parse.
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+			' Once parameter 0 from GetFillParameters has a Value, only that key is loaded, and
+			' non-numeric text fails Long.Parse. Without a Value, every row is loaded.
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 		Else
 			Try

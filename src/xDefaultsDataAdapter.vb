@@ -199,9 +199,9 @@ Public Class xDefaultsDataAdapter
 	End Function
 
 	Overridable Function Fill(ByVal dataSet As WeldaTra.xDefaultsDataSet) As Integer Implements IxDefaultsDataAdapter.Fill
-		' Once GetFillParameters has been called, Fill loads only the id in its first parameter.
-		' That parameter's Value must then hold a number, or parsing throws.
-		If Not fillDataParameters Is Nothing Then
+		' Once the parameter from GetFillParameters has a Value, Fill loads only that id.
+		' That Value must hold a number, or parsing throws.
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 			Return 0
 		End If

@@ -248,11 +248,11 @@ Public Class xDepartmentDataAdapter
 #Region "Fill a Data Set"
     
     ''' <summary>
-    ''' Once GetFillParameters has created the parameter array, this overload loads only the record
+    ''' Once the parameter from GetFillParameters has a Value, this overload loads only the record
     ''' whose ID is in the first parameter's Value. Otherwise it loads the whole table.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As xDepartmentDataSet ) as Integer Implements IxDepartmentDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
         Try

@@ -276,10 +276,10 @@ Public Class xErrorLoggingDataAdapter
 
     Public Overridable Overloads Function Fill(ByVal dataSet As xErrorLoggingDataSet) As Integer Implements IxErrorLoggingDataAdapter.Fill
         Dim _recordsReturned As Integer
-        ' Once GetFillParameters has created the parameter, this overload loads only the entry
+        ' Once the parameter from GetFillParameters has a value, this overload loads only the entry
         ' whose LogId is the first parameter's value, which must parse as Long, instead of loading
         ' all entries.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             _recordsReturned = Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 
             Return _recordsReturned

@@ -97,9 +97,9 @@ Public Class xPostcodesDataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As xPostcodesDataSet) As Integer Implements IxPostcodesDataAdapter.Fill
         Dim daParameters As System.Data.Common.DbParameter()
         daParameters = fillDataParameters
-        ' After GetFillParameters has been called, this overload loads only the row whose key is
-        ' in the first parameter's Value. That Value must then be set to a number.
-        If (Not daParameters Is Nothing) Then
+        ' Once the parameter from GetFillParameters has a Value, this overload loads only the row whose key is
+        ' in that Value. That Value must be a number.
+        If (Not daParameters Is Nothing) AndAlso Not daParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(daParameters(0).Value.ToString))
         Else
             Try

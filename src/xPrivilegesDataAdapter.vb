@@ -100,10 +100,10 @@ Public Class xPrivilegesDataAdapter
 
     ''' <summary>
     ''' Fill a <see cref="xPrivilegesDataSet">xPrivilegesDataSet</see> with all privileges, or,
-    ''' once GetFillParameters has been called, with the privilege whose ID is the parameter's value.
+    ''' once the parameter from GetFillParameters has a value, with the privilege whose ID it holds.
     ''' </summary>
     Overloads Public Overridable Function Fill(ByVal dataSet As xPrivilegesDataSet) As Integer Implements IxPrivilegesDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try

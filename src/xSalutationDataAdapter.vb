@@ -132,9 +132,9 @@ Public Class xSalutationDataAdapter
 	End Function
 
 	Public Overloads Overridable Function Fill(ByVal dataSet As xSalutationDataSet) As Integer Implements IxSalutationDataAdapter.Fill
-		' After GetFillParameters has been called, this overload loads only the record whose
-		' SalutationID is in that parameter. Its Value must be set and parse as Long.
-		If Not fillDataParameters Is Nothing Then
+		' Once the parameter from GetFillParameters has a Value, this overload loads only the record whose
+		' SalutationID is in that parameter. Its Value must parse as Long.
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 		Else
 			Try

@@ -131,12 +131,12 @@ Public Class xStatesDataAdapter
     End Function
 
     ''' <summary>
-    ''' Once GetFillParameters has been called, only the StateID in its first parameter is
-    ''' loaded. The text of that value must parse as a Long.
+    ''' Once the first parameter from GetFillParameters has a Value, only that StateID is
+    ''' loaded. The text of that value must parse as a Long. Otherwise every row is loaded.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As xStatesDataSet) As Integer Implements IxStatesDataAdapter.Fill
 
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString()))
         Else
             Try

@@ -154,12 +154,12 @@ Public Class xStatusDataAdapter
 	''' the entire dataset. 
 	''' </summary>
 	Overloads Public Overridable Function Fill(ByVal dataSet As xStatusDataSet) As Integer Implements IxStatusDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			' Get the parameters from the collection
 			Dim primaryKeyValue As Long
 
-			' After GetFillParameters has been called, every later Fill(xStatusDataSet) on
-			' this instance becomes a by-key fill. The parameter Value must be set and
+			' Once the parameter from GetFillParameters has a Value, every later Fill(xStatusDataSet) on
+			' this instance becomes a by-key fill. The parameter Value must
 			' parse as a Long, and a missing record raises xStatusNotFoundException.
 			primaryKeyValue = Long.Parse(fillDataParameters(0).Value.ToString())
 			Fill(dataSet, primaryKeyValue)

@@ -96,8 +96,8 @@ Public Class xSuburbsDataAdapter
 
 
         ' Fill xSuburbs(...)
-        If Not fillDataParameters Is Nothing Then
-            ' Once GetFillParameters has been called, this overload loads the single row whose key
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            ' Once the parameter from GetFillParameters has a Value, this overload loads the single row whose key
             ' is in the first parameter. Its value must parse as a Long.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else

@@ -73,7 +73,7 @@ Private fillDataParameters As DbParameter()
     ''' <param name="dataSet">DataSet to fill.</param>
     ''' <return>Returns the number of rows resulting from this DataAdapter fill command.</return>
     Public Overridable Function Fill(ByVal dataSet As xUsersDataSet) As Integer Implements IxUsersDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
            Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try

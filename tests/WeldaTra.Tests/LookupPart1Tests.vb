@@ -230,6 +230,7 @@ Public Class LookupPart1Tests
         Assert.Equal(2, adapter.GetRecordCount())
 
         Dim all As New xStatesDataSet()
+        adapter.GetFillParameters() ' looked at, left unset: Fill still loads every row
         adapter.Fill(all)
         Assert.Equal(New String() {"NSW", "VIC"}, Names(all.xStates, "StateName"))
         all.xStates(0).StateName = "QLD"
