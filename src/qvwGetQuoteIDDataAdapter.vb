@@ -214,6 +214,7 @@ Public Class qvwGetQuoteIDDataAdapter
   Public Overridable Function GetRecordCount(
   		strQuoteNo As String, blnIsActive As Boolean) As Integer Implements IqvwGetQuoteIDDataAdapter.GetRecordCount
     Try
+			Initialize()
 			SetFillParameters(strQuoteNo, blnIsActive)
 			Return GetInternalRecordCount(strQuoteNo, blnIsActive)
 

@@ -237,6 +237,7 @@ Public Class sAttachmentDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal intForeignID As Integer) As Integer Implements IsAttachmentDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(intForeignID)
             Return GetInternalRecordCount(intForeignID)
         Finally

@@ -263,6 +263,7 @@ Public Class sCompaniesDataAdapter
 		, ByVal strName As String _
 		) As Integer Implements IsCompaniesDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			Me.SetFillParameters(strCode , strName )
 			Return GetInternalRecordCount(strCode , strName )
 		Finally

@@ -244,6 +244,7 @@ Public Class sLogonDataAdapter
 
 	Public Overridable Overloads Function GetRecordCount(ByVal strName As String, ByVal strPassword As String, ByVal blnIsActive As Boolean) As Integer Implements IsLogonDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strName, strPassword, blnIsActive)
 			Return GetInternalRecordCount(strName, strPassword, blnIsActive)
 		Finally

@@ -208,6 +208,7 @@ Public Class vbQuoteItemByEverythingDataAdapter
     End Function
     Public Overridable Function GetRecordCount() As Integer Implements IvbQuoteItemByEverythingDataAdapter.GetRecordCount
         Try
+            Initialize()
             Return GetInternalRecordCount()
         Finally
             Cleanup()

@@ -236,6 +236,7 @@ Public Class vwAddressDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal intCompanyID as Int32) as Integer Implements IvwAddressDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(intCompanyID)
             Return GetInternalRecordCount(intCompanyID)
         Finally

@@ -215,6 +215,7 @@ Public Class vwAddressTypesDataAdapter
     'Get the Record count without using the COUNT SQL function
     Public Overridable Function GetRecordCount(ByVal strAddressType As String) As Integer Implements IvwAddressTypesDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strAddressType)
             ' The count runs as a SELECT COUNT(*) over the same Filter and name match as Fill.
             GetRecordCount = GetInternalRecordCount(strAddressType)

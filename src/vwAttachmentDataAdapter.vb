@@ -191,6 +191,7 @@ Public Class vwAttachmentDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal intForeignID As Integer) As Integer Implements IvwAttachmentDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(intForeignID)
             Return GetInternalRecordCount(intForeignID)
         Finally

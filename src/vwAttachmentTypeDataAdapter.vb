@@ -199,6 +199,7 @@ Public Class vwAttachmentTypeDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strAttachmentTypeDescription As String) As Integer Implements IvwAttachmentTypeDataAdapter.GetRecordCount
         Try
+            Me.Initialize()
             SetFillParameters(strAttachmentTypeDescription)
             Return Me.GetInternalRecordCount(strAttachmentTypeDescription)
         Finally

@@ -315,6 +315,7 @@ Public Class vwCompaniesDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strCode As System.String, ByVal strName As System.String, ByVal strCompanyType As System.String, ByVal blnIsActive As System.Boolean, ByVal blnShow As System.Boolean) As Integer Implements IvwCompaniesDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strCode, strName, strCompanyType, blnIsActive, blnShow)
             Return GetInternalRecordCount(strCode, strName, strCompanyType, blnIsActive, blnShow)
         Finally

@@ -207,6 +207,7 @@ Public Class vwCompanyInfoContactsDataAdapter
 
    Public Overridable Function GetRecordCount(ByVal intCompanyID As Integer, ByVal blnActive As Boolean) As Integer Implements IvwCompanyInfoContactsDataAdapter.GetRecordCount
       Try
+         Initialize()
          SetFillParameters(intCompanyID, blnActive)
          Return GetInternalRecordCount(intCompanyID, blnActive)
       Finally

@@ -339,6 +339,7 @@ Public Class vwCompanyTypesDataAdapter
 	Public Overridable Function GetRecordCount(ByVal strCompanyType As String, _
 					 ByVal blnShow As Boolean) As Integer Implements IvwCompanyTypesDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strCompanyType, blnShow)
 			Return GetInternalRecordCount(strCompanyType, blnShow)
 		Finally

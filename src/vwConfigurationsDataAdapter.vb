@@ -279,6 +279,7 @@ Public Class vwConfigurationsDataAdapter
 
 	Function GetRecordCount(ByVal strKey as String, ByVal strValue as String, ByVal strPC as String) As Integer Implements IvwConfigurationsDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strKey, strValue, strPC)
 			Return GetInternalRecordCount(strKey, strValue, strPC)
 		Finally

@@ -263,6 +263,7 @@ Public Class vwContactsDataAdapter
     Public Overridable Function GetRecordCount(strCode As String  , strFirstName As String  , strLastName As String  , intCompanyID As Integer  ) As Integer Implements IvwContactsDataAdapter.GetRecordCount
     
         Try
+            Initialize()
             SetFillParameters(strCode, strFirstName, strLastName, intCompanyID) 
             Return GetInternalRecordCount(strCode, strFirstName, strLastName, intCompanyID)
         Finally

@@ -223,11 +223,9 @@ End Sub
 	FillPage = 0
    End Function
 
-''' <summary>
-''' Does not call Initialize, so it uses whatever transaction is already set on the adapter.
-''' </summary>
 Public Overridable Function GetRecordCount (ByVal strCode As String, ByVal strName As String) As Integer Implements IvwCountriesDataAdapter.GetRecordCount
 	Try
+		Initialize()
 		SetFillParameters(strCode, strName)
 		GetRecordCount = GetInternalRecordCount(strCode, strName)
 	Finally

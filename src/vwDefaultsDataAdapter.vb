@@ -258,6 +258,7 @@ Public Class vwDefaultsDataAdapter
 
     Overridable Function GetRecordCount(ByVal strKey As String) As Integer Implements IvwDefaultsDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strKey)
 
             ' Uses the same key match and Filter as the fill queries.

@@ -276,6 +276,7 @@ Public Class vwDepartmentDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strCode As String, ByVal strName As String) As Integer Implements IvwDepartmentDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strCode, strName)
             Return GetInternalRecordCount(strCode, strName)
         Finally

@@ -325,6 +325,7 @@ Public Class vwGetQuoteItemBySectionIDDataAdapter
 
 
     Try
+      Initialize()
       SetFillParameters(lngSectionID)
 
       Return GetInternalRecordCount(lngSectionID)

@@ -223,11 +223,11 @@ Public Class vwGetSectionByQuoteIDDataAdapter
 
     ''' <summary>
     ''' Counts every qQuoteItem row of the quote, not distinct sections, with Filter applied as in
-    ''' Fill. No Initialize call happens here, so only a transaction already held in Transaction
-    ''' is used.
+    ''' Fill.
     ''' </summary>
     Public Overridable Overloads Function GetRecordCount(ByVal lngQuoteID As Long) As Integer Implements IvwGetSectionByQuoteIDDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(lngQuoteID)
             Return GetInternalRecordCount(lngQuoteID)
         Finally

@@ -239,6 +239,7 @@ Public Class vwItemByItemCodeDataAdapter
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal strItemCode As String) As Integer Implements IvwItemByItemCodeDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strItemCode)
 			Return GetInternalRecordCount(strItemCode)
 		Finally

@@ -255,6 +255,7 @@ Public Class vwItemDataAdapter
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal strItemCode As String, ByVal strItemDescription As String, ByVal strSupplier As String) As Integer Implements IvwItemDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			Me.SetFillParameters(strItemCode, strItemDescription, strSupplier)
 			Return Me.GetInternalRecordCount(strItemCode, strItemDescription, strSupplier)
 		Finally
@@ -588,8 +589,7 @@ Public Class vwItemDataAdapter
 		Me.m_ItemTypeID = 0
 
 		' If no transaction was assigned, or the one held has ended, any IDbTransaction stored in
-		' the calling thread's named data slot is joined. GetRecordCount does not call Initialize,
-		' so it uses only a transaction set through the property.
+		' the calling thread's named data slot is joined.
 		If Me.Transaction Is Nothing OrElse Me.Transaction.Connection Is Nothing Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
 		End If

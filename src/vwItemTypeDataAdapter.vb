@@ -163,6 +163,7 @@ Public Class vwItemTypeDataAdapter
     Public Overridable Function GetRecordCount() As Integer Implements IvwItemTypeDataAdapter.GetRecordCount
         ' Cleanup runs even when the count query throws.
         Try
+            Initialize()
             Return GetInternalRecordCount()
         Finally
             Cleanup()

@@ -249,6 +249,7 @@ Public Class vwLeadTimeDataAdapter
     Public Overridable Function GetRecordCount() As Integer Implements IvwLeadTimeDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             Return GetInternalRecordCount()
         Finally
             Cleanup()

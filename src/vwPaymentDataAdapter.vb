@@ -223,6 +223,7 @@ Public Sub New()
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strPaymentDescription As String) As Integer Implements IvwPaymentDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strPaymentDescription)
             Return GetInternalRecordCount(strPaymentDescription)
         Finally

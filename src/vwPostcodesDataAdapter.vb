@@ -313,6 +313,7 @@ Public Class vwPostcodesDataAdapter
     Public Overridable Function GetRecordCount(ByVal strPostcodeNumber As String) As Integer _
      Implements IvwPostcodesDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strPostcodeNumber)
 			Return GetInternalRecordCount(strPostcodeNumber)
 		Finally

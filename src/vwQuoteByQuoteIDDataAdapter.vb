@@ -510,6 +510,7 @@ Public Class vwQuoteByQuoteIDDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal longQuoteID As Long) As Integer Implements IvwQuoteByQuoteIDDataAdapter.GetRecordCount
         Try
+            Initialize()
             'Sets parameters
             SetFillParameters(longQuoteID)
             Return (GetInternalRecordCount(longQuoteID))

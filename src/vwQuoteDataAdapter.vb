@@ -297,6 +297,7 @@ Public Class vwQuoteDataAdapter
 	' GetRecordCount
 	Public Overridable Overloads Function GetRecordCount(ByVal strQuoteNo As String, ByVal strCustomer As String, ByVal strCustomerFirstName As String, ByVal strCustomerLastName As String, ByVal strStage As String, ByVal dtFrom As DateTime, ByVal dtTo As DateTime) As Integer Implements IvwQuoteDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strQuoteNo, strCustomer, strCustomerFirstName, strCustomerLastName, strStage, dtFrom, dtTo)
 			Return GetInternalRecordCount(strQuoteNo, strCustomer, strCustomerFirstName, strCustomerLastName, strStage, dtFrom, dtTo)
 		Finally

@@ -307,6 +307,7 @@ Public Class vwQuoteFollowupDataAdapter
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal intQuoteID As Integer) as Integer Implements IvwQuoteFollowupDataAdapter.GetRecordCount
         Try
+                        Initialize()
                         SetFillParameters(intQuoteID)
                         Return GetInternalRecordCount(intQuoteID)
         Finally

@@ -313,6 +313,7 @@ Public Class vwQuoteGetQuoteIDDataAdapter
     ' useful for getting the total record count so you can set paging variables accordingly.
     Public Overridable Function GetRecordCount(dtFrom As Date, dtTo As Date) As Integer Implements IvwQuoteGetQuoteIDDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(dtFrom, dtTo)
 
             Return GetInternalRecordCount(dtFrom, dtTo)

@@ -251,6 +251,7 @@ Public Class vwQuoteItemDataAdapter
 
    Public Overridable Function GetRecordCount(ByVal intQuoteID As integer) As Integer Implements IvwQuoteItemDataAdapter.GetRecordCount
       Try
+         Initialize()
          SetFillParameters(intQuoteID)
          Return GetInternalRecordCount(intQuoteID)
       Finally

@@ -244,10 +244,9 @@ Public Class vwQuoteReportDataAdapter
         ByVal intQuoteID As System.Int64) As Integer Implements IvwQuoteReportDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             Me.SetFillParameters(intQuoteID)
 
-            ' Skips Initialize, so Transaction is used as it stands and the thread slot is not
-            ' consulted.
             Return GetInternalRecordCount(intQuoteID)
         Finally
             Cleanup()

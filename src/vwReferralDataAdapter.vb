@@ -289,6 +289,7 @@ Public Class vwReferralDataAdapter
         ' search the number of records that verify the preselection conditions
 
         Try
+            Initialize()
 
             Me.SetFillParameters(strReferralDescription)
             Return GetInternalRecordCount(strReferralDescription)

@@ -359,6 +359,7 @@ Public Class vwReportQuotePreviewDataAdapter
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal intQuoteID As Integer) As Integer Implements IvwReportQuotePreviewDataAdapter.GetRecordCount
 		Try
+	        Initialize()
 	        SetFillParameters(intQuoteID)
 	        Return GetInternalRecordCount(intQuoteID)
         Finally

@@ -258,6 +258,7 @@ End Class
 
     Public Overridable Function GetRecordCount(ByVal strSalute As String) As Integer Implements IvwSaluteDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strSalute)
             Return GetInternalRecordCount(strSalute)
         Finally
@@ -267,8 +268,7 @@ End Class
 
 
     ''' <summary>
-    ''' The count uses the Filter and the name condition, as the fill does. Initialize is not run
-    ''' here, so the transaction is whatever daCurrentTransaction already holds.
+    ''' The count uses the Filter and the name condition, as the fill does.
     ''' </summary>
     Private Function GetInternalRecordCount(ByVal strSalute As String) As Integer
         connDefault =  dsDefault.GetReadWriteConnection(daCurrentTransaction)

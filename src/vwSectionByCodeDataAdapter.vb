@@ -252,6 +252,7 @@ Public Class vwSectionByCodeDataAdapter
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strSectionCode As String) As Integer Implements IvwSectionByCodeDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strSectionCode)
             Return GetInternalRecordCount(strSectionCode)
         Finally

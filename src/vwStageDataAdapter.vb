@@ -285,6 +285,7 @@ Public Class vwStageDataAdapter
 	' Return the record count of the current Select.
 	Public Overridable Function GetRecordCount(ByVal strStageDescription As String) As Integer Implements IvwStageDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			' Define the current parameters.
 			SetFillParameters(strStageDescription)
 

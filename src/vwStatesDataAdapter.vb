@@ -290,11 +290,12 @@ Public Class vwStatesDataAdapter
     End Function
     
     ''' <summary>
-    ''' Does not call Initialize, so it uses Transaction as it stands. Filter applies as in Fill;
+    ''' Filter applies as in Fill;
     ''' Order does not affect the count.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strName as String) As Integer Implements IvwStatesDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strName)
             return GetInternalRecordCount(strName)
         Finally

@@ -145,10 +145,8 @@ Public Class vwStatusDataAdapter
     End Function
 
     Public Overridable Overloads Function GetRecordCount ( ByVal strStatus As String ) As Integer Implements IvwStatusDataAdapter.GetRecordCount
-
-        ' Unlike Fill, this does not call Initialize, so the thread-slot transaction is used only
-        ' if Transaction was already set.
         Try
+            Initialize ( )
             SetFillParameters ( strStatus )
             Return GetInternalRecordCount ( strStatus )
         Finally

@@ -215,6 +215,7 @@ Public Class vwSuburbsDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strSuburb As String) As Integer Implements IvwSuburbsDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strSuburb)
             Return GetInternalRecordCount(strSuburb)
         Finally

@@ -309,6 +309,7 @@ Public Class vwSuccessPercentageDataAdapter
 
     Public Overridable Function GetRecordCount() As Integer Implements IvwSuccessPercentageDataAdapter.GetRecordCount
         Try
+            Initialize()
             Return (GetInternalRecordCount())
         Finally
             Cleanup()

@@ -339,6 +339,7 @@ Public Class vwTradingNamesDataAdapter
 	''' <remarks></remarks>
 	Public Overridable Function GetRecordCount(ByVal intCompanyID As Long) As Integer Implements IvwTradingNamesDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(intCompanyID)
 			Return GetInternalRecordCount(intCompanyID)
 		Finally

@@ -286,6 +286,7 @@ Public Class vwUserContactDataAdapter
 
     Public Overridable Function GetRecordCount() As Integer Implements IvwUserContactDataAdapter.GetRecordCount
         Try
+            Initialize()
             Return GetInternalRecordCount()
         Finally
             Me.Cleanup()

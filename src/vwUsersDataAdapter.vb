@@ -261,6 +261,7 @@ Implements IDataAdapter, IvwUsersDataAdapter
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strName As String, ByVal strDescription As String, ByVal blnIsActive As Boolean) As Integer Implements IvwUsersDataAdapter.GetRecordCount
       Try
+        Initialize()
         SetFillParameters(strName, strDescription, blnIsActive)
         Return GetInternalRecordCount(strName, strDescription, blnIsActive)
       Finally

@@ -232,6 +232,7 @@ Public Class vwWarrantyDataAdapter
 
 	Public Overridable Function GetRecordCount(ByVal strWarrantyDescription As String) As Integer Implements IvwWarrantyDataAdapter.GetRecordCount
 		Try
+			Me.Initialize()
 			SetFillParameters(strWarrantyDescription)
 			Dim myResult As Integer = GetInternalRecordCount(strWarrantyDescription)
 			Return myResult

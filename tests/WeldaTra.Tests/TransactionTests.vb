@@ -58,19 +58,24 @@ Public Class TransactionTests
     End Sub
 
     <Fact>
-    Public Sub FreshViewAdapterCountsWhatItsFillSeesInTheTransaction()
+    Public Sub ViewAdapterCountsWhatItsFillSeesInTheTransaction()
         TestDatabase.Create()
         Dim transaction As Deklarit.Data.IDeklaritTransaction = BusinessFrameworkContext.Instance.GetDeklaritTransaction()
         AddStatus("Open")
         Dim ds As New vwStatusDataSet()
-        Call New vwStatusDataAdapter().Fill(ds, "Open")
+        Dim adapter As New vwStatusDataAdapter()
+        adapter.Fill(ds, "Open")
         Assert.Equal(1, ds.xStatus.Count)
-        ' GetRecordCount runs no Initialize: its store joins the thread's transaction itself.
         Assert.Equal(1, New vwStatusDataAdapter().GetRecordCount("Open"))
         transaction.Rollback()
         ds = New vwStatusDataSet()
         Call New vwStatusDataAdapter().Fill(ds, "Open")
         Assert.Equal(0, ds.xStatus.Count)
         Assert.Equal(0, New vwStatusDataAdapter().GetRecordCount("Open"))
+        ' The adapter whose transaction has ended counts inside the next one.
+        Using BusinessFrameworkContext.Instance.GetDeklaritTransaction()
+            AddStatus("Open")
+            Assert.Equal(1, adapter.GetRecordCount("Open"))
+        End Using
     End Sub
 End Class
